@@ -1,0 +1,9 @@
+namespace Minetec.Common
+{
+  public class Context
+  {
+    public Context ()
+    {
+    }
+  }
+}

@@ -1,0 +1,8 @@
+using Minetec.Common;
+
+namespace Minetec.SmartDataset.Adapter
+{
+    class SmartDatasetAdapter
+    {
+    }
+}

@@ -1,0 +1,12 @@
+using Minetec.Common.Extensions;
+using Minetec.Common.HumanResources;
+using Minetec.Common.Properties;
+
+namespace Minetec.SmartDataset
+{
+    internal class SmartSchemaException : TodoException
+    {
+        public SmartSchemaException(string cause, string failedAction, string todo) : base(cause, failedAction, todo)
+        { }
+    }
+}
