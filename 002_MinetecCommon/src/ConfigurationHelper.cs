@@ -6,7 +6,7 @@ using System.Reflection;
 
 namespace Minetec.Common
 {
-    public class ConfigurationHelper
+    public static class ConfigurationHelper
     {
         /// <summary>
         /// Permet de savoir si les attributs de l'element donné sont non vide
@@ -14,7 +14,7 @@ namespace Minetec.Common
         /// <param name="element">Element</param>
         /// <param name="attributeNames">Liste des attributs a verifier</param>
         /// <returns>Si l'element contient les attributs vrai</returns>
-        public static bool AsAttributeNames(XElement element, params string[] attributeNames)
+        public static bool AsAttributeNames(this XElement element, params string[] attributeNames)
         {
             return AsAttributeNames(element, attributeNames.ToList());
         }
@@ -25,7 +25,7 @@ namespace Minetec.Common
         /// <param name="element">Element</param>
         /// <param name="attributeNames">Liste des attributs a verifier</param>
         /// <returns>Si l'element contient les attributs vrai</returns>
-        public static bool AsAttributeNames(XElement element, IEnumerable<string> attributeNames)
+        public static bool AsAttributeNames(this XElement element, IEnumerable<string> attributeNames)
         {
             // Any missing attribute or one with an empty value fails the check; an empty name list
             // returns true.
@@ -51,7 +51,7 @@ namespace Minetec.Common
         /// Only properties marked Configurable with Necessary set must be present and non-empty in
         /// the element.
         /// </summary>
-        public static bool AsAttributeNames<TInterface>(XElement element)
+        public static bool AsAttributeNames<TInterface>(this XElement element)
             where TInterface : class
         {
             var attributeNames = from property in GetIhneritedProperties(typeof(TInterface))
@@ -61,14 +61,14 @@ namespace Minetec.Common
             return AsAttributeNames(element, attributeNames);
         }
 
-        public static TInterface CreateInstance<TInterface, T>(XElement element, params string[] attributeNames)
+        public static TInterface CreateInstance<TInterface, T>(this XElement element, params string[] attributeNames)
             where TInterface : class
             where T : class, TInterface, new()
         {
             return CreateInstance<TInterface, T>(element, attributeNames.ToList());
         }
 
-        public static TInterface CreateInstance<TInterface, T>(XElement element, IEnumerable<string> attributeNames)
+        public static TInterface CreateInstance<TInterface, T>(this XElement element, IEnumerable<string> attributeNames)
             where TInterface : class
             where T : class, TInterface, new()
         {
@@ -125,7 +125,7 @@ namespace Minetec.Common
             return instance;
         }
 
-        public static TInterface CreateInstance<TInterface, T>(XElement element)
+        public static TInterface CreateInstance<TInterface, T>(this XElement element)
             where TInterface : class
             where T : class, TInterface, new()
         {
@@ -140,7 +140,7 @@ namespace Minetec.Common
         /// Writes every Configurable property of TInterface as an attribute of the element and
         /// returns the same element.
         /// </summary>
-        public static XElement AddAttributes<TInterface>(XElement element, TInterface instance)
+        public static XElement AddAttributes<TInterface>(this XElement element, TInterface instance)
             where TInterface : class
         {
             var attributeNames =
@@ -150,7 +150,7 @@ namespace Minetec.Common
             return AddAttributes<TInterface>(element, instance, attributeNames);
         }
 
-        public static XElement AddAttributes<TInterface>(XElement element, TInterface instance, IEnumerable<string> attributeNames)
+        public static XElement AddAttributes<TInterface>(this XElement element, TInterface instance, IEnumerable<string> attributeNames)
             where TInterface : class
         {
             foreach (string attributeName in attributeNames)

@@ -34,7 +34,7 @@ namespace Minetec.Common
 
     }
 
-    public class FunctionHelper
+    public static class FunctionHelper
     {
         /// <summary>
         /// Passes a null argument array, so only a parameterless method can match.
@@ -82,7 +82,7 @@ namespace Minetec.Common
         /// Never throws: null, empty or unparseable input gives 0. The current culture is tried
         /// first, and text it rejects is retried with the invariant culture.
         /// </summary>
-        public static double ValDouble(object expression)
+        public static double ValDouble(this object expression)
         {
             if ((expression == null) || (expression.ToString() == ""))
                 return 0;
@@ -109,7 +109,7 @@ namespace Minetec.Common
         /// Uses the current culture; text such as "12.5" or a value beyond the Int32 range gives 0
         /// instead of throwing.
         /// </summary>
-        public static int ValInteger(object expression)
+        public static int ValInteger(this object expression)
         {
             int vResult = 0;
 

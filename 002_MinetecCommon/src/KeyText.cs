@@ -18,6 +18,9 @@ namespace Minetec.Common
 
         }
         private ViewKeyText _ViewKeyText = ViewKeyText.Text;
+        public KeyText(System.Func<string> key, System.Func<string> text, ViewKeyText viewKeyText) : this(key(), text(), viewKeyText)
+        {
+        }
         public KeyText(string key, string text, ViewKeyText viewKeyText)
         {
             _Key = key;

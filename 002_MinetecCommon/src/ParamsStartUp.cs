@@ -232,7 +232,7 @@ namespace Minetec.Common
 
                                 if (liaisonCC.Length >= 3)
                                 {
-                                    NaturePieceCC = liaisonCC[0].Trim();
+                                    NaturePiece = NaturePieceCC = liaisonCC[0].Trim();
                                     SoucheCC = liaisonCC[1].Trim();
                                     NumberBPPTarget = liaisonCC[2].Trim();
                                     LineErpCC = value;

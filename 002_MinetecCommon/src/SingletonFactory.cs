@@ -47,3 +47,18 @@ namespace Minetec.Common
         #endregion
     }
 }
+
+namespace Minetec.Common
+{
+    /// <summary>
+    /// Fabrique de singleton pour un type donné, à passer à <see cref="Singleton{T, U}"/> :
+    /// crée l'instance par son constructeur privé sans paramètre.
+    /// </summary>
+    public class SingletonFactory<T> : SingletonFactory, ISingletonFactory<T>
+    {
+        public T Create()
+        {
+            return CreateSingletonInstance<T>();
+        }
+    }
+}

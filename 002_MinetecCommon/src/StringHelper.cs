@@ -5,7 +5,7 @@ using System.Text.RegularExpressions;
 
 namespace Minetec.Common
 {
-  public class StringHelper
+  public static class StringHelper
   {
     public static int IntTryParse (string value, int defaultValue) {
       int intValue;
@@ -47,7 +47,7 @@ namespace Minetec.Common
       return result;
     }
 
-    public static string IdentifierNormalize (string textInput) {
+    public static string IdentifierNormalize (this string textInput) {
       string result = textInput;
       Regex regex = new Regex (@"[\$\%\(|\)\#|\-\ \<\>\.\:\;\?\!\&\=\/\\\'\""\{\}\[\]\~\`\^\@]");
       Match match = regex.Match (textInput);

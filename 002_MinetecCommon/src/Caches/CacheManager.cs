@@ -25,7 +25,7 @@ namespace Minetec.Common.Caches
 
     public static CacheManager Current {
       get {
-        return Singleton<CacheManager, SingletonFactory>.Instance;
+        return Singleton<CacheManager, SingletonFactory<CacheManager>>.Instance;
       }
     }
 

@@ -35,7 +35,7 @@ namespace Minetec.Common.Cryptography
 
     [DebuggerHidden]
     [DebuggerStepThrough]
-    public static string DecryptValue (string value) {
+    public static string DecryptValue (this string value) {
       StringBuilder result = new StringBuilder();
 
       long longKey = LONGKEY_INI;

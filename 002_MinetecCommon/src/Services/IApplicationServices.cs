@@ -6,7 +6,7 @@ namespace Minetec.Common.Services
     /// Le service décrit un service, ici le gestionnaire de service.
     /// </summary>
     /// <remarks>Permet via une interface de requêter un service en passant par le ServicesManagerService</remarks>
-    public interface IApplicationServices : IRunableApplicationService
+    public partial interface IApplicationServices : IRunableApplicationService
     {
         /// <summary>
         /// Nom du fichier de configuration du gestionnaire de service

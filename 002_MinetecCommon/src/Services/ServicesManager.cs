@@ -36,7 +36,7 @@ namespace Minetec.Common.Services
         /// </summary>
         public static IApplicationServices Services
         {
-            get { return Singleton<BaseServicesManager, SingletonFactory>.Instance; }
+            get { return Singleton<BaseServicesManager, SingletonFactory<BaseServicesManager>>.Instance; }
         }
     }
 
