@@ -37,7 +37,7 @@ namespace Minetec.DataAccess
                     throw new DataAccessManagerException(Resources.UNKNOWN_DATABASETYPE,
                         Resources.MANAGER_GET_DATAACCESS_FAILEDACTION, "");
                 case IDataBaseType.Oracle:
-                    result = new OracleDataAccess(dataAccessDescription);
+                    result = new OracleOleDbDataAccess(dataAccessDescription);
                     break;
                 case IDataBaseType.XML:
                     result = new XmlDataAccess(dataAccessDescription);
@@ -50,6 +50,9 @@ namespace Minetec.DataAccess
                         Resources.MANAGER_GET_DATAACCESS_FAILEDACTION, "");
                 case IDataBaseType.Harmony:
                     result = new HarmonyDataAccess(dataAccessDescription);
+                    break;
+                case IDataBaseType.DataBaseType_MARIADB:
+                    result = new MariaDbDataAccess(dataAccessDescription);
                     break;
                 default:
                     throw new DataAccessManagerException(Resources.UNKNOWN_DATABASETYPE,

@@ -1,5 +1,4 @@
 using System.Xml;
-using Minetec.Common.Presenter;
 
 namespace Minetec.SmartDataset
 {

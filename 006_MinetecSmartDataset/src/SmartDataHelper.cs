@@ -233,8 +233,8 @@ namespace Minetec.SmartDataset
                 case "UInt32":
                 case "Int64":
                 case "UInt64":
-                    // All integral sizes, unsigned included, share sdInteger, although
-                    // ConvertTosdTypeValue produces Int32 and GetSystemType reports long.
+                    // All integral sizes, unsigned included, share sdInteger, which
+                    // ConvertTosdTypeValue and GetSystemType give as Int32.
                     return SDType.sdInteger;		//egéész típusok
                 case "Single":
                 case "Double":
@@ -508,7 +508,7 @@ namespace Minetec.SmartDataset
             switch (sdType)
             {
                 case SDType.sdInteger:
-                    return typeof(long);
+                    return typeof(int);
                 case SDType.sdDouble:
                     return typeof(double);
                 case SDType.sdDateTime:

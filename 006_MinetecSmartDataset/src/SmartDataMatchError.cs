@@ -1,8 +1,4 @@
-using Minetec.Common.Extensions;
-using Minetec.Common.HumanResources;
 using Minetec.Common.Properties;
-using Minetec.Services;
-using Minetec.Services.Abstract;
 
 namespace Minetec.SmartDataset
 {

@@ -4,7 +4,6 @@ using System.Linq;
 using Minetec.Common.Properties;
 using System.Collections;
 using Minetec.SmartDataset.Properties;
-using Minetec.Services.Abs;
 using Minetec.NRefactory.CSharp;
 
 namespace Minetec.SmartDataset

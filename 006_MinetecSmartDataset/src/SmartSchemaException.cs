@@ -1,5 +1,3 @@
-using Minetec.Common.Extensions;
-using Minetec.Common.HumanResources;
 using Minetec.Common.Properties;
 
 namespace Minetec.SmartDataset

@@ -25,7 +25,7 @@ namespace Minetec.Components
         IComponentBindable
     {
         private SmartDataSetBindingSource _SmartDatasetBinding;
-        private ContextMenuStrip contextMenuStrip1;
+        private System.Windows.Forms.ContextMenuStrip contextMenuStrip1;
         private ToolStripMenuItem copierImageToolStripMenuItem;
         private ToolStripMenuItem collerImageToolStripMenuItem;
         private ToolStripMenuItem enregistrerImageToolStripMenuItem;

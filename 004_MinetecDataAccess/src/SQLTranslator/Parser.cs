@@ -1,7 +1,6 @@
 namespace Minetec.DataAccess.SQLTranslator
 {
     using Minetec.DataAccess.Properties;
-    using Minetec.Services.Database;
     using System;
     using System.Collections.Generic;
     using System.Data;

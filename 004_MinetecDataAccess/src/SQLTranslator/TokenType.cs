@@ -144,5 +144,9 @@ namespace Minetec.DataAccess.SQLTranslator
         Param,
         ParamWithInterrogation,
 
+        // Other names the parser uses for three of the keywords above.
+        Notin = NotIn,
+        NotNull = IsnotnullKeyword,
+        IsNull = IsnullKeyword,
     }
 }

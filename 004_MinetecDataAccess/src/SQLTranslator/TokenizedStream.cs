@@ -499,7 +499,7 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 // accept !=
                 tokType = TokenType.Ne;
-                strToken = ">=";
+                strToken = "<>";
                 _ixExp += 2;
             }
             else if (_cExpr[_ixExp] == '=')

@@ -2,8 +2,6 @@ using System;
 using System.ComponentModel;
 using System.Reflection;
 using Minetec.Common.Properties;
-using Minetec.Diagnostics;
-using Minetec.Services.Abstract;
 
 namespace Minetec.SmartDataset.Presenter
 {
