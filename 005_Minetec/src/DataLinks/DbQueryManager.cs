@@ -51,7 +51,7 @@ namespace Minetec.DataLinks
                 System.Xml.Linq.XElement desc = new System.Xml.Linq.XElement("DbQuery",
                     new System.Xml.Linq.XAttribute("Name", item.Name),
                     new System.Xml.Linq.XAttribute( "Description", item.Description),
-                    new System.Xml.Linq.XAttribute( "Text", item.Query),
+                    new System.Xml.Linq.XAttribute( "Query", item.Query),
                     new System.Xml.Linq.XAttribute("DataAccessName", item.DataAccessName)
                     );
                 root.Add(desc);

@@ -5,7 +5,6 @@ using Minetec.SmartDataset;
 using Minetec.Common;
 using System.Xml.Linq;
 using Minetec.Common.Services;
-using Minetec.Services.Abs;
 using Minetec.Services.DB.Abs;
 using Minetec.SmartDatasetCollection;
 using Properties = Minetec.DataLinks.Properties;

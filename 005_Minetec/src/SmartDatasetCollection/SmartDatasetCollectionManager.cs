@@ -4,7 +4,6 @@ using System.IO;
 using Minetec.Common;
 using Minetec.Common.Services;
 using Minetec.DataAccess;
-using Minetec.Services.Abs;
 using Minetec.SmartDataset;
 using Properties = Minetec.DataLinks.Properties;
 
