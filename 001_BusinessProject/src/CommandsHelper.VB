@@ -185,7 +185,7 @@ Public Class CommandsHelper
 		Try
 			Dim filterString As String = ""
 			filterString = "EstimatesLines.EstimateId = " & SqlStringHelper.DoubleQuotes(EstimateId)
-			filterString &= " AND Line = " & Line
+			filterString &= " AND EstimatesLines.Line = " & Line
 
 			Dim items = SmartDatasetCollectionEstimatesLines.Select(filterString)
 			Dim smartDataset As ISmartDataset = Nothing
@@ -280,7 +280,7 @@ Public Class CommandsHelper
 
 		Dim filterString As String = "EstimatesLines.EstimateId = " & SqlStringHelper.DoubleQuotes(EstimateId)
 		If line > 0 Then
-			filterString &= " AND Line = " & line
+			filterString &= " AND EstimatesLines.Line = " & line
 		End If
 
 		If EstimateId <> IdNew OrElse ToOrder = True Then
@@ -627,7 +627,7 @@ Public Class CommandsHelper
 		Try
 			Dim filterString As String = ""
 			filterString = "OrdersLines.OrderId = " & SqlStringHelper.DoubleQuotes(OrderId)
-			filterString &= " AND Line = " & Line
+			filterString &= " AND OrdersLines.Line = " & Line
 			Dim items = SmartDatasetCollectionOrdersLines.Select(filterString)
 			Dim smartDataset As ISmartDataset = Nothing
 			If items.Any() Then
@@ -721,7 +721,7 @@ Public Class CommandsHelper
 
 		Dim filterString As String = "OrdersLines.OrderId = " & SqlStringHelper.DoubleQuotes(OrderId)
 		If line > 0 Then
-			filterString &= " AND Line = " & line
+			filterString &= " AND OrdersLines.Line = " & line
 		End If
 
 		If OrderId <> IdNew OrElse ToEstimate = True Then

@@ -18,7 +18,7 @@ Partial Public Class FormOrderLines
         Dim SmartDatasetCurrent As Minetec.SmartDataset.ISmartDataset= CommandsHelper.SmartDatasetCollectionOrders.SmartDatasetCurrent
         OrderId = BusinessHelper.GetDataKeyValueOfSmartDatasetCurrent(Commandshelper.SmartDatasetCollectionOrders)
         ' The order key is quoted so the filter compares it as a string.
-        Me.smartBindingSourceSmartDataCollection.Filter =  "Orders.OrderId = " + Minetec.Common.SqlStringHelper.DoubleQuotes(OrderId)
+        Me.smartBindingSourceSmartDataCollection.Filter =  "OrdersLines.OrderId = " + Minetec.Common.SqlStringHelper.DoubleQuotes(OrderId)
         Me.smartBindingSourceSmartDataCollection.SmartDatasetCollection = "OrdersLines"
     End Sub
 
