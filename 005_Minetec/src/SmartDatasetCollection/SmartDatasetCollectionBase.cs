@@ -51,7 +51,7 @@ namespace Minetec.SmartDatasetCollection
         {
             // An empty key is rejected before the provider is touched, so nothing is stored and no
             // event is raised.
-            if (string.IsNullOrEmpty(item.PrimaryKey.Value))
+            if (string.IsNullOrEmpty(item[PrimaryKeyName].ToString))
                 throw new SmartDatasetCollectionException
                     (Properties.Resources.SMARTCOLLECTION_PRIMARYKEY_EMTPY_CAUSE,
                     Properties.Resources.SMARTCOLLECTION_UPDATE_FAILEDACTION,
@@ -71,7 +71,7 @@ namespace Minetec.SmartDatasetCollection
                     Properties.Resources.SMARTCOLLECTION_UPDATE_FAILEDACTION,
                     Properties.Resources.SMARTCOLLECTION_ADD_TODO);
 
-            if (string.IsNullOrEmpty(item.PrimaryKey.Value))
+            if (string.IsNullOrEmpty(item[PrimaryKeyName].ToString))
                 throw new SmartDatasetCollectionException
                     (Properties.Resources.SMARTCOLLECTION_PRIMARYKEY_EMTPY_CAUSE,
                     Properties.Resources.SMARTCOLLECTION_UPDATE_FAILEDACTION,
@@ -103,7 +103,7 @@ namespace Minetec.SmartDatasetCollection
 
         public void Add(ISmartDataset item)
         {
-            if (string.IsNullOrEmpty(item.PrimaryKey.Value))
+            if (string.IsNullOrEmpty(item[PrimaryKeyName].ToString))
                 throw new SmartDatasetCollectionException
                     (Properties.Resources.SMARTCOLLECTION_PRIMARYKEY_EMTPY_CAUSE,
                     Properties.Resources.SMARTCOLLECTION_ADD_FAILEDACTION,

@@ -1,0 +1,118 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Runtime.CompilerServices;
+using System.Xml.Linq;
+using Minetec.Business;
+using Minetec.Common.Services;
+using Minetec.DataAccess;
+using Minetec.SmartDataset;
+using Minetec.SmartDatasetCollection;
+using Minetec.Tests.DataLinks;
+using Xunit;
+
+namespace Minetec.Tests.Business
+{
+    /// <summary>
+    /// The business objects of 005 over the collections "Estimates" and "EstimatesLines" (here on
+    /// the tables TBIZ_*), and the business service's configuration as 001 ships it.
+    /// It runs in the test collection of DataLinksTests (its default name), one test after the other,
+    /// as both use the same services and the same connection.
+    /// </summary>
+    [Collection("Test collection for Minetec.Tests.DataLinks.DataLinksTests")]
+    public class BusinessTests
+    {
+        static BusinessTests()
+        {
+            // The services of 005 as DataLinksTests registers them; the two collections are added to its manager.
+            RuntimeHelpers.RunClassConstructor(typeof(DataLinksTests).TypeHandle);
+            string file = Path.Combine(Path.GetTempPath(), "BusinessTests_Collections.xml");
+            new XElement("SmartDatasetCollections",
+                TableCollection("Estimates", "EstimateId", "TBIZ_Estimates", "EstimateId", "Designation"),
+                TableCollection("EstimatesLines", "Guid", "TBIZ_EstimatesLines", "Guid", "EstimateId", "Line", "ConfigurationData")).Save(file);
+            ServicesManager.Services.GetService<ISmartDatasetCollectionManager>().Load(file);
+        }
+
+        private static XElement TableCollection(string name, string key, string table, params string[] fields)
+        {
+            string xsd = "<xsd:schema xmlns:xsd=\"http://www.w3.org/2001/XMLSchema\"><xsd:annotation><xsd:appinfo><SmartSchema Name=\"BIZ_" + name + "\" /><SmartSchema Language=\"CSharp\" /></xsd:appinfo></xsd:annotation>"
+                + "<xsd:element name=\"Document\"><xsd:complexType><xsd:sequence><xsd:element ref=\"Data\" minOccurs=\"1\" maxOccurs=\"1\" /></xsd:sequence></xsd:complexType></xsd:element>"
+                + "<xsd:element name=\"Data\"><xsd:complexType><xsd:sequence><xsd:element ref=\"" + name + "\" minOccurs=\"1\" maxOccurs=\"1\" /></xsd:sequence></xsd:complexType></xsd:element>"
+                + "<xsd:element name=\"" + name + "\"><xsd:complexType><xsd:sequence>"
+                + string.Concat(fields.Select(f => "<xsd:element name=\"" + f + "\" type=\"xsd:" + (f == "Line" ? "integer" : "string") + "\" minOccurs=\"0\" />"))
+                + "</xsd:sequence></xsd:complexType></xsd:element></xsd:schema>";
+            return new XElement("SmartDatasetCollection", new XAttribute("Name", name),
+                new XElement("SmartSchema", new XAttribute("SmartSchemaName", "BIZ_" + name), new XCData(xsd)),
+                new XElement("SmartDatasetCollectionProvider", new XAttribute("ImplementationType", "Minetec.SmartDatasetCollection.SmartDatasetCollectionProviderTable"),
+                    new XAttribute("DataKeyName", key), new XAttribute("DataAccessName", "System"), new XAttribute("TableName", table),
+                    new XElement("TranslatedColumms", fields.Select(f => new XElement("TranslatedColumm", new XAttribute("Name", f), new XAttribute("FieldName", f))))));
+        }
+
+        private static IDataAccess Db { get { return ServicesManager.Services.GetService<IDataAccessManager>().GetDataAccess("System"); } }
+
+        private static ISmartBusinessService CreateService(string configurationFileName)
+        {
+            var service = (IRunableApplicationService)Activator.CreateInstance(Type.GetType("Minetec.Business.SmartBusinessService, Minetec.DataLinks", true));
+            service.ConfigurationFileName = configurationFileName;
+            service.Start(null);
+            return (ISmartBusinessService)service;
+        }
+
+        [Fact]
+        public void EstimateLinesAreNumberedAndFollowTheirEstimate()
+        {
+            foreach (string sql in new[] {
+                "DROP TABLE IF EXISTS [TBIZ_Estimates], [TBIZ_EstimatesLines]",
+                "CREATE TABLE [TBIZ_Estimates] ([EstimateId] VARCHAR(20) PRIMARY KEY, [Designation] VARCHAR(50))",
+                "CREATE TABLE [TBIZ_EstimatesLines] ([Guid] VARCHAR(40) PRIMARY KEY, [EstimateId] VARCHAR(20), [Line] INT, [ConfigurationData] LONGTEXT)" })
+                Db.Execute(sql);
+            ISmartBusinessService business = CreateService("NoSuchFile");
+            var manager = ServicesManager.Services.GetService<ISmartDatasetCollectionManager>();
+            ISmartDatasetCollection estimates = manager.Get("Estimates"), lines = manager.Get("EstimatesLines");
+
+            // As FormEstimateEdit and CommandsHelper.NewEstimateLine do, on rows that know their key.
+            ISmartDataset estimate = estimates.CreateNormalized();
+            estimate["EstimateId"].Value = "B1";
+            business.CreateInstanceOfSmartEstimate(estimate, true).Add();
+            for (int i = 0; i < 2; i++)
+            {
+                ISmartEstimateLine line = business.CreateInstanceOfSmartEstimateLine(lines.CreateNormalized(), true);
+                line.EstimateId = "B1";
+                line.Line = line.GetNewNumberLine();
+                line.ConfigurationData = "<Document />";
+                line.Add();
+            }
+            // As CommandsHelper.DuplicateEstimateLines does: the stored row, made new.
+            ISmartDataset first = lines.Select("EstimatesLines.Line = 1").Single();
+            ISmartEstimateLine copy = business.CreateInstanceOfSmartEstimateLine(first, true);
+            copy.Line = copy.GetNewNumberLine();
+            copy.Add();
+            Assert.Equal(new[] { 1, 2, 3 }, lines.Select("EstimatesLines.EstimateId = \"B1\"").Select(l => l["Line"].ToInteger).OrderBy(n => n));
+            Assert.Equal(3, lines.Select("").Select(l => l["Guid"].ToString).Distinct().Count());
+
+            // As CommandsHelper.RenameEstimate does.
+            ISmartEstimate renamed = business.CreateInstanceOfSmartEstimate(estimates.Get("B1"), false);
+            renamed.EstimateId = "B2";
+            renamed.Update();
+            Assert.False(estimates.Exists("B1"));
+            Assert.Equal(3, lines.SelectCount("EstimatesLines.EstimateId = \"B2\""));
+
+            business.CreateInstanceOfSmartEstimate(estimates.Get("B2"), false).Delete();
+            Assert.Empty(estimates);
+            Assert.Equal(0, Convert.ToInt32(Db.ExecuteScalar("SELECT COUNT(*) FROM [TBIZ_EstimatesLines]")));
+        }
+
+        [Fact]
+        public void ShippedConfigurationGivesThePresentersAndTheLineKinds()
+        {
+            string file = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../001_BusinessProject/src/SmartBusiness.xml"));
+            ISmartBusinessService business = CreateService(file);
+            Assert.Equal("", business.MainPresenter);
+            Assert.Equal("FormCustomerSearch", business.SmartCollectionPresenters["Customers"].SearchPresenter);
+            Assert.Equal("FormEstimateEdit", business.SmartCollectionPresenters["Estimates"].EditPresenter);
+            ISmartConfigurationDetail detail = business.SmartConfigurations["EstimatesLines"].SmartConfigurationDetails.Values.Single();
+            Assert.Equal(new[] { "Echafaudage2", "Echafaudage.xsds", "NOMENCLATURE.xsds" },
+                new[] { detail.FormName, detail.SmartDatasetConfigurationName, detail.SmartDatasetTechnicalDataName });
+        }
+    }
+}
