@@ -9,8 +9,6 @@ using Minetec.Components.Toolkit;
 using Minetec.Components.Properties;
 using Minetec.SmartDataset;
 using Minetec.SmartDataset.UI;
-using Minetec.SmartDataset.Core;
-using Minetec.Services.Abs;
 using System.Linq;
 
 namespace Minetec.Components

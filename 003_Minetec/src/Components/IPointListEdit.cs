@@ -1,4 +1,5 @@
 using System;
+using ZedGraph;
 
 namespace Minetec.Components {
     /// <summary>

@@ -100,8 +100,8 @@ namespace Minetec.Components
 
         #region IDataGridViewEditingControl Members
 
-        private DataGridView editingControlDataGridView;
-        public virtual DataGridView EditingControlDataGridView
+        private System.Windows.Forms.DataGridView editingControlDataGridView;
+        public virtual System.Windows.Forms.DataGridView EditingControlDataGridView
         {
             get
             {

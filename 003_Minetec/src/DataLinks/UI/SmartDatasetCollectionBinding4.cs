@@ -7,7 +7,6 @@ using Minetec.Common.Linq;
 using Minetec.SmartDatasetCollection;
 using Minetec.SmartDataset;
 using Minetec.SmartDataset.UI;
-using Minetec.Common.UI;
 
 namespace Minetec.DataLinks.UI
 {
@@ -205,7 +204,7 @@ namespace Minetec.DataLinks.UI
             }
         }
 
-        private IList<SmartDatasetPresenter2> _ItemsCache = new List<SmartDatasetPresenter2>();
+        private List<SmartDatasetPresenter2> _ItemsCache = new List<SmartDatasetPresenter2>();
 
         void SmartDatasetCollectionBinding3_ListChanged(object sender, ListChangedEventArgs e)
         {
