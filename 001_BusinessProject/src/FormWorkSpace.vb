@@ -1036,9 +1036,9 @@ Partial Public Class FormWorkSpace
         Dim myFolder As String = Environment.CurrentDirectory + "\Data\PackageZip_PRIXTF.zip"
 
         Dim path As String = "/RESEAU/PackageZip_PRIXTF.zip"
-        Dim url As String = "ftp://ftp.vendor.example"
-        Dim user As String = "FTP_DOMAIN/FTP_USER"
-        Dim pass As String = "FTP_PASSWORD"
+        Dim url As String = "ftp://" + My.Settings.FtpServer
+        Dim user As String = My.Settings.FtpUser
+        Dim pass As String = My.Settings.FtpPassword
 
         lien = CStr(url) + CStr(path)
         FtpWebRequest = DirectCast(WebRequest.Create(lien), FtpWebRequest)
@@ -1073,9 +1073,9 @@ Partial Public Class FormWorkSpace
 
         Dim myFileZip As String = CreateFileName("PackageZip") & ".zip"
         Dim url As String = "/RESEAU/" + myFileZip
-        Dim ftpserver As String = "ftp.vendor.example"
-        Dim user As String = "FTP_DOMAIN\FTP_USER"
-        Dim pass As String = "FTP_PASSWORD"
+        Dim ftpserver As String = My.Settings.FtpServer
+        Dim user As String = My.Settings.FtpUser
+        Dim pass As String = My.Settings.FtpPassword
 
         Dim ftp As New FTPclient(ftpserver, user, pass)
         Dim localFile As String = Path.Combine(Environment.CurrentDirectory + "\Data", myFileZip)

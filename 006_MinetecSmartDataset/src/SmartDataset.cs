@@ -321,6 +321,7 @@ namespace Minetec.SmartDataset
         public SmartDataList(SmartDataset owner) { _Owner = owner; }
 
         public ISmartData this[string name] { get { return _Owner[name]; } }
+        public ISmartData Get(string name) { return _Owner[name]; }
         public bool Contains(string name) { return _Owner.Contains(name); }
         public int Count { get { return _Owner.Count; } }
         public bool Empty { get { return _Owner.Empty; } }

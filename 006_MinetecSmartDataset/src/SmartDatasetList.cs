@@ -355,6 +355,8 @@ namespace Minetec.SmartDataset
 
         ISmartData _SmartCount;
 
+        public ISmartDataset Get(string name) { return this[name]; }
+
         /// <see cref="ISmartDatasetList.this[string]"/>
         public ISmartDataset this[string name]
         {

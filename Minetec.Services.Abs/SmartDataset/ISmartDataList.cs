@@ -8,6 +8,8 @@ namespace Minetec.SmartDataset
     {
         /// <summary>Fields whose value differs from their type's default.</summary>
         IEnumerable<ISmartData> NotDefaultValue { get; }
+        /// <summary>The field of that name (as the indexer).</summary>
+        ISmartData Get(string name);
     }
 
     /// <summary>The children of a dataset; an address ("a[1]/b", "Name?Field=Value") finds one.</summary>
@@ -16,6 +18,8 @@ namespace Minetec.SmartDataset
         ISmartDataset Parent { get; }
         /// <summary>Count of children, as a smart data that rules can depend on.</summary>
         ISmartData SmartCount { get; }
+        /// <summary>The child at that address (as the indexer).</summary>
+        ISmartDataset Get(string name);
 
         ISmartDataset Add(string name);
         void Add(ISmartDataset item);

@@ -5,7 +5,7 @@ Imports Minetec.SmartDataset
 Imports Minetec.Components
 Imports Minetec.Components.Toolkit
 Imports Minetec.Components.Ribbon
-Imports BusinessProject.Helper
+Imports BusinessProject.SCH_Definition.Helper
 Imports ICSharpCode.SharpZipLib.Core
 Imports ICSharpCode.SharpZipLib.Zip
 

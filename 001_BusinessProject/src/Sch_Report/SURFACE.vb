@@ -10,7 +10,7 @@ Namespace Sch_Report
         Inherits WrapSmartDataset
 
         Public Shared Function CreateCollection(ByVal smartDatasets As IEnumerable(Of ISmartDataset)) As IEnumerable(Of SURFACE)
-            Return smartDatasets.Select(Function(smartDataset) SURFACE.CreateInstance(smartDataset))
+            Return smartDatasets.Select(Function(smartDataset) Sch_Report.SURFACE.CreateInstance(smartDataset))
         End Function
 
         ' Collection qui interface la liste des instances enfants
