@@ -38,10 +38,12 @@ namespace Minetec.Components
 
         public SmartBindingSource()
         {
+            ((ISupportInitializeNotification)this).Initialized += (sender, e) => ApplySort();
         }
 
-        public SmartBindingSource(IContainer container) : base(container)
+        public SmartBindingSource(IContainer container) : this()
         {
+            container.Add(this);
         }
 
         [DefaultValue(0)]
@@ -171,11 +173,28 @@ namespace Minetec.Components
 
             (DataSource as SmartDatasetBinding)?.Stop();
             (DataSource as SmartDatasetCollectionBinding2)?.Stop();
-            string sort = Sort;
             DataSource = list;
             (list as SmartDatasetBinding)?.Start();
             (list as SmartDatasetCollectionBinding2)?.Start();
-            if (list != null && !string.IsNullOrEmpty(sort)) Sort = sort;
+            ApplySort();
+        }
+
+        private string _Sort;
+
+        /// <summary>
+        /// The sort, kept while the source initializes (Mono's BindingSource binds its list only at
+        /// EndInit, and refuses a sort before) and applied to each list.
+        /// </summary>
+        public new string Sort
+        {
+            get { return _Sort; }
+            set { _Sort = value; ApplySort(); }
+        }
+
+        private void ApplySort()
+        {
+            if (DataSource != null && !string.IsNullOrEmpty(_Sort) && ((ISupportInitializeNotification)this).IsInitialized)
+                base.Sort = _Sort;
         }
 
         protected override void Dispose(bool disposing)

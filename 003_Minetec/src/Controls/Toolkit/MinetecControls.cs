@@ -89,13 +89,13 @@ namespace Minetec.Components.Toolkit
     {
         public MinetecGroup()
         {
-            Panel = new WF.Panel { Dock = DockStyle.Fill };
+            Panel = new Panel { Dock = DockStyle.Fill };
             Padding = new Padding(1);
             Controls.Add(Panel);
             SetStyle(ControlStyles.ResizeRedraw, true);
         }
 
-        public WF.Panel Panel { get; }
+        public Panel Panel { get; }
         public PaletteBackStyle GroupBackStyle { get; set; }
         public PaletteBorderStyle GroupBorderStyle { get; set; }
         public PaletteTriple StateCommon { get; } = new PaletteTriple();
@@ -130,7 +130,7 @@ namespace Minetec.Components.Toolkit
 
         public MinetecHeaderGroup()
         {
-            Panel = new WF.Panel { Dock = DockStyle.Fill };
+            Panel = new Panel { Dock = DockStyle.Fill };
             _primary.Font = new Font(_primary.Font, FontStyle.Bold);
             _top.Controls.Add(_primary);
             _bottom.Controls.Add(_secondary);
@@ -141,7 +141,7 @@ namespace Minetec.Components.Toolkit
             ValuesSecondary.Changed = () => _secondary.Text = ValuesSecondary.Heading;
         }
 
-        public WF.Panel Panel { get; }
+        public Panel Panel { get; }
         public HeaderValues ValuesPrimary { get; } = new HeaderValues();
         public HeaderValues ValuesSecondary { get; } = new HeaderValues();
         public HeaderStyle HeaderStylePrimary { get; set; }
