@@ -1,0 +1,77 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Reflection
+Imports MySqlConnector
+
+''' <summary>The program's start: Program.Main opens FormWorkSpace, whose estimates list shows the database's estimates.</summary>
+Public Class StartTests
+    Private Const TestId As String = "TEST-START-1"
+
+    Private Shared Sub Sql(text As String)
+        Using cn As New MySqlConnection("Server=127.0.0.1;Database=businessproject;User ID=bp;Password=bp")
+            cn.Open()
+            Using cmd As New MySqlCommand(text, cn)
+                cmd.Parameters.AddWithValue("@id", TestId)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ' Program.Main takes the program's folder from the executable's path, which is the test host's in
+    ' this process: the start runs in a child process whose executable is this assembly (Main below).
+    <Fact>
+    Public Sub StartShowsTheDatabaseEstimatesInFormWorkSpace()
+        Sql("DELETE FROM Estimates WHERE EstimateId = @id")
+        Sql("INSERT INTO Estimates (EstimateId, Designation, Inactif) VALUES (@id, 'Test du démarrage', 0)")
+        Try
+            Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BusinessProject.Tests.exe")
+            Using p = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(exe)})
+                If Not p.WaitForExit(120000) Then p.Kill()
+                Dim out = p.StandardOutput.ReadToEnd()
+                Assert.True(out.Split({vbCr, vbLf}, StringSplitOptions.None).Any(Function(l) l.StartsWith("Estimates: ") AndAlso l.Split(" "c).Contains(TestId)), out)
+                Assert.DoesNotContain("Other form", out)
+            End Using
+        Finally
+            Sql("DELETE FROM Estimates WHERE EstimateId = @id")
+        End Try
+    End Sub
+
+    Private Shared Function Grids(c As Control) As IEnumerable(Of DataGridView)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) If(TypeOf x Is DataGridView, {DirectCast(x, DataGridView)}, Grids(x)))
+    End Function
+
+    ''' <summary>The child process: starts the program through Program.Main; from within its modal loop prints the
+    ''' estimate ids of FormEstimates' grid and any other form (e.g. an error box), then closes the forms.</summary>
+    <STAThread>
+    Public Shared Sub Main()
+        Dim ticks As Integer = 0, shown As Boolean = False
+        Dim timer As New Timer With {.Interval = 500}
+        AddHandler timer.Tick,
+            Sub()
+                ticks += 1
+                Dim ws = Application.OpenForms.OfType(Of FormWorkSpace)().FirstOrDefault()
+                Dim est = If(ws Is Nothing, Nothing, ws.MdiChildren.OfType(Of FormEstimates)().FirstOrDefault())
+                If est IsNot Nothing AndAlso Not shown AndAlso ticks >= 4 Then
+                    shown = True
+                    Console.WriteLine("Estimates: " & String.Join(" ", From g In Grids(est), r In g.Rows.Cast(Of DataGridViewRow)(), c In r.Cells.Cast(Of DataGridViewCell)()
+                                                                       Where c.OwningColumn.DataPropertyName = "EstimateId" Select CStr(c.Value)))
+                ElseIf ticks < 20 AndAlso Not shown AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(f) TypeOf f IsNot FormWorkSpace AndAlso TypeOf f IsNot FormEstimates) Then
+                    Return
+                End If
+                Dim last = Application.OpenForms.Cast(Of Form)().LastOrDefault()
+                If last Is Nothing Then Return
+                If TypeOf last IsNot FormWorkSpace AndAlso TypeOf last IsNot FormEstimates Then
+                    ' Mono's message box keeps its text in a private field.
+                    Console.WriteLine("Other form " & last.GetType().Name & " '" & last.Text & "': " & CStr(last.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(last)))
+                End If
+                last.Close()
+            End Sub
+        timer.Start()
+        Try
+            GetType(FormWorkSpace).Assembly.GetType("BusinessProject.Program").GetMethod("Main", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, {New String() {}})
+        Catch ex As TargetInvocationException
+            Console.WriteLine("Main threw: " & ex.InnerException.ToString())
+        End Try
+        Console.WriteLine("Main returned after " & ticks & " ticks")
+    End Sub
+End Class
