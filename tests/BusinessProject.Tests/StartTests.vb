@@ -36,6 +36,20 @@ Public Class StartTests
         End Try
     End Sub
 
+    ''' <summary>The style button of the quick access bar moves the palette on, and the registry keeps it.</summary>
+    <Fact>
+    Public Sub StyleButtonCyclesThePaletteAndSavesIt()
+        Minetec.Common.ApplicationPathHelper.Assemblies = AppDomain.CurrentDomain.BaseDirectory
+        Using ws As New FormWorkSpace()
+            ws.Show()
+            Dim manager = DirectCast(GetType(FormWorkSpace).GetField("minetecManager1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ws), Minetec.Components.Toolkit.MinetecManager)
+            Dim before As Integer = manager.GlobalPaletteMode
+            DirectCast(GetType(FormWorkSpace).GetField("RibbonQATButtonStyle", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ws), Minetec.Components.RibbonBar.MinetecRibbonQATButton).PerformClick()
+            Assert.NotEqual(before, CInt(manager.GlobalPaletteMode))
+            Assert.Equal(CInt(manager.GlobalPaletteMode), CInt(Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("MinetecBusiness").GetValue("GlobalPaletteMode")))
+        End Using
+    End Sub
+
     Private Shared Function Grids(c As Control) As IEnumerable(Of DataGridView)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) If(TypeOf x Is DataGridView, {DirectCast(x, DataGridView)}, Grids(x)))
     End Function
