@@ -548,11 +548,13 @@ Public Class CommandsHelper
 			Select Case ParamsStartUp.OperationMode
 				Case "A" 'new Line
 					SmartDatasetEstimate = GetSmartDatasetEstimate(ParamsStartUp.EstimateId, True)
+					SmartDatasetCollectionEstimates.SmartDatasetCurrent = SmartDatasetEstimate
 					BusinessHelper.OpenForm(ParamsStartUp.FormName)
 
 				Case "M" 'modify Line
 					'Charge le business
 					SmartDatasetEstimate = GetSmartDatasetEstimate(ParamsStartUp.EstimateId, True)
+					SmartDatasetCollectionEstimates.SmartDatasetCurrent = SmartDatasetEstimate
 					BusinessHelper.OpenForm(ParamsStartUp.FormName)
 
 				Case "D"
@@ -984,11 +986,13 @@ Public Class CommandsHelper
 			Select Case ParamsStartUp.OperationMode
 				Case "A" 'new Line
 					SmartDatasetOrder = GetSmartDatasetOrder(ParamsStartUp.OrderId, True)
+					SmartDatasetCollectionOrders.SmartDatasetCurrent = SmartDatasetOrder
 					BusinessHelper.OpenForm(ParamsStartUp.FormName)
 
 				Case "M" 'modify Line
 					'Charge le business
 					SmartDatasetOrder = GetSmartDatasetOrder(ParamsStartUp.OrderId, True)
+					SmartDatasetCollectionOrders.SmartDatasetCurrent = SmartDatasetOrder
 					BusinessHelper.OpenForm(ParamsStartUp.FormName)
 
 				Case "D"
