@@ -58,6 +58,12 @@ Public Class StartTests
     ''' estimate ids of FormEstimates' grid and any other form (e.g. an error box), then closes the forms.</summary>
     <STAThread>
     Public Shared Sub Main()
+        ' Another test class's child process: BP_TEST_CHILD names the class, whose Shared Sub Child runs instead.
+        Dim other = Environment.GetEnvironmentVariable("BP_TEST_CHILD")
+        If Not String.IsNullOrEmpty(other) Then
+            GetType(StartTests).Assembly.GetType(other).GetMethod("Child").Invoke(Nothing, Nothing)
+            Return
+        End If
         Dim ticks As Integer = 0, shown As Boolean = False
         Dim timer As New Timer With {.Interval = 500}
         AddHandler timer.Tick,
