@@ -173,7 +173,13 @@ Public Class CommandLineTests
         Dim out = Run(False, False, "/ERP PGI", "/F Echafaudage2", "/C DE;GDC;T14_E1", "/CC DE;GDC;T14_E2", "/L 1", "/LC 4", "/M D")
         Assert.Equal(1, Count("EstimatesLines", "EstimateId = 'T14_E2' AND Line = 4"))
         Assert.Contains("Form Frm_Nomenclature: T14_K1" & vbLf, out)
-        ' Nature CC: an order's lines, in the same order; the target line opens in the line's own form.
+        ' Target of nature CC in another souche: the estimate becomes an order; the target line opens in its own form.
+        Sql("UPDATE EstimatesLines SET FormName = 'Frm_Nomenclature' WHERE EstimateId = 'T14_E1'")
+        out = Run(False, False, "/ERP PGI", "/F Echafaudage2", "/C DE;GDC;T14_E1", "/CC CC;GCC;T14_O9", "/L 1", "/LC 3", "/M D")
+        Assert.Equal(1, Count("OrdersLines", "OrderId = 'T14_O9' AND Line = 3 AND Designation = 'ligne 1'"))
+        Assert.Equal(0, Count("Estimates", "EstimateId = 'T14_O9'"))
+        Assert.Contains("Form Frm_Nomenclature: T14_K1" & vbLf, out)
+        ' Nature CC on both sides: an order's lines, in the same order.
         Document("T14_O1", 1, orders:=True, formName:="Frm_Nomenclature")
         out = Run(False, False, "/ERP PGI", "/F Echafaudage2", "/C CC;GCC;T14_O1", "/CC CC;GCC;T14_O1", "/L 1", "/LC 2", "/M D")
         Assert.Equal(1, Count("OrdersLines", "OrderId = 'T14_O1' AND Line = 2 AND Designation = 'ligne 1'"))
