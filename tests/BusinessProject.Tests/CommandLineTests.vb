@@ -214,15 +214,18 @@ Public Class CommandLineTests
     End Function
 
     ''' <summary>The child process: Program.Main reads this process's command line. A timer inside its modal loop
-    ''' prints each form that stays open a second (with the document/line or Key cells of its grids, or a message box's
+    ''' prints each form that stays open a second, once (with the document/line or Key cells of its grids, or a message box's
     ''' text), then presses its BtnOk (T14_PRESS_OK) or closes it.</summary>
     Public Shared Sub Child()
-        Dim seen As New HashSet(Of Form)
+        Dim seen As New Dictionary(Of Form, Integer)
         Dim timer As New Timer With {.Interval = 500}
         AddHandler timer.Tick,
             Sub()
                 Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault()
-                If f Is Nothing OrElse seen.Add(f) Then Return
+                If f Is Nothing Then Return
+                seen(f) = If(seen.ContainsKey(f), seen(f), 0) + 1
+                If seen(f) = 1 Then Return
+                If seen(f) > 2 Then f.Close() : Return ' its OK didn't close it
                 Dim cells = From g In Grids(f), r In g.Rows.Cast(Of DataGridViewRow)() Where Not r.IsNewRow
                             Select String.Join("/", From c In r.Cells.Cast(Of DataGridViewCell)()
                                                     Where {"EstimateId", "OrderId", "Line", "Key"}.Contains(c.OwningColumn.DataPropertyName) Select CStr(c.Value))
