@@ -51,9 +51,16 @@ Public Class FTPclient
         Return True
     End Function
 
+    ''' <summary>
+    ''' Supprime le fichier ; faux si le serveur ne l'a pas supprimé (déjà renommé ou absent).
+    ''' </summary>
     Public Function FtpDelete(ByVal filename As String) As Boolean
-        GetRequest(filename, WebRequestMethods.Ftp.DeleteFile).GetResponse().Close()
-        Return True
+        Try
+            GetRequest(filename, WebRequestMethods.Ftp.DeleteFile).GetResponse().Close()
+            Return True
+        Catch ex As WebException
+            Return False
+        End Try
     End Function
 
     Private Function GetRequest(ByVal filename As String, ByVal method As String) As FtpWebRequest

@@ -755,8 +755,6 @@ Partial Public Class FormWorkSpace
             If BoutonImport = "ImportClient2" Then
                 mysmartDatasetEnumerable = myCollection.Select("CustomersB.Country= " + SqlStringHelper.DoubleQuotes(UserSecteur))
             Else
-                'Récupération du secteur de l'utilisateur
-                UserSecteur = CommandsHelper.SmartUser.Country
                 mysmartDatasetEnumerable = myCollection.Select("CustomersB.Country= " + SqlStringHelper.DoubleQuotes(UserSecteur))
             End If
 
@@ -1081,10 +1079,10 @@ Partial Public Class FormWorkSpace
         Dim localFile As String = Path.Combine(Environment.CurrentDirectory + "\Data", myFileZip)
 
         Try
-            If ftp.FtpFileExists(localFile) Then
+            If ftp.FtpFileExists(url) Then
                 Dim newNameFTP As String = "/" + Path.GetFileNameWithoutExtension(myFileZip) + Now.ToString("yyyyMMdd HHmm") + ".old"
-                ftp.FtpRename(localFile, newNameFTP)
-                ftp.FtpDelete(localFile)
+                ftp.FtpRename(url, newNameFTP)
+                ftp.FtpDelete(url)
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message)
