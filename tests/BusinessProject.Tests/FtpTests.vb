@@ -77,7 +77,7 @@ Public Class FtpTests
         Guard.Dispose()
         Ws.Close()
         Ws.Dispose()
-        For Each f In {"/RESEAU/PackageZip_PRIXTF.zip", "/RESEAU/PackageZip_" & UserCode & ".zip"}.Concat(ServerFiles("/").Where(Function(n) n.EndsWith(".old")).Select(Function(n) "/" & n))
+        For Each f In {"/RESEAU/PackageZip_PRIXTF.zip", "/RESEAU/PackageZip_" & UserCode & ".zip"}.Concat(ServerFiles("/").Where(Function(n) n.StartsWith("PackageZip_" & UserCode) AndAlso n.EndsWith(".old")).Select(Function(n) "/" & n))
             Try
                 Request(f, WebRequestMethods.Ftp.DeleteFile).GetResponse().Close()
             Catch ex As WebException
