@@ -1,6 +1,13 @@
 using System;
 using System.ComponentModel;
+using System.Diagnostics;
+using System.IO;
+using System.IO.Packaging;
+using System.Xml;
+using System.Xml.Xsl;
+using Minetec.Common;
 using Minetec.Components;
+using Minetec.SmartDataset;
 
 namespace Minetec.SmartBuilder.UI
 {
@@ -10,6 +17,9 @@ namespace Minetec.SmartBuilder.UI
     /// </summary>
     public class ReportBuilder : Component
     {
+        const string MainPartType = "application/vnd.openxmlformats-officedocument.wordprocessingml.document.main+xml";
+        const string OfficeDocumentRel = "http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument";
+
         public ReportBuilder() { }
 
         public ReportBuilder(IContainer container) { container?.Add(this); }
@@ -22,10 +32,30 @@ namespace Minetec.SmartBuilder.UI
         /// <summary>XSLT template, relative to the program's folder.</summary>
         public string TemplateReport { get; set; }
 
-        public void GenerateTemplateToOpenXml()
+        /// <summary>
+        /// Applies the template to the dataset's XML (Document/Data/...); its output, a
+        /// WordprocessingML w:document, becomes the main part of a .docx named after the template
+        /// and the time in OutputFolderReports. Returns the file written.
+        /// </summary>
+        public string GenerateTemplateToOpenXml()
         {
-            // The report generation itself comes with the reports work.
-            throw new NotImplementedException("ReportBuilder.GenerateTemplateToOpenXml");
+            var xslt = new XslCompiledTransform();
+            xslt.Load(FileHelper.GetFullNameFile(TemplateReport.Replace('\\', Path.DirectorySeparatorChar), null));
+            var data = new XmlDocument();
+            data.LoadXml(SmartDataSetBindingSource.SmartDataset.SerializeToString(false));
+
+            string file = Path.Combine(OutputFolderReports ?? "",
+                Path.GetFileNameWithoutExtension(TemplateReport.Replace('\\', '/')) + DateTime.Now.ToString("_yyyyMMdd_HHmmss") + ".docx");
+            using (Package package = Package.Open(file, FileMode.Create))
+            {
+                PackagePart part = package.CreatePart(new Uri("/word/document.xml", UriKind.Relative), MainPartType, CompressionOption.Normal);
+                using (Stream stream = part.GetStream())
+                    xslt.Transform(data, null, stream);
+                package.CreateRelationship(part.Uri, TargetMode.Internal, OfficeDocumentRel);
+            }
+            if (OpenReportAfterGenerate)
+                Process.Start(file);
+            return file;
         }
     }
 }
