@@ -1,10 +1,15 @@
 Imports Minetec.SmartDataset
+Imports Minetec.SmartDatasetCollection
+Imports BusinessProject.SCH_Definition
 
 ''' <summary>
 ''' Formulaire de configuration d'un échafaudage (schémas Echafaudage et NOMENCLATURE).
-''' The configuration lives in smartDataSetBindingSource1, the technical data beside it.
+''' The configuration lives in smartDataSetBindingSource1, the technical data (the bill of materials) beside it;
+''' the rules of both schemas run while the form holds them.
 ''' </summary>
 Partial Public Class Echafaudage2
+
+    Private _Steppers As New List(Of SmartDataStepper2)
 
 #Region "Constructeurs"
     Public Sub New()
@@ -48,53 +53,261 @@ Partial Public Class Echafaudage2
     End Property
 #End Region
 
+#Region "Données"
+    Private ReadOnly Property Definition() As Echafaudage
+        Get
+            Return New Echafaudage(SmartDatasetConfiguration)
+        End Get
+    End Property
+
+    ''' <summary>Starts the rules of a dataset that no binding source runs.</summary>
+    Private Sub StartRules(ByVal sd As ISmartDataset)
+        If sd IsNot Nothing AndAlso sd.SmartDataStepper Is Nothing Then
+            Dim stepper As New SmartDataStepper2(sd)
+            stepper.Start()
+            _Steppers.Add(stepper)
+        End If
+    End Sub
+
+    ''' <summary>Each choice list of a new scaffold takes its first choice.</summary>
+    Public Shared Sub ChoixParDefaut(ByVal e As Echafaudage)
+        e.Type_Facade_Support.Rectangle = True
+        For Each liste As WrapSmartDataset In New WrapSmartDataset() {e.Modele, e.Verin_Depart, e.Largeur_Travees, e.Plancher, e.Plinthes, e.Garde_Corps, e.Ancrage, e.Acces_Lisse, e.Acces_Simple}
+            If liste.Fields("Key").ToString = "" Then Helper.RAZ_SmartDataset(liste, True, liste.GetSmartKey(1))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The façade's dimensions (m) into the structure; the rules then give the bays, levels and cells.
+    ''' Type: 0 rectangle, 1 slope, 2 gable.
+    ''' </summary>
+    Public Shared Sub DefinirFacade(ByVal e As Echafaudage, ByVal type As Integer, ByVal h1 As Double, ByVal h2 As Double, ByVal h3 As Double, ByVal l1 As Double, ByVal l2 As Double)
+        e.Type_Facade_Support.Rectangle = (type = 0)
+        e.Type_Facade_Support.Pente = (type = 1)
+        e.Type_Facade_Support.Pignon = (type = 2)
+        With e.Structure_Echafaudage
+            .HAUT1.Hauteur1 = h1
+            .HAUT2.Hauteur2 = h2
+            .HAUT3.Hauteur3 = h3
+            .LONG1.Longueur1 = l1
+            .LONG2.Longueur2 = l2
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' The bill of materials of the structure: each cell's file name (Nom_Fichier_Image: model_width_length_level_MILI_
+    ''' floor_toeboard_guardrail_exterior_interior) names its parts: a frame (model_width), a ledger (model_length), the
+    ''' base jack on level 1, and the floor, toe board, guardrail and protection codes that are set ("0000" is none);
+    ''' then the anchors. Each part is one LIGNE with its count, its data and prices from PRIX; the NOMENCLATURE rules
+    ''' price the lines and total them.
+    ''' </summary>
+    Public Shared Sub ConstruireNomenclature(ByVal e As Echafaudage, ByVal technicalData As ISmartDataset)
+        Dim quantites As New Dictionary(Of String, Integer)
+        Dim ajouter = Sub(key As String, nb As Integer)
+                          If key = "" OrElse key = "0000" OrElse nb <= 0 Then Exit Sub
+                          If quantites.ContainsKey(key) Then quantites(key) += nb Else quantites.Add(key, nb)
+                      End Sub
+        For Each tv In e.Structure_Echafaudage.TRAVEES.GetChilds(Of TRAVEE)()
+            For Each nv In tv.NIVEAUX.GetChilds(Of NIVEAU)()
+                Dim nom As String = nv.MAILLES.MAILLE.Nom_Fichier_Image
+                If String.IsNullOrEmpty(nom) Then Continue For
+                Dim p() As String = nom.Split("_"c)
+                ajouter(p(0) & "_" & p(1), 1)
+                ajouter(p(0) & "_" & p(2), 1)
+                If p(3) <> "INTE" AndAlso p(3) <> "FINI" Then ajouter(p(3), 1)
+                For i As Integer = 5 To p.Length - 1
+                    ajouter(p(i), 1)
+                Next
+            Next
+        Next
+        ajouter(e.Ancrage.Key, e.Ancrage.NbAncrages)
+
+        Dim lignes As New SCH_Nomenclature.Liste_Nomenclature(technicalData)
+        Dim prix As ISmartDatasetCollection = CommandsHelper.SmartDatasetCollectionManager.Get("PRIX")
+        ' One line at a time: each line counts 1 in Nombre_Lignes_Ajoutees, which sets Nombre_Composants (the line count).
+        For n As Integer = 0 To quantites.Count - 1
+            Dim key As String = quantites.Keys(n)
+            lignes.LIGNES.Nombre_Composants = n + 1
+            Dim ligne = lignes.LIGNES.GetChilds(Of SCH_Nomenclature.LIGNE)().Last()
+            ligne.Variable_Calcul = 1
+            Dim article As ISmartDataset = If(prix.Exists(key), prix.Get(key), Nothing)
+            ligne.Key = key
+            ligne.Designation = If(article Is Nothing, key, article("Designation").ToString)
+            ligne.Text = If(article Is Nothing, key, article("Text").ToString)
+            If article IsNot Nothing Then
+                ligne.Poids = article("Poids").ToDouble
+                ligne.Pachat = article("Pachat").ToDouble
+                ligne.Coeff = article("Coeff").ToDouble
+                ligne.Prix_Commercial = article("Prix_Commercial").ToDouble
+                ligne.ShortText = article("ShortText").ToDouble
+            End If
+            ligne.OrdreTri = n + 1
+            ligne.Quantite = quantites(key)
+        Next
+    End Sub
+#End Region
+
 #Region "Evénements du concepteur"
-    ' handled in the estimate-lines work
     Private Sub Echafaudage2Load(ByVal sender As Object, ByVal e As EventArgs)
+        StartRules(SmartDatasetConfiguration)
+        StartRules(_SmartDatasetTechnicalData)
+        AddHandler Me.FormClosed, Sub() _Steppers.ForEach(Sub(s) s.Stop())
+        Config_Echaf = Not _IsNew OrElse Definition.Structure_Echafaudage.TRAVEES.Nb_Travees > 0
+        If Not Config_Echaf Then ChoixParDefaut(Definition)
+        With Definition.Structure_Echafaudage
+            textBox6.Text = .HAUT1.Hauteur1.ToString : textBox7.Text = .HAUT2.Hauteur2.ToString : textBox4.Text = .HAUT3.Hauteur3.ToString
+            textBox5.Text = .LONG1.Longueur1.ToString : textBox8.Text = .LONG2.Longueur2.ToString
+        End With
+        radioButton5.Checked = Definition.Type_Facade_Support.Pente
+        radioButton4.Checked = Definition.Type_Facade_Support.Pignon
+        radioButton6.Checked = Not (radioButton5.Checked Or radioButton4.Checked)
+        Facade_Validee = Config_Echaf
+        button3.Enabled = Facade_Validee
+        Button2Click(Me, EventArgs.Empty)
     End Sub
 
-    ' handled in the estimate-lines work
     Private Sub BtnOkClick(ByVal sender As Object, ByVal e As EventArgs)
+        _ValidationOk = True
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
     End Sub
 
-    ' handled in the estimate-lines work
     Private Sub BtnCancelClick(ByVal sender As Object, ByVal e As EventArgs)
+        _ValidationOk = False
+        Me.Close()
     End Sub
 
-    ' handled in the estimate-lines work
+    ''' <summary>Plan: the drawing of the SHP* shapes.</summary>
     Private Sub Button1Click(ByVal sender As Object, ByVal e As EventArgs)
+        Using f As New Form(), pb As New PictureBox()
+            f.Text = "Plan de l'échafaudage"
+            f.ClientSize = New Size(900, 600)
+            pb.Dock = DockStyle.Fill
+            pb.Image = DessinerPlan(SmartDatasetConfiguration, f.ClientSize.Width, f.ClientSize.Height)
+            f.Controls.Add(pb)
+            f.ShowDialog(Me)
+        End Using
     End Sub
 
-    ' handled in the estimate-lines work
+    ''' <summary>
+    ''' The shapes of the 3D data (every SHP* node's Chaine: shp$X1$Y1$X2$Y2$X3$Y3$X4$Y4$TX1..TY4$Z1$Z2$R$G$B) seen from the
+    ''' front: each a quadrilateral X1Y1-X2Y2-X4Y4-X3Y3 in its colour, the whole scaled to the picture.
+    ''' </summary>
+    Public Shared Function DessinerPlan(ByVal definition As ISmartDataset, ByVal largeur As Integer, ByVal hauteur As Integer) As Bitmap
+        Dim formes As New List(Of String())
+        Dim visiter As Action(Of ISmartDataset) = Nothing
+        visiter = Sub(sd As ISmartDataset)
+                      If sd.Name.StartsWith("SHP") AndAlso sd.Contains("Chaine") AndAlso sd("Chaine").ToString.StartsWith("shp$") Then formes.Add(sd("Chaine").ToString.Split("$"c))
+                      For Each c In sd.Childs
+                          visiter(c)
+                      Next
+                  End Sub
+        visiter(definition)
+        Dim bmp As New Bitmap(largeur, hauteur)
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            If formes.Count = 0 Then Return bmp
+            Dim pts = formes.Select(Function(f) New PointF() {New PointF(Val(f(1)), Val(f(2))), New PointF(Val(f(3)), Val(f(4))), New PointF(Val(f(7)), Val(f(8))), New PointF(Val(f(5)), Val(f(6)))}).ToList()
+            Dim minX = pts.SelectMany(Function(p) p).Min(Function(p) p.X), maxX = pts.SelectMany(Function(p) p).Max(Function(p) p.X)
+            Dim minY = pts.SelectMany(Function(p) p).Min(Function(p) p.Y), maxY = pts.SelectMany(Function(p) p).Max(Function(p) p.Y)
+            Dim echelle As Single = Math.Min((largeur - 20) / Math.Max(1, maxX - minX), (hauteur - 20) / Math.Max(1, maxY - minY))
+            For i As Integer = 0 To pts.Count - 1
+                Dim f() As String = formes(i)
+                Dim poly = pts(i).Select(Function(p) New PointF(10 + (p.X - minX) * echelle, hauteur - 10 - (p.Y - minY) * echelle)).ToArray()
+                Using b As New SolidBrush(Color.FromArgb(CInt(Val(f(19))) Mod 256, CInt(Val(f(20))) Mod 256, CInt(Val(f(21))) Mod 256))
+                    g.FillPolygon(b, poly)
+                End Using
+                g.DrawPolygon(Pens.Black, poly)
+            Next
+        End Using
+        Return bmp
+    End Function
+
+    ''' <summary>
+    ''' Lancer la construction 3D. The 3D view is a renderer that is not rebuilt: a plain page stands in for it and
+    ''' shows what the view would be given (the scaffold's size and the cells' part files, Chaine_Fichier_MAQBAR).
+    ''' </summary>
     Private Sub Button2Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim t = Definition.Structure_Echafaudage.TRAVEES
+        Dim niveaux As Integer = If(t.Nb_Travees > 0, t.TRAVEE.NIVEAUX.Nb_Niveaux, 0)
+        Definition.Donnees_Construction_3D.AfficherMur = checkBox6.Checked
+        textBox_NB_TRAVEES.Text = t.Nb_Travees.ToString
+        textBox_NB_NIVEAUX.Text = niveaux.ToString
+        Dim fichiers As String = String.Join("<br/>", t.GetChilds(Of TRAVEE)().Select(Function(tv) tv.NIVEAUX.Chaine_Fichier_MAQBAR.Replace(vbNewLine, " | ")))
+        webBrowser1.DocumentText = "<html><body style='font-family:Arial'><p><i>Vue 3D non disponible : page de remplacement du visualiseur.</i></p>" &
+            String.Format("<h3>{0} travée(s), {1} niveau(x)</h3><p>Echelle : {2}</p><p style='font-size:9px'>{3}</p>", t.Nb_Travees, niveaux, Definition.Echelle_affichee, fichiers) &
+            "</body></html>"
     End Sub
 
-    ' handled in the estimate-lines work
+    ''' <summary>Liste du matériel: the bill of materials of the structure, priced, shown in the estimate's line form.</summary>
     Private Sub Button3Click(ByVal sender As Object, ByVal e As EventArgs)
+        If Not Facade_Validee Then
+            BusinessHelper.Info("Veuillez valider les dimensions de la façade.", "Liste du matériel")
+            Exit Sub
+        End If
+        If _SmartDatasetTechnicalData Is Nothing Then
+            _SmartDatasetTechnicalData = BusinessHelper.CreateSmartDataSetFromFile("NOMENCLATURE.xsds")
+            StartRules(_SmartDatasetTechnicalData)
+        End If
+        ConstruireNomenclature(Definition, _SmartDatasetTechnicalData)
+        BusinessHelper.OpenFormConfiguration("Frm_Nomenclature", SmartDatasetConfiguration, _SmartDatasetTechnicalData, False)
+        BtnOk.Visible = True
+        button1.Visible = True
+        button1.Enabled = True
     End Sub
 
-    ' handled in the estimate-lines work
+    ''' <summary>Valider dimensions façade: the typed dimensions into the structure, checked.</summary>
     Private Sub Button4Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim type As Integer = If(radioButton5.Checked, 1, If(radioButton4.Checked, 2, 0))
+        Dim ha1 As Double = Val(textBox6.Text), ha2 As Double = Val(textBox7.Text), ha3 As Double = Val(textBox4.Text)
+        Dim lo1 As Double = Val(textBox5.Text), lo2 As Double = Val(textBox8.Text)
+        If ha1 <= 0 OrElse lo1 <= 0 OrElse (type = 1 AndAlso ha2 <= ha1) OrElse (type = 2 AndAlso (ha3 <= ha1 OrElse lo2 <= 0)) Then
+            BusinessHelper.Info("Les dimensions de la façade sont incomplètes.", "Dimensions façade")
+            Exit Sub
+        End If
+        DefinirFacade(Definition, type, ha1, ha2, ha3, lo1, lo2)
+        H1.Text = ha1.ToString : H2.Text = ha2.ToString : H3.Text = ha3.ToString : L1.Text = lo1.ToString : L2.Text = lo2.ToString
+        label67.Values.Text = Definition.Structure_Echafaudage.SURFACE.Surface.ToString("0.00")
+        Facade_Validee = True
+        button3.Enabled = True
+        Button2Click(sender, e)
+        navigator1.SelectedIndex = 1
     End Sub
 
-    ' handled in the estimate-lines work
+    ''' <summary>Heights up to 24 m; a change asks the façade to be validated again.</summary>
     Private Sub Controle_Hauteur(ByVal sender As Object, ByVal e As EventArgs)
+        Controle(DirectCast(sender, Minetec.Components.TextBox), 24, "La hauteur maximale est de 24 m.")
     End Sub
 
-    ' handled in the estimate-lines work
+    ''' <summary>Lengths up to 30 m.</summary>
     Private Sub Controle_Largeur(ByVal sender As Object, ByVal e As EventArgs)
+        Controle(DirectCast(sender, Minetec.Components.TextBox), 30, "La longueur maximale est de 30 m.")
     End Sub
 
-    ' handled in the estimate-lines work
+    Private Sub Controle(ByVal tb As Minetec.Components.TextBox, ByVal maxi As Double, ByVal message As String)
+        If Val(tb.Text) > maxi Then
+            BusinessHelper.Info(message, "Dimensions façade")
+            tb.Text = maxi.ToString
+        End If
+        Facade_Validee = False
+        If button3 IsNot Nothing Then button3.Enabled = False
+    End Sub
+
+    ''' <summary>The selected bay and level go to the 3D bands and the form.</summary>
     Private Sub BindingNavigatorMoveNextItemClick(ByVal sender As Object, ByVal e As EventArgs)
+        Definition.Donnees_Construction_3D.BandeauTravee.TraveeSelectionnee = SourceTravees.Position + 1
+        Definition.Donnees_Construction_3D.BandeauNiveau.NiveauSelectionne = SourceNiveaux.Position + 1
+        textBox1.Text = (SourceTravees.Position + 1).ToString
+        textBox_Niveau.Text = (SourceNiveaux.Position + 1).ToString
     End Sub
 
-    ' handled in the estimate-lines work
+    ''' <summary>A bay added by hand: the bays are kept as edited instead of being recomputed from the length.</summary>
     Private Sub BindingNavigatorAddNewItemClick(ByVal sender As Object, ByVal e As EventArgs)
+        Definition.Structure_Echafaudage.TRAVEES.TraveeRetouchee = True
     End Sub
 
-    ' handled in the estimate-lines work
     Private Sub BindingNavigatorDeleteItemClick(ByVal sender As Object, ByVal e As EventArgs)
+        Definition.Structure_Echafaudage.TRAVEES.TraveeRetouchee = True
     End Sub
 #End Region
 
