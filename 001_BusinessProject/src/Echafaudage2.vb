@@ -10,6 +10,7 @@ Imports BusinessProject.SCH_Definition
 Partial Public Class Echafaudage2
 
     Private _Steppers As New List(Of SmartDataStepper2)
+    Private _Vue3D As Label
 
 #Region "Constructeurs"
     Public Sub New()
@@ -163,6 +164,7 @@ Partial Public Class Echafaudage2
         radioButton6.Checked = Not (radioButton5.Checked Or radioButton4.Checked)
         Facade_Validee = Config_Echaf
         button3.Enabled = Facade_Validee
+        navigator1.SelectedIndex = If(Config_Echaf, 2, 0)
         Button2Click(Me, EventArgs.Empty)
     End Sub
 
@@ -233,10 +235,17 @@ Partial Public Class Echafaudage2
         Definition.Donnees_Construction_3D.AfficherMur = checkBox6.Checked
         textBox_NB_TRAVEES.Text = t.Nb_Travees.ToString
         textBox_NB_NIVEAUX.Text = niveaux.ToString
-        Dim fichiers As String = String.Join("<br/>", t.GetChilds(Of TRAVEE)().Select(Function(tv) tv.NIVEAUX.Chaine_Fichier_MAQBAR.Replace(vbNewLine, " | ")))
-        webBrowser1.DocumentText = "<html><body style='font-family:Arial'><p><i>Vue 3D non disponible : page de remplacement du visualiseur.</i></p>" &
-            String.Format("<h3>{0} travée(s), {1} niveau(x)</h3><p>Echelle : {2}</p><p style='font-size:9px'>{3}</p>", t.Nb_Travees, niveaux, Definition.Echelle_affichee, fichiers) &
-            "</body></html>"
+        Dim fichiers As String = String.Join(vbNewLine, t.GetChilds(Of TRAVEE)().SelectMany(Function(tv) tv.NIVEAUX.Chaine_Fichier_MAQBAR.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)).Where(Function(l) Not l.StartsWith("obj,,")))
+        Dim page As String = String.Format("Vue 3D non disponible : page de remplacement du visualiseur.{0}{0}{1} travée(s), {2} niveau(x), échelle {3}{0}{0}{4}",
+            vbNewLine, t.Nb_Travees, niveaux, Definition.Echelle_affichee, fichiers)
+        webBrowser1.DocumentText = "<html><body><pre>" & page & "</pre></body></html>"
+        ' The browser may render nothing here: the same page stands in its place.
+        If _Vue3D Is Nothing Then
+            _Vue3D = New Label() With {.Bounds = webBrowser1.Bounds, .Anchor = webBrowser1.Anchor, .BackColor = Color.White, .Font = New Font("Arial", 8)}
+            webBrowser1.Parent.Controls.Add(_Vue3D)
+            _Vue3D.BringToFront()
+        End If
+        _Vue3D.Text = page
     End Sub
 
     ''' <summary>Liste du matériel: the bill of materials of the structure, priced, shown in the estimate's line form.</summary>
@@ -250,7 +259,11 @@ Partial Public Class Echafaudage2
             StartRules(_SmartDatasetTechnicalData)
         End If
         ConstruireNomenclature(Definition, _SmartDatasetTechnicalData)
-        BusinessHelper.OpenFormConfiguration("Frm_Nomenclature", SmartDatasetConfiguration, _SmartDatasetTechnicalData, False)
+        Dim f As IFormBusiness = BusinessHelper.OpenFormConfiguration("Frm_Nomenclature", SmartDatasetConfiguration, _SmartDatasetTechnicalData, False)
+        If f IsNot Nothing AndAlso f.ValidationOk Then
+            _SmartDatasetTechnicalData = f.SmartDatasetTechnicalData
+            StartRules(_SmartDatasetTechnicalData)
+        End If
         BtnOk.Visible = True
         button1.Visible = True
         button1.Enabled = True
