@@ -192,33 +192,52 @@ Partial Public Class Echafaudage2
     End Sub
 
     ''' <summary>
-    ''' The shapes of the 3D data (every SHP* node's Chaine: shp$X1$Y1$X2$Y2$X3$Y3$X4$Y4$TX1..TY4$Z1$Z2$R$G$B) seen from the
-    ''' front: each a quadrilateral X1Y1-X2Y2-X4Y4-X3Y3 in its colour, the whole scaled to the picture.
+    ''' The scaffold seen from the front, as its 3D data describe it: the façade's shapes (Facade.ChaineFacade, or the
+    ''' shapes of its type when the wall is hidden) and the selected bay and level bands, each a "shp$X1$Y1..$X4$Y4$TX1..
+    ''' $TY4$Z1$Z2$R$G$B" piece drawn as its bottom edge X1-X2 at height Z1 and top edge TX1-TX2 at Z2; then the cells
+    ''' (MAILLE) as outlines, from their coordinates (a tenth of the shapes' units).
     ''' </summary>
     Public Shared Function DessinerPlan(ByVal definition As ISmartDataset, ByVal largeur As Integer, ByVal hauteur As Integer) As Bitmap
-        Dim formes As New List(Of String())
-        Dim visiter As Action(Of ISmartDataset) = Nothing
-        visiter = Sub(sd As ISmartDataset)
-                      If sd.Name.StartsWith("SHP") AndAlso sd.Contains("Chaine") AndAlso sd("Chaine").ToString.StartsWith("shp$") Then formes.Add(sd("Chaine").ToString.Split("$"c))
-                      For Each c In sd.Childs
-                          visiter(c)
-                      Next
-                  End Sub
-        visiter(definition)
+        Dim e As New Echafaudage(definition)
+        Dim d = e.Donnees_Construction_3D
+        Dim chaines As String = d.Facade.ChaineFacade
+        If String.IsNullOrEmpty(chaines) Then
+            With d.Facade
+                chaines = If(e.Type_Facade_Support.Pignon, String.Join(vbCrLf, .SHP1P.Chaine, .SHP2P.Chaine, .SHP3P.Chaine, .SHP4P.Chaine),
+                             If(e.Type_Facade_Support.Pente, .SHP1PN.Chaine & vbCrLf & .SHP2PN.Chaine, .SHP1R.Chaine))
+            End With
+        End If
+        chaines &= vbCrLf & d.BandeauTravee.ChaineBandeauTravee & vbCrLf & d.BandeauNiveau.ChaineBandeauNiveau
+        Dim formes As New List(Of Tuple(Of PointF(), Color, Boolean))
+        For Each f() As String In chaines.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(c) c.StartsWith("shp$")).Select(Function(c) c.Split("$"c))
+            If f.Length < 22 Then Continue For
+            formes.Add(Tuple.Create({New PointF(Val(f(1)), Val(f(17))), New PointF(Val(f(3)), Val(f(17))), New PointF(Val(f(11)), Val(f(18))), New PointF(Val(f(9)), Val(f(18)))},
+                                    Color.FromArgb(CInt(Val(f(19))) Mod 256, CInt(Val(f(20))) Mod 256, CInt(Val(f(21))) Mod 256), True))
+        Next
+        Dim hNiveau As Single = 20000 * e.Echelle
+        For Each tv In e.Structure_Echafaudage.TRAVEES.GetChilds(Of TRAVEE)()
+            For Each nv In tv.NIVEAUX.GetChilds(Of NIVEAU)()
+                Dim m = nv.MAILLES.MAILLE
+                If String.IsNullOrEmpty(m.Nom_Fichier_Image) Then Continue For
+                Dim x As Single = m.CoordonneeX * 10, l As Single = m.Longueur_Maille * e.Echelle * 5, z As Single = m.CoordonneeZ * 10
+                Dim haut As Single = If(nv.Numero_Niveau = 1, d.DecalageZ * 10, z + hNiveau)
+                formes.Add(Tuple.Create({New PointF(x - l, z), New PointF(x + l, z), New PointF(x + l, haut), New PointF(x - l, haut)}, Color.Black, False))
+            Next
+        Next
         Dim bmp As New Bitmap(largeur, hauteur)
         Using g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.White)
             If formes.Count = 0 Then Return bmp
-            Dim pts = formes.Select(Function(f) New PointF() {New PointF(Val(f(1)), Val(f(2))), New PointF(Val(f(3)), Val(f(4))), New PointF(Val(f(7)), Val(f(8))), New PointF(Val(f(5)), Val(f(6)))}).ToList()
-            Dim minX = pts.SelectMany(Function(p) p).Min(Function(p) p.X), maxX = pts.SelectMany(Function(p) p).Max(Function(p) p.X)
-            Dim minY = pts.SelectMany(Function(p) p).Min(Function(p) p.Y), maxY = pts.SelectMany(Function(p) p).Max(Function(p) p.Y)
+            Dim tous = formes.SelectMany(Function(f) f.Item1).ToList()
+            Dim minX = tous.Min(Function(p) p.X), maxX = tous.Max(Function(p) p.X), minY = tous.Min(Function(p) p.Y), maxY = tous.Max(Function(p) p.Y)
             Dim echelle As Single = Math.Min((largeur - 20) / Math.Max(1, maxX - minX), (hauteur - 20) / Math.Max(1, maxY - minY))
-            For i As Integer = 0 To pts.Count - 1
-                Dim f() As String = formes(i)
-                Dim poly = pts(i).Select(Function(p) New PointF(10 + (p.X - minX) * echelle, hauteur - 10 - (p.Y - minY) * echelle)).ToArray()
-                Using b As New SolidBrush(Color.FromArgb(CInt(Val(f(19))) Mod 256, CInt(Val(f(20))) Mod 256, CInt(Val(f(21))) Mod 256))
-                    g.FillPolygon(b, poly)
-                End Using
+            For Each f In formes
+                Dim poly = f.Item1.Select(Function(p) New PointF(10 + (p.X - minX) * echelle, hauteur - 10 - (p.Y - minY) * echelle)).ToArray()
+                If f.Item3 Then
+                    Using b As New SolidBrush(Color.FromArgb(160, f.Item2))
+                        g.FillPolygon(b, poly)
+                    End Using
+                End If
                 g.DrawPolygon(Pens.Black, poly)
             Next
         End Using
