@@ -182,11 +182,12 @@ Partial Public Class Echafaudage2
     ''' <summary>Plan: the drawing of the SHP* shapes.</summary>
     Private Sub Button1Click(ByVal sender As Object, ByVal e As EventArgs)
         Using f As New Form(), pb As New PictureBox()
-            f.Text = "Plan de l'échafaudage"
+            f.Text = "Plan de l'échafaudage (cliquer pour fermer)"
             f.ClientSize = New Size(900, 600)
             pb.Dock = DockStyle.Fill
             pb.Image = DessinerPlan(SmartDatasetConfiguration, f.ClientSize.Width, f.ClientSize.Height)
             f.Controls.Add(pb)
+            AddHandler pb.Click, Sub() f.Close()
             f.ShowDialog(Me)
         End Using
     End Sub
