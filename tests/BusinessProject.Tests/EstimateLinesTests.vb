@@ -174,4 +174,46 @@ Public Class EstimateLinesTests
                 Assert.Equal(2, CInt(Assert.Single(Lines())("Line").Value))
             End Sub)
     End Sub
+    ''' <summary>A form that the code opens modally, read and closed from within its modal loop.</summary>
+    Private Shared Function Shown(Of T As Form)(open As Action, read As Func(Of T, String)) As String
+        Dim result As String = Nothing
+        Dim timer As New Timer With {.Interval = 300}
+        AddHandler timer.Tick,
+            Sub()
+                Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                If f Is Nothing OrElse result IsNot Nothing Then Exit Sub
+                result = read(f)
+                f.Close()
+            End Sub
+        timer.Start()
+        Try
+            open()
+        Finally
+            timer.Dispose()
+        End Try
+        Return result
+    End Function
+
+    <Fact>
+    Public Sub ConfigurationAndTechnicalDataShowTheLinesData()
+        WithEstimate(
+            Sub()
+                NewLine()
+                CommandsHelper.SmartDatasetCollectionEstimatesLines.SmartDatasetCurrent = Lines().Single()
+                Dim tree = Function(f As Form) String.Join(" ", DirectCast(Member(f, "treeDatagridView1"), DataGridView).Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+                Dim configuration = Shown(Of FormConfigurationData)(AddressOf CommandsHelper.DisplayEstimateConfiguration, Function(f) DirectCast(Member(f, "richTextBox1"), Control).Text & "|" & tree(f))
+                Assert.Contains("<Nb_Travees>6</Nb_Travees>", configuration)
+                Assert.Contains("Structure_Echafaudage", configuration.Split("|"c)(1))
+                Dim technique = Shown(Of FormTechnicalData)(AddressOf CommandsHelper.DisplayEstimateTechnicalData, Function(f) DirectCast(Member(f, "richTextBox1"), Control).Text & "|" & tree(f))
+                Assert.Contains("<Key>ANC1</Key>", technique)
+                Assert.Contains("LIGNE", technique.Split("|"c)(1))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FrmConfigOpensOnTheScaffoldDefinition()
+        Dim racine = Shown(Of Frm_Config)(Sub() Call New Frm_Config().ShowDialog(), Function(f) f.SmartDatasetConfiguration?.Name & "/" & DirectCast(Member(f, "smartDataSetBindingSourceConfiguration"), Minetec.Components.SmartDataSetBindingSource).SmartDataset.Name)
+        Assert.Equal("/Echafaudage", racine)
+    End Sub
+
 End Class
