@@ -299,6 +299,10 @@ Partial Public Class Echafaudage2
             Exit Sub
         End If
         DefinirFacade(Definition, type, ha1, ha2, ha3, lo1, lo2)
+        ' The rules have just made the bays' levels and cells: their sources bind to them again.
+        SourceNiveaux.SmartBindingSourceParent = SourceTravees
+        SourceMailles.SmartBindingSourceParent = SourceNiveaux
+        BindingNavigatorMoveNextItemClick(sender, e)
         H1.Text = ha1.ToString : H2.Text = ha2.ToString : H3.Text = ha3.ToString : L1.Text = lo1.ToString : L2.Text = lo2.ToString
         label67.Values.Text = Definition.Structure_Echafaudage.SURFACE.Surface.ToString("0.00")
         Facade_Validee = True
