@@ -125,7 +125,9 @@ Partial Public Class Echafaudage2
 
         Dim lignes As New SCH_Nomenclature.Liste_Nomenclature(technicalData)
         Dim prix As ISmartDatasetCollection = CommandsHelper.SmartDatasetCollectionManager.Get("PRIX")
-        ' One line at a time: each line counts 1 in Nombre_Lignes_Ajoutees, which sets Nombre_Composants (the line count).
+        ' A list made again starts empty; then one line at a time: each line counts 1 in Nombre_Lignes_Ajoutees, which
+        ' sets Nombre_Composants (the line count).
+        lignes.LIGNES.Nombre_Composants = 0
         For n As Integer = 0 To quantites.Count - 1
             Dim key As String = quantites.Keys(n)
             lignes.LIGNES.Nombre_Composants = n + 1
