@@ -647,7 +647,7 @@ Public Class CommandsHelper
 		Dim QuestionLibelle As String = "Voulez vous supprimer l'enregistrement sélectionné ?"
 		Dim Titre As String = "Suppression ..."
 		Dim dres As DialogResult = BusinessHelper.Question(QuestionLibelle, Titre)
-		If dres = Windows.Forms.DialogResult.Yes Then
+		If dres = Windows.Forms.DialogResult.OK Then
 			'Charge le business
 			Dim SmartOrder As ISmartOrder = SmartBusinessService.CreateInstanceOfSmartOrder(SmartDataset, False)
 			SmartOrder.Delete()
@@ -903,7 +903,7 @@ Public Class CommandsHelper
 			Dim QuestionLibelle As String = "Voulez vous supprimer l'enregistrement sélectionné ?"
 			Dim Titre As String = "Suppression ..."
 			Dim dres As DialogResult = BusinessHelper.Question(QuestionLibelle, Titre)
-			If dres = Windows.Forms.DialogResult.Yes Then
+			If dres = Windows.Forms.DialogResult.OK Then
 				SmartOrderLine.Delete()
 			End If
 		End If
