@@ -182,7 +182,7 @@ Public Class OrdersTests
             Dim form = Sql("SELECT CONCAT(FormName, '|', ConfigurationName, '|', TechnicalDataName) FROM OrdersLines WHERE OrderId = @p0 AND Line = 2", OrderId)
             Assert.Equal("Echafaudage2|Echafaudage.xsds|NOMENCLATURE.xsds", form)
             Dim technical = BusinessHelper.CreateSmartDataSetFromText(CStr(Sql("SELECT TechnicalData FROM OrdersLines WHERE OrderId = @p0 AND Line = 2", OrderId)))
-            Assert.Equal("NOMENCLATURE", technical.Schema.Name)
+            Assert.Equal("SCH_Nomenclature", technical.Schema.Name)
             Assert.NotNull(BusinessHelper.CreateSmartDataSetFromText(CStr(Sql("SELECT ConfigurationData FROM OrdersLines WHERE OrderId = @p0 AND Line = 2", OrderId))))
         Finally
             CleanUp()
