@@ -162,6 +162,11 @@ Public Class OrdersTests
                 f.Show()
                 Application.DoEvents()
                 Assert.Equal({OrderId}, GridValues(f, "OrderId"))
+                ' The list follows the current order.
+                Sql("INSERT INTO Orders (OrderId, Inactif) VALUES (@p0, 0)", NewOrderId)
+                CommandsHelper.SmartDatasetCollectionOrders.SmartDatasetCurrent = CommandsHelper.SmartDatasetCollectionOrders.Get(NewOrderId)
+                Application.DoEvents()
+                Assert.Empty(GridValues(f, "OrderId"))
             End Using
         Finally
             CleanUp()
