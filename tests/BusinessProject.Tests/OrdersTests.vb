@@ -79,6 +79,25 @@ Public Class OrdersTests
         Find(Of Minetec.Components.Button)(f, name).PerformClick()
     End Sub
 
+    ''' <summary>Echafaudage2 as a user fills it: a new line's façade 20 m by 10 m and "Valider dimensions façade" (a line
+    ''' already configured opens past them), "Liste du matériel" (its Frm_Nomenclature validated), then Valider, which
+    ''' shows once the list is made.</summary>
+    Private Shared Sub Configure(f As Form, facade As Boolean)
+        If TypeOf f Is Frm_Nomenclature Then
+            Press(f, "BtnOk")
+            Return
+        End If
+        If facade Then
+            Find(Of TextBox)(f, "textBox5").Text = "20"
+            Find(Of TextBox)(f, "textBox6").Text = "10"
+            Press(f, "button4")
+        End If
+        f.BeginInvoke(New Action(Sub()
+                                     Press(f, "button3")
+                                     Press(f, "BtnOk")
+                                 End Sub))
+    End Sub
+
     Private Shared Function GridValues(f As Form, column As String) As List(Of String)
         Dim grid = Find(Of DataGridView)(f, "datagridView1")
         Return (From r In grid.Rows.Cast(Of DataGridViewRow)(), c In r.Cells.Cast(Of DataGridViewCell)()
@@ -180,8 +199,8 @@ Public Class OrdersTests
         Try
             MakeOrderWithLine()
             Using ws As New FormWorkSpace()
-                Dim shown = WithDialogs(Sub() ws.BtnOrderLinesNewClick(Nothing, EventArgs.Empty), Sub(f) Press(f, "BtnOk"))
-                Assert.Equal({"Echafaudage2: "}, shown)
+                Dim shown = WithDialogs(Sub() ws.BtnOrderLinesNewClick(Nothing, EventArgs.Empty), Sub(f) Configure(f, True))
+                Assert.Equal({"Echafaudage2: ", "Frm_Nomenclature: "}, shown)
             End Using
             Assert.Equal(2L, LinesCount())
             Dim form = Sql("SELECT CONCAT(FormName, '|', ConfigurationName, '|', TechnicalDataName) FROM OrdersLines WHERE OrderId = @p0 AND Line = 2", OrderId)
@@ -203,10 +222,10 @@ Public Class OrdersTests
             Using ws As New FormWorkSpace()
                 Dim shown = WithDialogs(Sub() ws.BtnOrderLinesEditClick(Nothing, EventArgs.Empty),
                     Sub(f)
-                        given = DirectCast(f, IFormBusiness).SmartDatasetConfiguration
-                        Press(f, "BtnOk")
+                        If given Is Nothing Then given = DirectCast(f, IFormBusiness).SmartDatasetConfiguration
+                        Configure(f, False)
                     End Sub)
-                Assert.Equal({"Echafaudage2: "}, shown)
+                Assert.Equal({"Echafaudage2: ", "Frm_Nomenclature: "}, shown)
             End Using
             Assert.NotNull(given)
             Dim config = CStr(Sql("SELECT ConfigurationData FROM OrdersLines WHERE Guid = @p0", LineGuid))
