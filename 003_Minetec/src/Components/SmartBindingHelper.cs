@@ -68,7 +68,7 @@ namespace Minetec.Components
                 items.Add(new KeyText("", Resources.Nothing));
                 // Key and text are read lazily through delegates, so each entry shows the row's
                 // current values.
-                items.AddRange(rows.Select(smartDataset => new KeyText(() => ((ISmartDataConverter)smartDataset["Key"]).ToString(), () => ((ISmartDataConverter)smartDataset["Text"]).ToString(), viewKeyText)).ToArray());
+                items.AddRange(rows.Select(smartDataset => new KeyText(() => ((ISmartDataConverter)smartDataset["Key"]).ToString, () => ((ISmartDataConverter)smartDataset["Text"]).ToString, viewKeyText)).ToArray());
             }
         }
 
@@ -84,7 +84,7 @@ namespace Minetec.Components
                 sw1.Start();
                 // Unlike PopulateItems, this adds no empty entry, so the combo box has no
                 // "nothing" choice.
-                var list = rows.Select(smartDataset => new KeyText(() => ((ISmartDataConverter)smartDataset["Key"]).ToString(), () => ((ISmartDataConverter)smartDataset["Text"]).ToString(), viewKeyText)).ToList();
+                var list = rows.Select(smartDataset => new KeyText(() => ((ISmartDataConverter)smartDataset["Key"]).ToString, () => ((ISmartDataConverter)smartDataset["Text"]).ToString, viewKeyText)).ToList();
                 Debug.Print("list = " + sw1.ElapsedMilliseconds);
                 // The list is wrapped in a new BindingSource so the combo box gets its own
                 // currency position.
@@ -105,7 +105,7 @@ namespace Minetec.Components
             {
                 Stopwatch sw1 = new Stopwatch();
                 sw1.Start();
-                var list = rows.Select(smartDataset => new KeyText(() => ((ISmartDataConverter)smartDataset["Key"]).ToString(), () => ((ISmartDataConverter)smartDataset["Text"]).ToString(), viewKeyText)).ToList();
+                var list = rows.Select(smartDataset => new KeyText(() => ((ISmartDataConverter)smartDataset["Key"]).ToString, () => ((ISmartDataConverter)smartDataset["Text"]).ToString, viewKeyText)).ToList();
                 Debug.Print("list = " + sw1.ElapsedMilliseconds);
                 var bindingSource = new BindingSource();
                 bindingSource.DataSource = list;
@@ -124,7 +124,7 @@ namespace Minetec.Components
             {
                 items.Clear();
                 items.Add(new KeyText("", Resources.Nothing));
-                items.AddRange(rows.Select(smartDataset => new KeyText(() => ((ISmartDataConverter)smartDataset["Key"]).ToString(), () => ((ISmartDataConverter)smartDataset["Text"]).ToString(), viewKeyText)).ToArray());
+                items.AddRange(rows.Select(smartDataset => new KeyText(() => ((ISmartDataConverter)smartDataset["Key"]).ToString, () => ((ISmartDataConverter)smartDataset["Text"]).ToString, viewKeyText)).ToArray());
             }
         }
 

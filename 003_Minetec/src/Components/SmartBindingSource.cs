@@ -38,7 +38,8 @@ namespace Minetec.Components
 
         public SmartBindingSource()
         {
-            ((ISupportInitializeNotification)this).Initialized += (sender, e) => ApplySort();
+            // At EndInit also binds again: a designer may give the filter dataset's source its file after this source.
+            ((ISupportInitializeNotification)this).Initialized += (sender, e) => { TryApplyBinding(); ApplySort(); };
         }
 
         public SmartBindingSource(IContainer container) : this()
