@@ -53,21 +53,100 @@ Public Class EstimatesTests
     End Function
 
     Private Shared Function ListedIds(form As FormEstimates) As List(Of String)
+        Return AllListedIds(form).Where(Function(id) id.StartsWith("T09_")).OrderBy(Function(id) id).ToList()
+    End Function
+
+    Private Shared Function AllListedIds(form As FormEstimates) As List(Of String)
         Application.DoEvents()
         Dim grid = Find(Of DataGridView)(form, "datagridView1")
-        Return (From r In grid.Rows.Cast(Of DataGridViewRow)() Let id = CStr(r.Cells("estimateIdDataGridViewTextBoxColumn").Value) Where id IsNot Nothing AndAlso id.StartsWith("T09_") Select id).ToList()
+        Return (From r In grid.Rows.Cast(Of DataGridViewRow)() Let id = CStr(r.Cells("estimateIdDataGridViewTextBoxColumn").Value) Select id).ToList()
     End Function
 
     <Fact>
     Public Sub TheListShowsTheActiveEstimatesAndItsFilterNarrowsIt()
         Using form As New FormEstimates()
             form.Show()
-            Assert.Equal({"T09_E1", "T09_E2"}, ListedIds(form).OrderBy(Function(x) x))
+            Assert.Equal({"T09_E1", "T09_E2"}, ListedIds(form))
             Dim customers = Find(Of Minetec.Components.ComboBox)(form, "comboBox1")
             customers.SelectedItem = customers.Items.OfType(Of KeyText)().Single(Function(k) k.Key = "T09_C1")
             Assert.Equal({"T09_E1"}, ListedIds(form))
             Find(Of CheckBox)(form, "checkBox1").Checked = True
-            Assert.Equal({"T09_E1", "T09_E3"}, ListedIds(form).OrderBy(Function(x) x))
+            Assert.Equal({"T09_E1", "T09_E3"}, ListedIds(form))
         End Using
+    End Sub
+
+    Private Shared Function Counter() As Integer
+        Return CInt(Sql("SELECT Valeur FROM Compteurs WHERE Type_Compteur = 'EstimateId'"))
+    End Function
+
+    ''' <summary>Runs the action on the first dialog of type T once it shows (from the modal loop that opened it),
+    ''' then closes what stays open (e.g. a message box, whose text goes to messages).</summary>
+    Private Shared Sub OnDialog(Of T As Form)(action As Action(Of T), messages As List(Of String))
+        Dim done As Boolean = False
+        Dim timer As New Timer With {.Interval = 300}
+        AddHandler timer.Tick,
+            Sub()
+                Dim last = Application.OpenForms.Cast(Of Form)().LastOrDefault()
+                If Not done AndAlso TypeOf last Is T Then
+                    done = True
+                    ' Posted, so that a message box it opens runs its loop outside this tick.
+                    last.BeginInvoke(action, last)
+                ElseIf done AndAlso last IsNot Nothing AndAlso TypeOf last IsNot FormEstimates Then
+                    ' Mono's message box keeps its text in a private field.
+                    Dim text = last.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    If text IsNot Nothing Then messages.Add(CStr(text.GetValue(last)))
+                    last.Close()
+                ElseIf done Then
+                    timer.Stop()
+                End If
+            End Sub
+        timer.Start()
+    End Sub
+
+    ''' <summary>Fills the new estimate's form as the user does: a designation, the customer chosen in the lookup
+    ''' (which writes its Key; leaving the box makes it the current customer), then OK.</summary>
+    Private Shared Sub FillAndValidate(form As FormEstimateEdit, customerId As String)
+        Dim designation = Find(Of TextBox)(form, "txtDesignation")
+        designation.Text = "T09_new"
+        designation.DataBindings("Text").WriteValue()
+        If customerId <> "" Then
+            DirectCast(form.GetType().GetField("SourceChoixClient", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), Minetec.Components.SmartDataSetBindingSource).SmartDataset("Key").Value = customerId
+            form.TextBox1Validating(Find(Of TextBox)(form, "textBox1"), New System.ComponentModel.CancelEventArgs())
+        End If
+        Find(Of Button)(form, "BtnOk").PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub NewEstimateTakesTheNextCounterNumberTheCustomerAndTheUsersRegion()
+        Dim before = Counter(), id = "D" & (before + 1).ToString("00000"), messages As New List(Of String)
+        Dim list As New FormEstimates()
+        Try
+            list.Show()
+            CommandsHelper.SmartDatasetCollectionCustomers.SmartDatasetCurrent = Nothing
+            OnDialog(Of FormEstimateEdit)(Sub(f) FillAndValidate(f, "T09_C2"), messages)
+            CommandsHelper.NewEstimate()
+            Assert.Empty(messages)
+            Assert.Equal(before + 1, Counter())
+            Assert.Equal("T09_C2|T09_Martin|73000|T09_R|T09_new", Sql("SELECT CONCAT_WS('|', CustomerId, CompanyName, PostalCode, Region, Designation) FROM Estimates WHERE EstimateId = @p0", id))
+            Assert.Equal(0, CInt(Sql("SELECT Revision FROM Compteurs_Revision WHERE EstimateId = @p0", id)))
+            Assert.Equal(id, CStr(CommandsHelper.SmartDatasetCollectionEstimates.SmartDatasetCurrent("EstimateId").Value))
+            Assert.Contains(id, AllListedIds(list))
+        Finally
+            list.Close()
+            Sql("DELETE FROM Estimates WHERE EstimateId = @p0", id)
+            Sql("DELETE FROM Compteurs_Revision WHERE EstimateId = @p0", id)
+            Sql("UPDATE Compteurs SET Valeur = @p0 WHERE Type_Compteur = 'EstimateId' AND Valeur = @p1", before, before + 1)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OkIsRefusedWithoutACustomer()
+        Dim before = Counter(), messages As New List(Of String)
+        CommandsHelper.SmartDatasetCollectionCustomers.SmartDatasetCurrent = Nothing
+        OnDialog(Of FormEstimateEdit)(Sub(f) FillAndValidate(f, ""), messages)
+        CommandsHelper.NewEstimate()
+        Assert.Equal({"Veuillez sélectionner un client pour ce devis."}, messages)
+        Assert.Equal(before, Counter())
+        Assert.Null(Sql("SELECT EstimateId FROM Estimates WHERE Designation = 'T09_new'"))
     End Sub
 End Class

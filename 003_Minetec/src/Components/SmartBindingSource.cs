@@ -38,8 +38,7 @@ namespace Minetec.Components
 
         public SmartBindingSource()
         {
-            // At EndInit also binds again: a designer may give the filter dataset's source its file after this source.
-            ((ISupportInitializeNotification)this).Initialized += (sender, e) => { TryApplyBinding(); ApplySort(); };
+            ((ISupportInitializeNotification)this).Initialized += (sender, e) => ApplySort();
         }
 
         public SmartBindingSource(IContainer container) : this()
@@ -67,6 +66,19 @@ namespace Minetec.Components
             {
                 _SmartDatasetCollection = value ?? "";
                 Rebind();
+            }
+        }
+
+        /// <summary>
+        /// The row at Position; none while Mono's currency manager, binding a new list, tells of its
+        /// position before it has moved it into that list (its Current then throws).
+        /// </summary>
+        public new object Current
+        {
+            get
+            {
+                try { return base.Current; }
+                catch (IndexOutOfRangeException) { return null; }
             }
         }
 

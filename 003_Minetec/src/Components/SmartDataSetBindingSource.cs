@@ -40,7 +40,17 @@ namespace Minetec.Components
         [Category("Liaison SmartDataset")]
         [Description("Fichier .xsds du SmartDataset, relatif au dossier de l'application.")]
         [Editor(typeof(UiOpenDialogFileSelector), typeof(UITypeEditor))]
-        public string SmartDataSetSource { get; set; } = Resources.Nothing;
+        public string SmartDataSetSource
+        {
+            get { return _SmartDataSetSource; }
+            set
+            {
+                _SmartDataSetSource = value;
+                // Controls bound before the designer named the file bind again, to the file's dataset.
+                if (_SmartDataset == null && SmartDatasetFileLoad) Changed?.Invoke(this, EventArgs.Empty);
+            }
+        }
+        private string _SmartDataSetSource = Resources.Nothing;
 
         /// <summary>Uri of the node that the bindings' uris start from; empty for the dataset itself.</summary>
         [Category("Liaison SmartDataset")]
