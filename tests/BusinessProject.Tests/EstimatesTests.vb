@@ -79,29 +79,30 @@ Public Class EstimatesTests
         Return CInt(Sql("SELECT Valeur FROM Compteurs WHERE Type_Compteur = 'EstimateId'"))
     End Function
 
-    ''' <summary>Runs the action on the first dialog of type T once it shows (from the modal loop that opened it),
-    ''' then closes what stays open (e.g. a message box, whose text goes to messages).</summary>
-    Private Shared Sub OnDialog(Of T As Form)(action As Action(Of T), messages As List(Of String))
-        Dim done As Boolean = False
-        Dim timer As New Timer With {.Interval = 300}
-        AddHandler timer.Tick,
-            Sub()
-                Dim last = Application.OpenForms.Cast(Of Form)().LastOrDefault()
-                If Not done AndAlso TypeOf last Is T Then
-                    done = True
-                    ' Posted, so that a message box it opens runs its loop outside this tick.
-                    last.BeginInvoke(action, last)
-                ElseIf done AndAlso last IsNot Nothing AndAlso TypeOf last IsNot FormEstimates Then
-                    ' Mono's message box keeps its text in a private field.
-                    Dim text = last.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                    If text IsNot Nothing Then messages.Add(CStr(text.GetValue(last)))
-                    last.Close()
-                ElseIf done Then
-                    timer.Stop()
-                End If
-            End Sub
-        timer.Start()
-    End Sub
+    ''' <summary>Runs the job; once its dialog of type T shows, the action on it (from the modal loop that opened it),
+    ''' then closes what stays open. Returns the texts of the message boxes met.</summary>
+    Private Shared Function WithDialog(Of T As Form)(job As Action, action As Action(Of T)) As List(Of String)
+        Dim done As Boolean = False, messages As New List(Of String)
+        Using timer As New Timer With {.Interval = 300}
+            AddHandler timer.Tick,
+                Sub()
+                    Dim last = Application.OpenForms.Cast(Of Form)().LastOrDefault()
+                    If Not done AndAlso TypeOf last Is T Then
+                        done = True
+                        ' Posted, so that a message box it opens runs its loop outside this tick.
+                        last.BeginInvoke(action, last)
+                    ElseIf done AndAlso last IsNot Nothing AndAlso TypeOf last IsNot FormEstimates Then
+                        ' Mono's message box keeps its text in a private field.
+                        Dim text = last.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                        If text IsNot Nothing Then messages.Add(CStr(text.GetValue(last)))
+                        last.Close()
+                    End If
+                End Sub
+            timer.Start()
+            job()
+        End Using
+        Return messages
+    End Function
 
     ''' <summary>Fills the new estimate's form as the user does: a designation, the customer chosen in the lookup
     ''' (which writes its Key; leaving the box makes it the current customer), then OK.</summary>
@@ -118,14 +119,12 @@ Public Class EstimatesTests
 
     <Fact>
     Public Sub NewEstimateTakesTheNextCounterNumberTheCustomerAndTheUsersRegion()
-        Dim before = Counter(), id = "D" & (before + 1).ToString("00000"), messages As New List(Of String)
+        Dim before = Counter(), id = "D" & (before + 1).ToString("00000")
         Dim list As New FormEstimates()
         Try
             list.Show()
             CommandsHelper.SmartDatasetCollectionCustomers.SmartDatasetCurrent = Nothing
-            OnDialog(Of FormEstimateEdit)(Sub(f) FillAndValidate(f, "T09_C2"), messages)
-            CommandsHelper.NewEstimate()
-            Assert.Empty(messages)
+            Assert.Empty(WithDialog(Of FormEstimateEdit)(AddressOf CommandsHelper.NewEstimate, Sub(f) FillAndValidate(f, "T09_C2")))
             Assert.Equal(before + 1, Counter())
             Assert.Equal("T09_C2|T09_Martin|73000|T09_R|T09_new", Sql("SELECT CONCAT_WS('|', CustomerId, CompanyName, PostalCode, Region, Designation) FROM Estimates WHERE EstimateId = @p0", id))
             Assert.Equal(0, CInt(Sql("SELECT Revision FROM Compteurs_Revision WHERE EstimateId = @p0", id)))
@@ -141,12 +140,40 @@ Public Class EstimatesTests
 
     <Fact>
     Public Sub OkIsRefusedWithoutACustomer()
-        Dim before = Counter(), messages As New List(Of String)
+        Dim before = Counter()
         CommandsHelper.SmartDatasetCollectionCustomers.SmartDatasetCurrent = Nothing
-        OnDialog(Of FormEstimateEdit)(Sub(f) FillAndValidate(f, ""), messages)
-        CommandsHelper.NewEstimate()
-        Assert.Equal({"Veuillez sélectionner un client pour ce devis."}, messages)
+        Assert.Equal({"Veuillez sélectionner un client pour ce devis."}, WithDialog(Of FormEstimateEdit)(AddressOf CommandsHelper.NewEstimate, Sub(f) FillAndValidate(f, "")))
         Assert.Equal(before, Counter())
         Assert.Null(Sql("SELECT EstimateId FROM Estimates WHERE Designation = 'T09_new'"))
+    End Sub
+
+    <Fact>
+    Public Sub DuplicateMakesTheNextRevisionOfTheBaseNumberWithItsLines()
+        Sql("INSERT INTO Estimates (EstimateId, Designation, CustomerId, Inactif) VALUES ('T09_R1_1', 'T09_rev', 'T09_C1', 0)")
+        Sql("INSERT INTO EstimatesLines (Guid, EstimateId, Line, Designation) VALUES ('T09_G1', 'T09_R1_1', 1, 'T09_line')")
+        Sql("INSERT INTO Compteurs_Revision (EstimateId, Revision) VALUES ('T09_R1', 1)")
+        ParamsStartUp.UserName = "T09_U"
+        Using workspace As New FormWorkSpace()
+            Dim estimates = CommandsHelper.SmartDatasetCollectionEstimates
+            estimates.SmartDatasetCurrent = estimates.Get("T09_R1_1")
+            GetType(FormWorkSpace).GetMethod("RibbonGroupBtnEstimateDuplicClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(workspace, {Nothing, EventArgs.Empty})
+            Assert.Equal(2, CInt(Sql("SELECT Revision FROM Compteurs_Revision WHERE EstimateId = 'T09_R1'")))
+            Assert.Equal("T09_rev|T09_C1|T09_U", Sql("SELECT CONCAT_WS('|', Designation, CustomerId, CreatedBy) FROM Estimates WHERE EstimateId = 'T09_R1_2'"))
+            Assert.Equal("T09_R1_2", CStr(estimates.SmartDatasetCurrent("EstimateId").Value))
+            Dim guid = CStr(Sql("SELECT Guid FROM EstimatesLines WHERE EstimateId = 'T09_R1_2' AND Line = 1 AND Designation = 'T09_line'"))
+            Assert.NotNull(guid)
+            Assert.NotEqual("T09_G1", guid)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheEstimateAndItsLines()
+        Sql("INSERT INTO EstimatesLines (Guid, EstimateId, Line, Designation) VALUES ('T09_G2', 'T09_E2', 1, 'T09_line')")
+        Dim estimates = CommandsHelper.SmartDatasetCollectionEstimates
+        estimates.SmartDatasetCurrent = estimates.Get("T09_E2")
+        ' The question is answered OK.
+        WithDialog(Of Form)(AddressOf CommandsHelper.DeleteEstimate, Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick())
+        Assert.Null(Sql("SELECT EstimateId FROM Estimates WHERE EstimateId = 'T09_E2'"))
+        Assert.Null(Sql("SELECT Guid FROM EstimatesLines WHERE EstimateId = 'T09_E2'"))
     End Sub
 End Class
