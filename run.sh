@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Starts the program: MariaDB when it isn't running, its database when it is missing, the FTP
 # server standing for the vendor's (stubs/VendorFtp/start.sh), the build when there is none, then
-# BusinessProject.exe under Mono (under Xvfb where there is no display).
+# BusinessProject.exe under Mono (under Xvfb with openbox where there is no display).
 # The arguments go to the program (e.g. "/F FormName", "/D D00001").
 set -e
 cd "$(dirname "$0")"
@@ -11,5 +11,7 @@ stubs/VendorFtp/start.sh
 exe=001_BusinessProject/src/bin/Debug/net48/BusinessProject.exe
 [ -f "$exe" ] || dotnet build BusinessProject.sln
 cd "$(dirname "$exe")"
-[ -n "$DISPLAY" ] || xvfb="xvfb-run -a"
-MONO_IOMAP=all exec $xvfb mono BusinessProject.exe "$@"
+export MONO_IOMAP=all
+[ -n "$DISPLAY" ] && exec mono BusinessProject.exe "$@"
+# Xvfb has no window manager; openbox gives the forms their Activated event (/AUTOVALIDATION, /LOGIN).
+exec xvfb-run -a bash -c 'openbox >/dev/null 2>&1 & exec mono BusinessProject.exe "$@"' run "$@"
