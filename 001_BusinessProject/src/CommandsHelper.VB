@@ -1104,7 +1104,7 @@ Public Class CommandsHelper
 		Dim QuestionLibelle As String = "Voulez vous supprimer l'enregistrement sélectionné ?"
 		Dim Titre As String = "Suppression ..."
 		Dim dres As DialogResult = BusinessHelper.Question(QuestionLibelle, Titre)
-		If dres = Windows.Forms.DialogResult.Yes Then
+		If dres = Windows.Forms.DialogResult.OK Then
 			'Charge le business
 			Dim SmartUser As ISmartUser = SmartBusinessService.CreateInstanceOfSmartUser(SmartDataset, False)
 			SmartUser.Delete()

@@ -38,7 +38,8 @@ namespace Minetec.Components
 
         public SmartBindingSource()
         {
-            ((ISupportInitializeNotification)this).Initialized += (sender, e) => ApplySort();
+            // The designers give the filter dataset's source after this source's bindings: they bind once all is set.
+            ((ISupportInitializeNotification)this).Initialized += (sender, e) => { TryApplyBinding(); ApplySort(); };
         }
 
         public SmartBindingSource(IContainer container) : this()
