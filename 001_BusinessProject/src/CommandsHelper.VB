@@ -548,11 +548,13 @@ Public Class CommandsHelper
 			Select Case ParamsStartUp.OperationMode
 				Case "A" 'new Line
 					SmartDatasetEstimate = GetSmartDatasetEstimate(ParamsStartUp.EstimateId, True)
+					SmartDatasetCollectionEstimates.SmartDatasetCurrent = SmartDatasetEstimate
 					BusinessHelper.OpenForm(ParamsStartUp.FormName)
 
 				Case "M" 'modify Line
 					'Charge le business
 					SmartDatasetEstimate = GetSmartDatasetEstimate(ParamsStartUp.EstimateId, True)
+					SmartDatasetCollectionEstimates.SmartDatasetCurrent = SmartDatasetEstimate
 					BusinessHelper.OpenForm(ParamsStartUp.FormName)
 
 				Case "D"
@@ -647,7 +649,7 @@ Public Class CommandsHelper
 		Dim QuestionLibelle As String = "Voulez vous supprimer l'enregistrement sélectionné ?"
 		Dim Titre As String = "Suppression ..."
 		Dim dres As DialogResult = BusinessHelper.Question(QuestionLibelle, Titre)
-		If dres = Windows.Forms.DialogResult.Yes Then
+		If dres = Windows.Forms.DialogResult.OK Then
 			'Charge le business
 			Dim SmartOrder As ISmartOrder = SmartBusinessService.CreateInstanceOfSmartOrder(SmartDataset, False)
 			SmartOrder.Delete()
@@ -903,7 +905,7 @@ Public Class CommandsHelper
 			Dim QuestionLibelle As String = "Voulez vous supprimer l'enregistrement sélectionné ?"
 			Dim Titre As String = "Suppression ..."
 			Dim dres As DialogResult = BusinessHelper.Question(QuestionLibelle, Titre)
-			If dres = Windows.Forms.DialogResult.Yes Then
+			If dres = Windows.Forms.DialogResult.OK Then
 				SmartOrderLine.Delete()
 			End If
 		End If
@@ -984,11 +986,13 @@ Public Class CommandsHelper
 			Select Case ParamsStartUp.OperationMode
 				Case "A" 'new Line
 					SmartDatasetOrder = GetSmartDatasetOrder(ParamsStartUp.OrderId, True)
+					SmartDatasetCollectionOrders.SmartDatasetCurrent = SmartDatasetOrder
 					BusinessHelper.OpenForm(ParamsStartUp.FormName)
 
 				Case "M" 'modify Line
 					'Charge le business
 					SmartDatasetOrder = GetSmartDatasetOrder(ParamsStartUp.OrderId, True)
+					SmartDatasetCollectionOrders.SmartDatasetCurrent = SmartDatasetOrder
 					BusinessHelper.OpenForm(ParamsStartUp.FormName)
 
 				Case "D"

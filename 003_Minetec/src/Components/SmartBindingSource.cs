@@ -70,6 +70,19 @@ namespace Minetec.Components
             }
         }
 
+        /// <summary>
+        /// The row at Position; none while Mono's currency manager, binding a new list, tells of its
+        /// position before it has moved it into that list (its Current then throws).
+        /// </summary>
+        public new object Current
+        {
+            get
+            {
+                try { return base.Current; }
+                catch (IndexOutOfRangeException) { return null; }
+            }
+        }
+
         /// <summary>The collection's rows are selected again when the filter changes.</summary>
         public new string Filter
         {
