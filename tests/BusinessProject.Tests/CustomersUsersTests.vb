@@ -6,15 +6,23 @@ Imports Minetec.SmartDataset
 Public Class CustomersUsersTests
     Implements IDisposable
 
+    ' The login that the tests change, given back after each.
+    Private ReadOnly _User = CommandsHelper.SmartUser, _SdUser = InfoUtilisateur.SdUser, _UserName = Minetec.Common.ParamsStartUp.UserName, _IdLogin = BusinessHelper.IdLogin
+
     Public Sub New()
         Minetec.Common.ApplicationPathHelper.Assemblies = AppDomain.CurrentDomain.BaseDirectory
-        Dispose()
+        Clean()
         ' A commercial of region T8, sector T8S (his code, the Password field, starts the ids of his customers) and an administrator.
         Sql("INSERT INTO Users (UserId, Password, UserTypeId, LevelId, FirstName, LastName, Region, Country) VALUES ('T08_COM', 'T08_P', '0', '2', 'Paul', 'Commercial', 'T8', 'T8S'), ('T08_ADM', 'T08_A', '1', '1', 'Anne', 'Admin', '00', '00')")
         Sql("INSERT INTO Customers (CustomerId, CompanyName, City, Region, Country) VALUES ('T08_C1', 'T08 Client du secteur', 'Lyon', 'T8', 'T8S'), ('T08_C2', 'T08 Client hors secteur', 'Nice', 'T8', 'T8X')")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        CommandsHelper.SmartUser = _User : InfoUtilisateur.SdUser = _SdUser : Minetec.Common.ParamsStartUp.UserName = _UserName : BusinessHelper.IdLogin = _IdLogin
+        Clean()
+    End Sub
+
+    Private Shared Sub Clean()
         Sql("DELETE FROM Customers WHERE CustomerId LIKE 'T08\_%'")
         Sql("DELETE FROM Users WHERE UserId LIKE 'T08\_%'")
     End Sub

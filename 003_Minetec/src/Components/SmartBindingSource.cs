@@ -38,8 +38,7 @@ namespace Minetec.Components
 
         public SmartBindingSource()
         {
-            // The designers give the filter dataset's source after this source's bindings: they bind once all is set.
-            ((ISupportInitializeNotification)this).Initialized += (sender, e) => { TryApplyBinding(); ApplySort(); };
+            ((ISupportInitializeNotification)this).Initialized += (sender, e) => ApplySort();
         }
 
         public SmartBindingSource(IContainer container) : this()
