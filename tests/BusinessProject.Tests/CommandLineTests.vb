@@ -12,17 +12,6 @@ Public Class CommandLineTests
     Private Shared ReadOnly BillOfMaterials As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NOMENCLATURE.xsds")) _
         .Replace("<LIGNES />", "<LIGNES><LIGNE><Key>T14_K1</Key><Designation>Plancher</Designation><Quantite>3</Quantite></LIGNE></LIGNES>")
 
-    Private Shared Function Sql(text As String, ParamArray values() As Object) As Object
-        Using cn As New MySqlConnection("Server=127.0.0.1;Database=businessproject;User ID=bp;Password=bp")
-            cn.Open()
-            Using cmd As New MySqlCommand(text, cn)
-                For i = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, values(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     Private Shared Sub Clean()
         For Each t In {"EstimatesLines", "Estimates"}

@@ -27,14 +27,6 @@ Public Class CustomersUsersTests
         Sql("DELETE FROM Users WHERE UserId LIKE 'T08\_%'")
     End Sub
 
-    Private Shared Function Sql(text As String) As Object
-        Using cn As New MySqlConnection("Server=127.0.0.1;Database=businessproject;User ID=bp;Password=bp")
-            cn.Open()
-            Using cmd As New MySqlCommand(text, cn)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     Private Shared Function Field(Of T)(o As Object, name As String) As T
         Return DirectCast(o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.IgnoreCase).GetValue(o), T)

@@ -13,15 +13,6 @@ Public Class EstimateLinesTests
         Minetec.Common.ApplicationPathHelper.Assemblies = AppDomain.CurrentDomain.BaseDirectory
     End Sub
 
-    Private Shared Sub Sql(text As String)
-        Using cn As New MySqlConnection("Server=127.0.0.1;Database=businessproject;User ID=bp;Password=bp")
-            cn.Open()
-            Using cmd As New MySqlCommand(text, cn)
-                cmd.Parameters.AddWithValue("@id", EstimateId)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
 
     Private Shared Function Lines() As List(Of ISmartDataset)
         Return CommandsHelper.SmartDatasetCollectionEstimatesLines.Select("EstimatesLines.EstimateId = """ & EstimateId & """").ToList()
@@ -69,14 +60,14 @@ Public Class EstimateLinesTests
     End Sub
 
     Private Shared Sub WithEstimate(test As Action)
-        Sql("DELETE FROM EstimatesLines WHERE EstimateId = @id")
-        Sql("DELETE FROM Estimates WHERE EstimateId = @id")
-        Sql("INSERT INTO Estimates (EstimateId, Designation, Inactif) VALUES (@id, 'Test des lignes', 0)")
+        Sql("DELETE FROM EstimatesLines WHERE EstimateId = @p0", EstimateId)
+        Sql("DELETE FROM Estimates WHERE EstimateId = @p0", EstimateId)
+        Sql("INSERT INTO Estimates (EstimateId, Designation, Inactif) VALUES (@p0, 'Test des lignes', 0)", EstimateId)
         Try
             test()
         Finally
-            Sql("DELETE FROM EstimatesLines WHERE EstimateId = @id")
-            Sql("DELETE FROM Estimates WHERE EstimateId = @id")
+            Sql("DELETE FROM EstimatesLines WHERE EstimateId = @p0", EstimateId)
+            Sql("DELETE FROM Estimates WHERE EstimateId = @p0", EstimateId)
         End Try
     End Sub
 

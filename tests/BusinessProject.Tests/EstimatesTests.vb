@@ -7,17 +7,6 @@ Imports MySqlConnector
 Public Class EstimatesTests
     Implements IDisposable
 
-    Private Shared Function Sql(text As String, ParamArray values() As Object) As Object
-        Using cn As New MySqlConnection("Server=127.0.0.1;Database=businessproject;User ID=bp;Password=bp")
-            cn.Open()
-            Using cmd As New MySqlCommand(text, cn)
-                For i = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, values(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     Private Shared Sub CleanUp()
         Sql("DELETE FROM EstimatesLines WHERE EstimateId LIKE 'T09\_%' OR Designation LIKE 'T09\_%'")

@@ -40,12 +40,6 @@ Public Class FtpTests
         CommandsHelper.SmartUser = CommandsHelper.SmartBusinessService.CreateInstanceOfSmartUser(CommandsHelper.SmartDatasetCollectionUsers.Get("T13_USER"), False)
     End Sub
 
-    Private Shared Function Sql(text As String) As Object
-        Using cn As New MySqlConnection("Server=127.0.0.1;Database=businessproject;User ID=bp;Password=bp")
-            cn.Open()
-            Return New MySqlCommand(text, cn).ExecuteScalar()
-        End Using
-    End Function
 
     Private Shared Sub Clean()
         For Each t In {"Users.UserId", "PRIX.`Key`", "Customers.CustomerId", "CustomersB.CustomerId", "Estimates.EstimateId"}

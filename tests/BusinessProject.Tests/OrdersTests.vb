@@ -15,17 +15,6 @@ Public Class OrdersTests
         CleanUp()
     End Sub
 
-    Private Shared Function Sql(text As String, ParamArray values() As Object) As Object
-        Using cn As New MySqlConnection("Server=127.0.0.1;Database=businessproject;User ID=bp;Password=bp")
-            cn.Open()
-            Using cmd As New MySqlCommand(text, cn)
-                For i = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, values(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     Private Shared Sub CleanUp()
         Sql("DELETE FROM OrdersLines WHERE OrderId LIKE 'T12\_%'")

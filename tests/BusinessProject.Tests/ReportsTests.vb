@@ -17,17 +17,6 @@ Imports Xunit
 Public Class ReportsTests
     Implements IDisposable
 
-    Private Shared Sub Sql(text As String, ParamArray values As Object())
-        Using cn As New MySqlConnection("Server=127.0.0.1;Database=businessproject;User ID=bp;Password=bp")
-            cn.Open()
-            Using cmd As New MySqlCommand(text, cn)
-                For i = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, values(i))
-                Next
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
 
     ' The rows go in by SQL: forms of other tests may still listen to the collections' changes.
     Public Sub New()

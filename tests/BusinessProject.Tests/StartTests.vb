@@ -7,22 +7,13 @@ Imports MySqlConnector
 Public Class StartTests
     Private Const TestId As String = "TEST-START-1"
 
-    Private Shared Sub Sql(text As String)
-        Using cn As New MySqlConnection("Server=127.0.0.1;Database=businessproject;User ID=bp;Password=bp")
-            cn.Open()
-            Using cmd As New MySqlCommand(text, cn)
-                cmd.Parameters.AddWithValue("@id", TestId)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
 
     ' Program.Main takes the program's folder from the executable's path, which is the test host's in
     ' this process: the start runs in a child process whose executable is this assembly (Main below).
     <Fact>
     Public Sub StartShowsTheDatabaseEstimatesInFormWorkSpace()
-        Sql("DELETE FROM Estimates WHERE EstimateId = @id")
-        Sql("INSERT INTO Estimates (EstimateId, Designation, Inactif) VALUES (@id, 'Test du démarrage', 0)")
+        Sql("DELETE FROM Estimates WHERE EstimateId = @p0", TestId)
+        Sql("INSERT INTO Estimates (EstimateId, Designation, Inactif) VALUES (@p0, 'Test du démarrage', 0)", TestId)
         Try
             Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BusinessProject.Tests.exe")
             Using p = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(exe)})
@@ -32,7 +23,7 @@ Public Class StartTests
                 Assert.DoesNotContain("Other form", out)
             End Using
         Finally
-            Sql("DELETE FROM Estimates WHERE EstimateId = @id")
+            Sql("DELETE FROM Estimates WHERE EstimateId = @p0", TestId)
         End Try
     End Sub
 

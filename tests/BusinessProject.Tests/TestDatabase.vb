@@ -1,0 +1,16 @@
+Imports MySqlConnector
+
+''' <summary>The tests' own SQL on the program's database (MariaDB of .ci/run), values as @p0, @p1...</summary>
+Public Module TestDatabase
+    Public Function Sql(text As String, ParamArray values() As Object) As Object
+        Using cn As New MySqlConnection("Server=127.0.0.1;Database=businessproject;User ID=bp;Password=bp")
+            cn.Open()
+            Using cmd As New MySqlCommand(text, cn)
+                For i = 0 To values.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, values(i))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+End Module
