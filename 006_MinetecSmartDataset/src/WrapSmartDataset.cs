@@ -9,7 +9,11 @@ using Minetec.SmartDataset.Injection;
 // ReSharper disable once CheckNamespace
 namespace Minetec.SmartDataset {
     public class WrapSmartDataset : ISmartDataset, ISmartDictionary<ISmartData>, ISmartDictionaryUse<ISmartData>, ISmartClonable<ISmartDataset>, IEnumerable<ISmartData>, IStorable<string>, IWrapSmartDataset {
-        private ISmartDataset _SmartDataset = null;
+        private ISmartDataset _Instance = null;
+        private ISmartDataset _SmartDataset { get { return Load(); } set { _Instance = value; } }
+
+        /// <summary>The dataset as the members read it; a wrapper filled on first read fetches it here.</summary>
+        protected virtual ISmartDataset Load() { return _Instance; }
         /// <summary>
         /// Without an argument the wrapped dataset is null until Instance is set, and every member
         /// that delegates to it fails until then.
@@ -335,8 +339,8 @@ namespace Minetec.SmartDataset {
         /// through Changed stay on the old instance.
         /// </summary>
         public ISmartDataset Instance {
-            get { return _SmartDataset; }
-            set { _SmartDataset = value; }
+            get { return _Instance; }
+            set { _Instance = value; }
         }
 
         /// <summary>

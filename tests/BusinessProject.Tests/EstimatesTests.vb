@@ -24,7 +24,7 @@ Public Class EstimatesTests
         Sql("INSERT INTO Users (UserId, Password, Region, Country) VALUES ('T09_U', 'T09_pw', 'T09_R', 'T09_S')")
         Sql("INSERT INTO Customers (CustomerId, CompanyName, PostalCode, Phone) VALUES ('T09_C1', 'T09_Dupont', '38000', '0476000001'), ('T09_C2', 'T09_Martin', '73000', '0479000002')")
         Sql("INSERT INTO Estimates (EstimateId, Designation, CustomerId, PostalCode, Inactif, ModifiedDate) VALUES " &
-            "('T09_E1', 'T09_a', 'T09_C1', '38000', 0, NOW()), ('T09_E2', 'T09_b', 'T09_C2', '73000', 0, NOW()), ('T09_E3', 'T09_c', 'T09_C1', '38000', 1, NOW())")
+            "('T09_E1', 'T09_a', 'T09_C1', '38000', 0, NOW() - INTERVAL 1 DAY), ('T09_E2', 'T09_b', 'T09_C2', '73000', 0, NOW()), ('T09_E3', 'T09_c', 'T09_C1', '38000', 1, NOW())")
         ' The session as the login leaves it.
         BusinessHelper.IdLogin = "T09_U"
         CommandsHelper.SmartUser = CommandsHelper.SmartBusinessService.CreateInstanceOfSmartUser(CommandsHelper.SmartDatasetCollectionUsers.Get("T09_U"), False)
@@ -55,7 +55,8 @@ Public Class EstimatesTests
     Public Sub TheListShowsTheActiveEstimatesAndItsFilterNarrowsIt()
         Using form As New FormEstimates()
             form.Show()
-            Assert.Equal({"T09_E1", "T09_E2"}, ListedIds(form))
+            ' Newest change first.
+            Assert.Equal({"T09_E2", "T09_E1"}, AllListedIds(form).Where(Function(id) id.StartsWith("T09_")))
             Dim customers = Find(Of Minetec.Components.ComboBox)(form, "comboBox1")
             customers.SelectedItem = customers.Items.OfType(Of KeyText)().Single(Function(k) k.Key = "T09_C1")
             Assert.Equal({"T09_E1"}, ListedIds(form))
@@ -124,6 +125,21 @@ Public Class EstimatesTests
             Sql("DELETE FROM Estimates WHERE EstimateId = @p0", id)
             Sql("DELETE FROM Compteurs_Revision WHERE EstimateId = @p0", id)
             Sql("UPDATE Compteurs SET Valeur = @p0 WHERE Type_Compteur = 'EstimateId' AND Valeur = @p1", before, before + 1)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EditSavesTheChangeAndListsTheEstimateFirst()
+        Dim list As New FormEstimates()
+        Try
+            list.Show()
+            Dim estimates = CommandsHelper.SmartDatasetCollectionEstimates
+            estimates.SmartDatasetCurrent = estimates.Get("T09_E1")
+            Assert.Empty(WithDialog(Of FormEstimateEdit)(AddressOf CommandsHelper.EditEstimate, Sub(f) FillAndValidate(f, "T09_C2")))
+            Assert.Equal("T09_new|T09_C2|T09_Martin", Sql("SELECT CONCAT_WS('|', Designation, CustomerId, CompanyName) FROM Estimates WHERE EstimateId = 'T09_E1'"))
+            Assert.Equal({"T09_E1", "T09_E2"}, AllListedIds(list).Where(Function(id) id.StartsWith("T09_")))
+        Finally
+            list.Close()
         End Try
     End Sub
 

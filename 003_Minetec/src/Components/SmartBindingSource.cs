@@ -166,7 +166,7 @@ namespace Minetec.Components
             if (_SmartDatasetCollection != "")
             {
                 ISmartDatasetCollection collection = ServicesManager.Services.GetService<ISmartDatasetCollectionManager>().Get(_SmartDatasetCollection);
-                list = new SmartDatasetCollectionBinding2(collection, RecursiveBinding, Filter ?? "");
+                list = new SmartDatasetCollectionBinding4(collection, RecursiveBinding, Filter ?? "");
             }
             else if (_SmartBindingSourceParent != null)
             {
@@ -181,14 +181,14 @@ namespace Minetec.Components
                 if (node != null)
                     list = new SmartDatasetBinding(node, DataMemberUri, SmartDatasetBinding.BindingMode.NoStepperChildBinding, RecursiveBinding);
             }
-            else if (!(DataSource is SmartDatasetBinding || DataSource is SmartDatasetCollectionBinding2))
+            else if (!(DataSource is SmartDatasetBinding || DataSource is SmartDatasetCollectionBinding4))
                 return; // a list given by the code stays
 
             (DataSource as SmartDatasetBinding)?.Stop();
-            (DataSource as SmartDatasetCollectionBinding2)?.Stop();
+            (DataSource as SmartDatasetCollectionBinding4)?.Stop();
             DataSource = list;
             (list as SmartDatasetBinding)?.Start();
-            (list as SmartDatasetCollectionBinding2)?.Start();
+            (list as SmartDatasetCollectionBinding4)?.Start();
             ApplySort();
         }
 
@@ -216,7 +216,7 @@ namespace Minetec.Components
             {
                 _WaitTimer?.Dispose();
                 (DataSource as SmartDatasetBinding)?.Stop();
-                (DataSource as SmartDatasetCollectionBinding2)?.Stop();
+                (DataSource as SmartDatasetCollectionBinding4)?.Stop();
             }
             base.Dispose(disposing);
         }

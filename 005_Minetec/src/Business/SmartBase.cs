@@ -1,3 +1,4 @@
+using System;
 using System.Linq;
 using Minetec.Common;
 using Minetec.Common.Services;
@@ -45,12 +46,15 @@ namespace Minetec.Business
 
         public virtual void Add()
         {
+            Stamp("Created");
+            Stamp("Modified");
             Collection.Add(_SmartDataset);
             Saved();
         }
 
         public virtual void Update()
         {
+            Stamp("Modified");
             string key = Key;
             if (!string.IsNullOrEmpty(_OriginalKey) && _OriginalKey != key)
             {
@@ -65,6 +69,14 @@ namespace Minetec.Business
         public virtual void Delete() { Collection.Remove(_SmartDataset); }
 
         protected virtual void OnRenamed(string oldKey, string newKey) { }
+
+        /// <summary>Who and when (CreatedBy/CreatedDate, ModifiedBy/ModifiedDate), as the program's own copies write them.</summary>
+        private void Stamp(string change)
+        {
+            if (!_SmartDataset.Contains(change + "By")) return;
+            this[change + "By"] = ParamsStartUp.UserName;
+            Field(change + "Date").Value = DateTime.Now;
+        }
 
         private void Saved()
         {

@@ -56,6 +56,7 @@ namespace Minetec.DataLinks.UI
             {
                 RaiseListChangedEvents = true;
             }
+            ResetBindings();
 
             // Snapshot taken after the rebuild, so the delete handler sees the rows as they were
             // before a removal.

@@ -7,7 +7,7 @@ namespace Minetec.DataLinks.UI
     /// A row of SmartDatasetCollectionBinding4: empty until first read, when the binding fetches
     /// its page of rows (LazyLoad). Its edits and field changes go to the binding.
     /// </summary>
-    internal class SmartDatasetPresenter2 : SmartDatasetPresenter, ISmartDataset
+    internal class SmartDatasetPresenter2 : SmartDatasetPresenter
     {
         private readonly SmartDatasetCollectionBinding4 _Owner;
 
@@ -18,20 +18,16 @@ namespace Minetec.DataLinks.UI
             ValueChanged += owner.SmartDatasetPresenter2_ValueChanged;
         }
 
-        public override ISmartDataset Inner
+        protected override ISmartDataset Load()
         {
-            get
-            {
-                if (base.Inner == null) _Owner.LazyLoad(this);
-                return base.Inner;
-            }
-            set { base.Inner = value; }
+            if (Instance == null) _Owner.LazyLoad(this);
+            return Instance;
         }
 
-        // The field lookups of the grid and the bindings go through Inner, which fetches the row.
-        ISmartData ISmartDictionaryUse<ISmartData>.this[string name] => Inner[name];
-        bool ISmartDictionaryUse<ISmartData>.Contains(string name) => Inner.Contains(name);
-        ISmartData ISmartDataset.FindData(string uri) => Inner.FindData(uri);
-        bool ISmartDataset.TryFindData(string uri, out ISmartData smartData) => Inner.TryFindData(uri, out smartData);
+        public override ISmartDataset Inner
+        {
+            get { return Load(); }
+            set { base.Inner = value; }
+        }
     }
 }
