@@ -202,6 +202,26 @@ Public Class EstimateLinesTests
     End Sub
 
     <Fact>
+    Public Sub TheRetouchesBayLengthListShowsTheCurrentBayAndChangesIt()
+        WithEstimate(
+            Sub()
+                Dim estimate = CommandsHelper.SmartBusinessService.CreateInstanceOfSmartEstimate(CommandsHelper.SmartDatasetCollectionEstimates.Get(EstimateId), False)
+                Dim lengths = Shown(Of Echafaudage2)(
+                    Sub() CommandsHelper.NewEstimateLine(estimate, "Echafaudage.xsds", "NOMENCLATURE.xsds", "Echafaudage2"),
+                    Function(f)
+                        DirectCast(Member(f, "textBox5"), Control).Text = "20"
+                        DirectCast(Member(f, "textBox6"), Control).Text = "10"
+                        Click(f, "Button4Click")
+                        Dim combo = DirectCast(Member(f, "combo_Long_travee"), Minetec.Components.ComboBox)
+                        Dim shownKey = combo.Key
+                        combo.SelectedItem = combo.Items.OfType(Of Minetec.Common.KeyText)().Single(Function(k) k.Key = "2500")
+                        Return shownKey & "|" & CStr(DirectCast(DirectCast(Member(f, "SourceTravees"), BindingSource).Current, ISmartDataset)("Longueur").Value)
+                    End Function)
+                Assert.Equal("3000|2500", lengths)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FrmConfigOpensOnTheScaffoldDefinition()
         Dim racine = Shown(Of Frm_Config)(Sub() Call New Frm_Config().ShowDialog(), Function(f) f.SmartDatasetConfiguration?.Name & "/" & DirectCast(Member(f, "smartDataSetBindingSourceConfiguration"), Minetec.Components.SmartDataSetBindingSource).SmartDataset.Name)
         Assert.Equal("/Echafaudage", racine)

@@ -210,6 +210,17 @@ namespace Minetec.Components
                 base.Sort = _Sort;
         }
 
+        /// <summary>
+        /// Mono's bindings read their field again on a change of position only: a changed field of
+        /// the current row is shown here.
+        /// </summary>
+        protected override void OnListChanged(ListChangedEventArgs e)
+        {
+            base.OnListChanged(e);
+            if (e.ListChangedType == ListChangedType.ItemChanged && e.NewIndex == Position)
+                foreach (Binding binding in CurrencyManager.Bindings) binding.ReadValue();
+        }
+
         protected override void Dispose(bool disposing)
         {
             if (disposing)
