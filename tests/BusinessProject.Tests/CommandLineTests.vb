@@ -229,7 +229,7 @@ Public Class CommandLineTests
             End Sub
         timer.Start()
         Try
-            GetType(FormWorkSpace).Assembly.GetType("BusinessProject.Program").GetMethod("Main", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, {New String() {}})
+            RunMain()
         Catch ex As TargetInvocationException
             Console.WriteLine("Main threw: " & ex.InnerException.ToString())
         End Try

@@ -137,7 +137,7 @@ Public Class CustomersUsersTests
         Assert.NotNull(CommandsHelper.SmartDatasetCollectionUsers)
         Dim users As List(Of String) = Nothing, title As String = Nothing
         Try
-            Modal(Sub() GetType(FormWorkSpace).Assembly.GetType("BusinessProject.Program").GetMethod("Main", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, {New String() {}}),
+            Modal(Sub() RunMain(),
                   OnForm(Of FrmLogin)(Sub(f)
                                           ' Main took the test host's folder as the program's: the program's files are beside the tests.
                                           Minetec.Common.ApplicationPathHelper.Assemblies = AppDomain.CurrentDomain.BaseDirectory

@@ -13,4 +13,9 @@ Public Module TestDatabase
             End Using
         End Using
     End Function
+
+    ''' <summary>The program's start (Program.Main, which the project keeps Friend) in this process.</summary>
+    Public Sub RunMain()
+        GetType(FormWorkSpace).Assembly.GetType("BusinessProject.Program").GetMethod("Main", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).Invoke(Nothing, {New String() {}})
+    End Sub
 End Module

@@ -1,4 +1,3 @@
-using Minetec.Common;
 using Minetec.SmartDataset;
 
 namespace Minetec.DataLinks.UI
