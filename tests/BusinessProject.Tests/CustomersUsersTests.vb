@@ -130,33 +130,17 @@ Public Class CustomersUsersTests
     End Sub
 
     <Fact>
-    Public Sub StartWithAMainPresenterLogsInFirstThenOpensIt()
+    Public Sub StartWithoutAMainPresenterOpensFormWorkSpaceWithoutLogin()
         Dim service = CommandsHelper.SmartBusinessService
         Dim mainPresenter = service.GetType().GetProperty("MainPresenter")
-        mainPresenter.SetValue(service, "FormWorkSpace")
-        Assert.NotNull(CommandsHelper.SmartDatasetCollectionUsers)
-        Dim users As List(Of String) = Nothing, title As String = Nothing
+        mainPresenter.SetValue(service, "")
         Try
-            Modal(Sub() RunMain(),
-                  OnForm(Of FrmLogin)(Sub(f)
-                                          ' Main took the test host's folder as the program's: the program's files are beside the tests.
-                                          Minetec.Common.ApplicationPathHelper.Assemblies = AppDomain.CurrentDomain.BaseDirectory
-                                          users = Field(Of ComboBox)(f, "cboUser").Items.Cast(Of String)().ToList()
-                                          Field(Of Control)(f, "cboUser").Text = "T08_ADM"
-                                          Field(Of Control)(f, "txtPassword").Text = "T08_A"
-                                          Click(f, "BtnOk")
-                                      End Sub),
-                  OnForm(Of FormWorkSpace)(Sub(f)
-                                               title = f.Text
-                                               f.Close()
-                                           End Sub))
+            Modal(Sub() RunMain(), OnForm(Of FormWorkSpace)(Sub(f) f.Close()))
         Finally
-            mainPresenter.SetValue(service, "")
+            mainPresenter.SetValue(service, "FormWorkSpace")
+            ' Main took the test host's folder as the program's: the program's files are beside the tests.
             Minetec.Common.ApplicationPathHelper.Assemblies = AppDomain.CurrentDomain.BaseDirectory
         End Try
-        Assert.Contains("T08_COM", users)
-        Assert.Contains("Bienvenue Admin", title)
-        Assert.Equal("T08_ADM", CommandsHelper.SmartUser.UserId)
     End Sub
 
     <Fact>

@@ -62,6 +62,9 @@ Public Class EstimatesTests
             Assert.Equal({"T09_E1"}, ListedIds(form))
             Find(Of CheckBox)(form, "checkBox1").Checked = True
             Assert.Equal({"T09_E1", "T09_E3"}, ListedIds(form))
+            ' Emptying the box lets every customer through again.
+            customers.Text = ""
+            Assert.Equal({"T09_E1", "T09_E2", "T09_E3"}, ListedIds(form))
         End Using
     End Sub
 

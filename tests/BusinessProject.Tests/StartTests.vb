@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Reflection
 Imports MySqlConnector
 
-''' <summary>The program's start: Program.Main opens FormWorkSpace, whose estimates list shows the database's estimates.</summary>
+''' <summary>The program's start: Program.Main asks for the user (FrmLogin), then opens FormWorkSpace, whose estimates list shows the database's active estimates.</summary>
 Public Class StartTests
     Private Const TestId As String = "TEST-START-1"
 
@@ -12,18 +12,22 @@ Public Class StartTests
     ' this process: the start runs in a child process whose executable is this assembly (Main below).
     <Fact>
     Public Sub StartShowsTheDatabaseEstimatesInFormWorkSpace()
-        Sql("DELETE FROM Estimates WHERE EstimateId = @p0", TestId)
-        Sql("INSERT INTO Estimates (EstimateId, Designation, Inactif) VALUES (@p0, 'Test du démarrage', 0)", TestId)
+        Sql("DELETE FROM Estimates WHERE EstimateId IN (@p0, @p1)", TestId, TestId & "I")
+        Sql("INSERT INTO Estimates (EstimateId, Designation, Inactif) VALUES (@p0, 'Test du démarrage', 0), (@p1, 'Inactive', 1)", TestId, TestId & "I")
         Try
             Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BusinessProject.Tests.exe")
             Using p = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(exe)})
                 If Not p.WaitForExit(120000) Then p.Kill()
                 Dim out = p.StandardOutput.ReadToEnd()
-                Assert.True(out.Split({vbCr, vbLf}, StringSplitOptions.None).Any(Function(l) l.StartsWith("Estimates: ") AndAlso l.Split(" "c).Contains(TestId)), out)
+                Dim listed = out.Split({vbCr, vbLf}, StringSplitOptions.None).Single(Function(l) l.StartsWith("Estimates: ")).Split(" "c)
+                Assert.Contains(TestId, listed)
+                Assert.DoesNotContain(TestId & "I", listed)
+                Assert.Contains("Users: ADMIN", out)
+                Assert.Contains("Bienvenue ADMIN", out)
                 Assert.DoesNotContain("Other form", out)
             End Using
         Finally
-            Sql("DELETE FROM Estimates WHERE EstimateId = @p0", TestId)
+            Sql("DELETE FROM Estimates WHERE EstimateId IN (@p0, @p1)", TestId, TestId & "I")
         End Try
     End Sub
 
@@ -45,8 +49,8 @@ Public Class StartTests
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) If(TypeOf x Is DataGridView, {DirectCast(x, DataGridView)}, Grids(x)))
     End Function
 
-    ''' <summary>The child process: starts the program through Program.Main; from within its modal loop prints the
-    ''' estimate ids of FormEstimates' grid and any other form (e.g. an error box), then closes the forms.</summary>
+    ''' <summary>The child process: starts the program through Program.Main; from within its modal loops logs in as ADMIN,
+    ''' prints the estimate ids of FormEstimates' grid and any other form (e.g. an error box), then closes the forms.</summary>
     <STAThread>
     Public Shared Sub Main()
         ' Another test class's child process: BP_TEST_CHILD names the class, whose Shared Sub Child runs instead.
@@ -60,18 +64,28 @@ Public Class StartTests
         AddHandler timer.Tick,
             Sub()
                 ticks += 1
+                Dim login = Application.OpenForms.OfType(Of FrmLogin)().FirstOrDefault()
+                If login IsNot Nothing AndAlso login.DialogResult <> DialogResult.OK Then
+                    Dim user = DirectCast(login.Controls.Find("cboUser", True).Single(), ComboBox)
+                    Console.WriteLine("Users: " & String.Join(" ", user.Items.Cast(Of String)()))
+                    user.Text = "ADMIN"
+                    login.Controls.Find("txtPassword", True).Single().Text = "admin"
+                    DirectCast(login.Controls.Find("BtnOk", True).Single(), Button).PerformClick()
+                    Return
+                End If
                 Dim ws = Application.OpenForms.OfType(Of FormWorkSpace)().FirstOrDefault()
                 Dim est = If(ws Is Nothing, Nothing, ws.MdiChildren.OfType(Of FormEstimates)().FirstOrDefault())
                 If est IsNot Nothing AndAlso Not shown AndAlso ticks >= 4 Then
                     shown = True
+                    Console.WriteLine("Title: " & ws.Text)
                     Console.WriteLine("Estimates: " & String.Join(" ", From g In Grids(est), r In g.Rows.Cast(Of DataGridViewRow)(), c In r.Cells.Cast(Of DataGridViewCell)()
                                                                        Where c.OwningColumn.DataPropertyName = "EstimateId" Select CStr(c.Value)))
-                ElseIf ticks < 20 AndAlso Not shown AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(f) TypeOf f IsNot FormWorkSpace AndAlso TypeOf f IsNot FormEstimates) Then
+                ElseIf ticks < 20 AndAlso Not shown AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(f) TypeOf f IsNot FormWorkSpace AndAlso TypeOf f IsNot FormEstimates AndAlso TypeOf f IsNot FrmLogin) Then
                     Return
                 End If
                 Dim last = Application.OpenForms.Cast(Of Form)().LastOrDefault()
                 If last Is Nothing Then Return
-                If TypeOf last IsNot FormWorkSpace AndAlso TypeOf last IsNot FormEstimates Then
+                If TypeOf last IsNot FormWorkSpace AndAlso TypeOf last IsNot FormEstimates AndAlso TypeOf last IsNot FrmLogin Then
                     ' Mono's message box keeps its text in a private field.
                     Console.WriteLine("Other form " & last.GetType().Name & " '" & last.Text & "': " & CStr(last.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(last)))
                 End If

@@ -38,7 +38,7 @@ namespace Minetec.Components
     /// Combo box of KeyText items. Key is the key of the chosen item: setting it to a new value
     /// fills the list from the SmartData behind the "Key" data binding (as ComboBoxLookUp does:
     /// the current row of a SmartBindingSource, or the field a SmartBindings binding applied)
-    /// and selects the item; choosing an item writes its key back through that binding.
+    /// and selects the item; choosing an item, or emptying the box, writes its key back through that binding.
     /// </summary>
     public class ComboBox : MinetecComboBox, IComponentBindable
     {
@@ -83,11 +83,21 @@ namespace Minetec.Components
         protected override void OnSelectedIndexChanged(System.EventArgs e)
         {
             base.OnSelectedIndexChanged(e);
-            if (!_settingKey && SelectedItem is KeyText kt && kt.Key != _key)
-            {
-                _key = kt.Key;
-                DataBindings["Key"]?.WriteValue();
-            }
+            if (SelectedItem is KeyText kt) WriteKey(kt.Key);
+        }
+
+        // Emptying the box chooses no item: its key is empty.
+        protected override void OnTextChanged(System.EventArgs e)
+        {
+            base.OnTextChanged(e);
+            if (Text.Length == 0) WriteKey("");
+        }
+
+        private void WriteKey(string key)
+        {
+            if (_settingKey || key == _key) return;
+            _key = key;
+            DataBindings["Key"]?.WriteValue();
         }
     }
 

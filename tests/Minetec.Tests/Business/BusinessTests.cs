@@ -107,7 +107,7 @@ namespace Minetec.Tests.Business
         {
             string file = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../001_BusinessProject/src/SmartBusiness.xml"));
             ISmartBusinessService business = CreateService(file);
-            Assert.Equal("", business.MainPresenter);
+            Assert.Equal("FormWorkSpace", business.MainPresenter);
             Assert.Equal("FormCustomerSearch", business.SmartCollectionPresenters["Customers"].SearchPresenter);
             Assert.Equal("FormEstimateEdit", business.SmartCollectionPresenters["Estimates"].EditPresenter);
             ISmartConfigurationDetail detail = business.SmartConfigurations["EstimatesLines"].SmartConfigurationDetails.Values.Single();
