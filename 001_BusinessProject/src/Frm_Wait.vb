@@ -15,4 +15,12 @@ Partial Public Class Frm_Wait
         Me.Refresh()
     End Sub
 
+    ''' <summary>
+    ''' Mono ignores the closing of a window while another, modal, window is active (the caller is
+    ''' shown with ShowDialog): the window is released, which takes it off the screen.
+    ''' </summary>
+    Public Shadows Sub Close()
+        Me.Dispose()
+    End Sub
+
 End Class
