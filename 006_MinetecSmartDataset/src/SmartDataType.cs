@@ -24,12 +24,12 @@ namespace Minetec.SmartDataset
             Name = name;
             _sdType = sdType;
             MaxLength = maxLength;
-            Default = SmartDataHelper.GetDefaultValue(sdType);
+            _Default = SmartDataHelper.GetDefaultValue(sdType);
         }
 
         public string Name { get; set; }
 
-        /// <summary>A new kind converts the default, or takes the kind's own default.</summary>
+        /// <summary>A new kind converts a given default, or takes the kind's own default.</summary>
         public SDType sdType
         {
             get { return _sdType; }
@@ -37,11 +37,28 @@ namespace Minetec.SmartDataset
             {
                 if (_sdType == value) return;
                 _sdType = value;
-                Default = SmartDataHelper.ConvertTosdTypeValue(value, Default) ?? SmartDataHelper.GetDefaultValue(value);
+                object given = _KindsDefault ? null : SmartDataHelper.ConvertTosdTypeValue(value, _Default);
+                _KindsDefault = given == null;
+                _Default = given ?? SmartDataHelper.GetDefaultValue(value);
             }
         }
 
-        public object Default { get; set; }
+        private object _Default;
+        private bool _KindsDefault = true;
+
+        /// <summary>
+        /// The given default, or the kind's own; a date's own is taken at each read: the time at which a row is made. The
+        /// value just read, set back (as the schema readers convert it), stays the kind's own.
+        /// </summary>
+        public object Default
+        {
+            get { return _KindsDefault && _sdType == SDType.sdDateTime ? (_Default = SmartDataHelper.GetDefaultValue(_sdType)) : _Default; }
+            set
+            {
+                _KindsDefault = _KindsDefault && object.Equals(value, _Default);
+                _Default = value;
+            }
+        }
         public int MinLength { get; set; } = -1;
         public int MaxLength { get; set; }
         public double MinInclusive { get; set; } = double.MinValue;
@@ -109,7 +126,8 @@ namespace Minetec.SmartDataset
             if (Name != dataType.Name || sdType != dataType.sdType || MinLength != dataType.MinLength || MaxLength != dataType.MaxLength
                 || MinInclusive != dataType.MinInclusive || MaxInclusive != dataType.MaxInclusive || Pattern != dataType.Pattern
                 || MinOccurs != dataType.MinOccurs || MaxOccurs != dataType.MaxOccurs || Summary != dataType.Summary
-                || ForceExecutionRule != dataType.ForceExecutionRule || !object.Equals(Default, dataType.Default)
+                || ForceExecutionRule != dataType.ForceExecutionRule
+                || !(object.Equals(Default, dataType.Default) || _KindsDefault && (dataType as SmartDataType)?._KindsDefault == true)
                 || !SmartKeyHelper.Equals(SmartKeys, dataType.SmartKeys))
                 return false;
             return withoutRules || (SmartDataHelper.SnippetEquals(DefinedRule, dataType.DefinedRule) && SmartDataHelper.SnippetEquals(ChangedRule, dataType.ChangedRule)

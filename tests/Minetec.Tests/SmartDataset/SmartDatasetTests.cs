@@ -53,6 +53,18 @@ namespace Minetec.Tests.SmartDataset
         }
 
         [Fact]
+        public void ANewRowsDateIsTheTimeItIsMade()
+        {
+            string content = File.ReadAllText(OrdersFile).Replace("<xsd:element name=\"Label\" type=\"xsd:string\" minOccurs=\"0\" />",
+                "<xsd:element name=\"Label\" type=\"xsd:string\" minOccurs=\"0\" /><xsd:element name=\"Made\" type=\"xsd:dateTime\" minOccurs=\"0\" />");
+            ISmartDataset order = SmartDatasetXmlSerializer.DeserializeFromString(content);
+            var first = (DateTime)order.Childs.Add("Line")["Made"].Value;
+            System.Threading.Thread.Sleep(50);
+            var second = (DateTime)order.Childs.Add("Line")["Made"].Value;
+            Assert.True(second >= first.AddMilliseconds(50), first.ToString("O") + " " + second.ToString("O"));
+        }
+
+        [Fact]
         public void SchemaRulesAreCompiledAndRunWhenTheirFieldChanges()
         {
             ISmartDataset order = LoadOrders();
