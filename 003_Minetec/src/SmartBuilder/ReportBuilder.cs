@@ -53,8 +53,10 @@ namespace Minetec.SmartBuilder.UI
                     xslt.Transform(data, null, stream);
                 package.CreateRelationship(part.Uri, TargetMode.Internal, OfficeDocumentRel);
             }
+            // The system's opener: Mono's shell start of a document fails, so on Unix xdg-open is started as a program.
             if (OpenReportAfterGenerate)
-                Process.Start(file);
+                Process.Start(Environment.OSVersion.Platform == PlatformID.Unix
+                    ? new ProcessStartInfo("xdg-open", "\"" + file + "\"") { UseShellExecute = false } : new ProcessStartInfo(file));
             return file;
         }
     }
