@@ -198,7 +198,7 @@ Partial Public Class Echafaudage2
     ''' The scaffold seen from the front, as its 3D data describe it: the façade's shapes (Facade.ChaineFacade, or the
     ''' shapes of its type when the wall is hidden) and the selected bay and level bands, each a "shp$X1$Y1..$X4$Y4$TX1..
     ''' $TY4$Z1$Z2$R$G$B" piece drawn as its bottom edge X1-X2 at height Z1 and top edge TX1-TX2 at Z2; then the cells
-    ''' (MAILLE) as outlines, from their coordinates (a tenth of the shapes' units).
+    ''' (MAILLE) as outlines, each from its X (its left side) over its length (coordinates a tenth of the shapes' units).
     ''' </summary>
     Public Shared Function DessinerPlan(ByVal definition As ISmartDataset, ByVal largeur As Integer, ByVal hauteur As Integer) As Bitmap
         Dim e As New Echafaudage(definition)
@@ -222,9 +222,9 @@ Partial Public Class Echafaudage2
             For Each nv In tv.NIVEAUX.GetChilds(Of NIVEAU)()
                 Dim m = nv.MAILLES.MAILLE
                 If String.IsNullOrEmpty(m.Nom_Fichier_Image) Then Continue For
-                Dim x As Single = m.CoordonneeX * 10, l As Single = m.Longueur_Maille * e.Echelle * 5, z As Single = m.CoordonneeZ * 10
+                Dim x As Single = m.CoordonneeX * 10, l As Single = m.Longueur_Maille * e.Echelle * 10, z As Single = m.CoordonneeZ * 10
                 Dim haut As Single = If(nv.Numero_Niveau = 1, d.DecalageZ * 10, z + hNiveau)
-                formes.Add(Tuple.Create({New PointF(x - l, z), New PointF(x + l, z), New PointF(x + l, haut), New PointF(x - l, haut)}, Color.Black, False))
+                formes.Add(Tuple.Create({New PointF(x, z), New PointF(x + l, z), New PointF(x + l, haut), New PointF(x, haut)}, Color.Black, False))
             Next
         Next
         Dim bmp As New Bitmap(largeur, hauteur)
