@@ -1,5 +1,6 @@
 using System;
 using System.Linq;
+using System.Xml.Linq;
 using Minetec.Common;
 using Minetec.Common.Services;
 using Minetec.SmartDataset;
@@ -101,6 +102,27 @@ namespace Minetec.Business
             return lines.Schema.GetHeader().Name + "." + Collection.PrimaryKeyName + " = " + key.DoubleQuotes();
         }
 
+        public override void Add()
+        {
+            Reckon();
+            base.Add();
+        }
+
+        public override void Update()
+        {
+            Reckon();
+            base.Update();
+        }
+
+        /// <summary>SubTotal (Montant HT) is the sum of its lines' Price; Total (Montant TTC) = SubTotal + Taxe + Freight.</summary>
+        private void Reckon()
+        {
+            ISmartDatasetCollection lines = GetCollection(_LinesCollectionName);
+            double subTotal = lines.Select(LinesFilter(lines, Key)).Sum(line => line["Price"].Value.ValDouble());
+            Field("SubTotal").Value = subTotal;
+            Field("Total").Value = subTotal + Field("Taxe").Value.ValDouble() + Field("Freight").Value.ValDouble();
+        }
+
         protected override void OnRenamed(string oldKey, string newKey)
         {
             ISmartDatasetCollection lines = GetCollection(_LinesCollectionName);
@@ -123,12 +145,17 @@ namespace Minetec.Business
     internal abstract class SmartLine : SmartBase, ISmartLine
     {
         private readonly string _ParentKeyName;
+        private readonly string _DocumentCollectionName;
 
-        protected SmartLine(string collectionName, string parentKeyName, ISmartDataset smartDataset, bool isNew)
+        protected SmartLine(string collectionName, string documentCollectionName, string parentKeyName, ISmartDataset smartDataset, bool isNew)
             : base(collectionName, smartDataset, isNew)
         {
+            _DocumentCollectionName = documentCollectionName;
             _ParentKeyName = parentKeyName;
         }
+
+        /// <summary>The business object of the line's estimate or order over its stored row.</summary>
+        protected abstract SmartDocument Document(ISmartDataset document);
 
         protected string ParentId { get { return this[_ParentKeyName]; } set { this[_ParentKeyName] = value; } }
 
@@ -151,7 +178,51 @@ namespace Minetec.Business
         {
             if (IsNew || string.IsNullOrEmpty(Guid))
                 this["Guid"] = System.Guid.NewGuid().ToString();
+            SetPrice();
             base.Add();
+            DocumentChanged();
+        }
+
+        public override void Update()
+        {
+            SetPrice();
+            base.Update();
+            DocumentChanged();
+        }
+
+        public override void Delete()
+        {
+            base.Delete();
+            DocumentChanged();
+        }
+
+        /// <summary>
+        /// Price is the net total of the technical data (its LIGNES' Total_Prix_Net summed, as the
+        /// reports sum it), for a Quantity of 1 at that UnitPrice.
+        /// </summary>
+        private void SetPrice()
+        {
+            double net = string.IsNullOrEmpty(TechnicalData) ? 0 : XDocument.Parse(TechnicalData).Descendants("LIGNES").Elements("Total_Prix_Net")
+                .Where(total => total.Value != "").Sum(total => (double)total);
+            Field("Quantity").ToInteger = 1;
+            Field("UnitPrice").Value = net;
+            Field("Price").Value = net;
+        }
+
+        /// <summary>
+        /// The line's estimate or order reckons its amounts again; the current row of its
+        /// collection, when it is that one, takes them too (the forms show that row).
+        /// </summary>
+        private void DocumentChanged()
+        {
+            ISmartDatasetCollection documents = GetCollection(_DocumentCollectionName);
+            ISmartDataset document = documents.Get(ParentId);
+            if (document == null) return;
+            Document(document).Update();
+            ISmartDataset current = documents.SmartDatasetCurrent;
+            if (current != null && current[documents.PrimaryKeyName].ToString == ParentId)
+                foreach (string amount in new[] { "SubTotal", "Total" })
+                    current[amount].Value = document[amount].Value;
         }
     }
 
@@ -169,13 +240,15 @@ namespace Minetec.Business
 
     internal class SmartEstimateLine : SmartLine, ISmartEstimateLine
     {
-        public SmartEstimateLine(ISmartDataset smartDataset, bool isNew) : base("EstimatesLines", "EstimateId", smartDataset, isNew) { }
+        public SmartEstimateLine(ISmartDataset smartDataset, bool isNew) : base("EstimatesLines", "Estimates", "EstimateId", smartDataset, isNew) { }
+        protected override SmartDocument Document(ISmartDataset document) { return new SmartEstimate(document, false); }
         public string EstimateId { get { return ParentId; } set { ParentId = value; } }
     }
 
     internal class SmartOrderLine : SmartLine, ISmartOrderLine
     {
-        public SmartOrderLine(ISmartDataset smartDataset, bool isNew) : base("OrdersLines", "OrderId", smartDataset, isNew) { }
+        public SmartOrderLine(ISmartDataset smartDataset, bool isNew) : base("OrdersLines", "Orders", "OrderId", smartDataset, isNew) { }
+        protected override SmartDocument Document(ISmartDataset document) { return new SmartOrder(document, false); }
         public string OrderId { get { return ParentId; } set { ParentId = value; } }
     }
 

@@ -28,8 +28,8 @@ namespace Minetec.Tests.Business
             RuntimeHelpers.RunClassConstructor(typeof(DataLinksTests).TypeHandle);
             string file = Path.Combine(Path.GetTempPath(), "BusinessTests_Collections.xml");
             new XElement("SmartDatasetCollections",
-                TableCollection("Estimates", "EstimateId", "TBIZ_Estimates", "EstimateId", "Designation"),
-                TableCollection("EstimatesLines", "Guid", "TBIZ_EstimatesLines", "Guid", "EstimateId", "Line", "ConfigurationData")).Save(file);
+                TableCollection("Estimates", "EstimateId", "TBIZ_Estimates", "EstimateId", "Designation", "SubTotal", "Taxe", "Freight", "Total"),
+                TableCollection("EstimatesLines", "Guid", "TBIZ_EstimatesLines", "Guid", "EstimateId", "Line", "ConfigurationData", "TechnicalData", "Quantity", "UnitPrice", "Price")).Save(file);
             ServicesManager.Services.GetService<ISmartDatasetCollectionManager>().Load(file);
         }
 
@@ -39,13 +39,18 @@ namespace Minetec.Tests.Business
                 + "<xsd:element name=\"Document\"><xsd:complexType><xsd:sequence><xsd:element ref=\"Data\" minOccurs=\"1\" maxOccurs=\"1\" /></xsd:sequence></xsd:complexType></xsd:element>"
                 + "<xsd:element name=\"Data\"><xsd:complexType><xsd:sequence><xsd:element ref=\"" + name + "\" minOccurs=\"1\" maxOccurs=\"1\" /></xsd:sequence></xsd:complexType></xsd:element>"
                 + "<xsd:element name=\"" + name + "\"><xsd:complexType><xsd:sequence>"
-                + string.Concat(fields.Select(f => "<xsd:element name=\"" + f + "\" type=\"xsd:" + (f == "Line" ? "integer" : "string") + "\" minOccurs=\"0\" />"))
+                + string.Concat(fields.Select(f => "<xsd:element name=\"" + f + "\" type=\"xsd:" + XsdType(f) + "\" minOccurs=\"0\" />"))
                 + "</xsd:sequence></xsd:complexType></xsd:element></xsd:schema>";
             return new XElement("SmartDatasetCollection", new XAttribute("Name", name),
                 new XElement("SmartSchema", new XAttribute("SmartSchemaName", "BIZ_" + name), new XCData(xsd)),
                 new XElement("SmartDatasetCollectionProvider", new XAttribute("ImplementationType", "Minetec.SmartDatasetCollection.SmartDatasetCollectionProviderTable"),
                     new XAttribute("DataKeyName", key), new XAttribute("DataAccessName", "System"), new XAttribute("TableName", table),
                     new XElement("TranslatedColumms", fields.Select(f => new XElement("TranslatedColumm", new XAttribute("Name", f), new XAttribute("FieldName", f))))));
+        }
+
+        private static string XsdType(string field)
+        {
+            return field == "Line" || field == "Quantity" ? "integer" : new[] { "SubTotal", "Taxe", "Freight", "Total", "UnitPrice", "Price" }.Contains(field) ? "double" : "string";
         }
 
         private static IDataAccess Db { get { return ServicesManager.Services.GetService<IDataAccessManager>().GetDataAccess("System"); } }
@@ -58,22 +63,33 @@ namespace Minetec.Tests.Business
             return (ISmartBusinessService)service;
         }
 
-        [Fact]
-        public void EstimateLinesAreNumberedAndFollowTheirEstimate()
+        private static ISmartDatasetCollection Collection(string name)
+        {
+            return ServicesManager.Services.GetService<ISmartDatasetCollectionManager>().Get(name);
+        }
+
+        /// <summary>Fresh tables and a new estimate, as FormEstimateEdit adds it on a row that knows its key.</summary>
+        private static ISmartBusinessService NewEstimate(string estimateId)
         {
             foreach (string sql in new[] {
                 "DROP TABLE IF EXISTS [TBIZ_Estimates], [TBIZ_EstimatesLines]",
-                "CREATE TABLE [TBIZ_Estimates] ([EstimateId] VARCHAR(20) PRIMARY KEY, [Designation] VARCHAR(50))",
-                "CREATE TABLE [TBIZ_EstimatesLines] ([Guid] VARCHAR(40) PRIMARY KEY, [EstimateId] VARCHAR(20), [Line] INT, [ConfigurationData] LONGTEXT)" })
+                "CREATE TABLE [TBIZ_Estimates] ([EstimateId] VARCHAR(20) PRIMARY KEY, [Designation] VARCHAR(50), [SubTotal] DOUBLE, [Taxe] DOUBLE, [Freight] DOUBLE, [Total] DOUBLE)",
+                "CREATE TABLE [TBIZ_EstimatesLines] ([Guid] VARCHAR(40) PRIMARY KEY, [EstimateId] VARCHAR(20), [Line] INT, [ConfigurationData] LONGTEXT, [TechnicalData] LONGTEXT, [Quantity] INT, [UnitPrice] DOUBLE, [Price] DOUBLE)" })
                 Db.Execute(sql);
             ISmartBusinessService business = CreateService("NoSuchFile");
-            var manager = ServicesManager.Services.GetService<ISmartDatasetCollectionManager>();
-            ISmartDatasetCollection estimates = manager.Get("Estimates"), lines = manager.Get("EstimatesLines");
-
-            // As FormEstimateEdit and CommandsHelper.NewEstimateLine do, on rows that know their key.
-            ISmartDataset estimate = estimates.CreateNormalized();
-            estimate["EstimateId"].Value = "B1";
+            ISmartDataset estimate = Collection("Estimates").CreateNormalized();
+            estimate["EstimateId"].Value = estimateId;
             business.CreateInstanceOfSmartEstimate(estimate, true).Add();
+            return business;
+        }
+
+        [Fact]
+        public void EstimateLinesAreNumberedAndFollowTheirEstimate()
+        {
+            ISmartBusinessService business = NewEstimate("B1");
+            ISmartDatasetCollection estimates = Collection("Estimates"), lines = Collection("EstimatesLines");
+
+            // As CommandsHelper.NewEstimateLine does, on rows that know their key.
             for (int i = 0; i < 2; i++)
             {
                 ISmartEstimateLine line = business.CreateInstanceOfSmartEstimateLine(lines.CreateNormalized(), true);
@@ -100,6 +116,37 @@ namespace Minetec.Tests.Business
             business.CreateInstanceOfSmartEstimate(estimates.Get("B2"), false).Delete();
             Assert.Empty(estimates);
             Assert.Equal(0, Convert.ToInt32(Db.ExecuteScalar("SELECT COUNT(*) FROM [TBIZ_EstimatesLines]")));
+        }
+
+        /// <summary>A line's Price is its bill of materials' net total; the estimate's SubTotal their sum, Total with Taxe and Freight.</summary>
+        [Fact]
+        public void EstimateAmountsFollowItsLines()
+        {
+            ISmartBusinessService business = NewEstimate("B3");
+            ISmartDatasetCollection estimates = Collection("Estimates"), lines = Collection("EstimatesLines");
+            estimates.SmartDatasetCurrent = estimates.Get("B3");
+            foreach (string net in new[] { "887.4", "100" })
+            {
+                ISmartEstimateLine line = business.CreateInstanceOfSmartEstimateLine(lines.CreateNormalized(), true);
+                line.EstimateId = "B3";
+                line.TechnicalData = "<Document><Data><Liste_Nomenclature><LIGNES><Total_Prix_Net>" + net + "</Total_Prix_Net></LIGNES></Liste_Nomenclature></Data></Document>";
+                line.Add();
+            }
+            ISmartDataset first = lines.Select("EstimatesLines.EstimateId = \"B3\"").Single(l => l["Price"].ToDouble == 887.4);
+            Assert.Equal(new[] { 1.0, 887.4 }, new[] { first["Quantity"].ToDouble, first["UnitPrice"].ToDouble });
+            // The current row (the one FormEstimateEdit shows) takes the amounts as the stored row does.
+            Assert.Equal(987.4, estimates.SmartDatasetCurrent["SubTotal"].ToDouble, 6);
+
+            ISmartDataset stored = estimates.Get("B3");
+            stored["Taxe"].Value = 10.0;
+            stored["Freight"].Value = 2.6;
+            business.CreateInstanceOfSmartEstimate(stored, false).Update();
+            Assert.Equal(1000.0, estimates.Get("B3")["Total"].ToDouble, 6);
+
+            business.CreateInstanceOfSmartEstimateLine(first, false).Delete();
+            Assert.Equal(100.0, estimates.Get("B3")["SubTotal"].ToDouble, 6);
+            Assert.Equal(112.6, estimates.Get("B3")["Total"].ToDouble, 6);
+            business.CreateInstanceOfSmartEstimate(estimates.Get("B3"), false).Delete();
         }
 
         [Fact]
