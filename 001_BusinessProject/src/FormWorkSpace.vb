@@ -457,7 +457,7 @@ Partial Public Class FormWorkSpace
                     Sdt_EstimateLineNew("CreatedBy").Value = ParamsStartUp.UserName
                     Sdt_EstimateLineNew("ModifiedBy").Value = ParamsStartUp.UserName
                     Sdt_EstimateLineNew("Guid").Value = Guid.NewGuid.ToString
-                    Sdc_EstimateLine.Add(Sdt_EstimateLineNew)
+                    CommandsHelper.SmartBusinessService.CreateInstanceOfSmartEstimateLine(Sdt_EstimateLineNew, True).Add()
 
                     Sdc_EstimateLine.SmartDatasetCurrent = Sdc_EstimateLine.[Get](Sdt_EstimateLineNew.PrimaryKey.Value)
 
