@@ -197,13 +197,13 @@ namespace Minetec.Business
         }
 
         /// <summary>
-        /// Price is the net total of the technical data (its LIGNES' Total_Prix_Net summed, as the
-        /// reports sum it), for a Quantity of 1 at that UnitPrice.
+        /// Price is the net total of the technical data (its LIGNES' Total_Prix_Net summed, to the
+        /// cent, as the reports sum it), for a Quantity of 1 at that UnitPrice.
         /// </summary>
         private void SetPrice()
         {
-            double net = string.IsNullOrEmpty(TechnicalData) ? 0 : XDocument.Parse(TechnicalData).Descendants("LIGNES").Elements("Total_Prix_Net")
-                .Where(total => total.Value != "").Sum(total => (double)total);
+            double net = string.IsNullOrEmpty(TechnicalData) ? 0 : Math.Round(XDocument.Parse(TechnicalData).Descendants("LIGNES").Elements("Total_Prix_Net")
+                .Where(total => total.Value != "").Sum(total => (double)total), 2);
             Field("Quantity").ToInteger = 1;
             Field("UnitPrice").Value = net;
             Field("Price").Value = net;
