@@ -161,10 +161,22 @@ Public Class EstimatesTests
         Sql("INSERT INTO EstimatesLines (Guid, EstimateId, Line, Designation) VALUES ('T09_G1', 'T09_R1_1', 1, 'T09_line')")
         Sql("INSERT INTO Compteurs_Revision (EstimateId, Revision) VALUES ('T09_R1', 1)")
         ParamsStartUp.UserName = "T09_U"
-        Using workspace As New FormWorkSpace()
+        ' As the program shows FormWorkSpace (ShowDialog), under a window manager: the wait window is gone when the work ends.
+        Using workspace As New FormWorkSpace(), wm = Process.Start(New ProcessStartInfo("openbox", "--sm-disable") With {.UseShellExecute = False}), timer As New Timer With {.Interval = 2000}
             Dim estimates = CommandsHelper.SmartDatasetCollectionEstimates
-            estimates.SmartDatasetCurrent = estimates.Get("T09_R1_1")
-            GetType(FormWorkSpace).GetMethod("RibbonGroupBtnEstimateDuplicClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(workspace, {Nothing, EventArgs.Empty})
+            Dim waiting = -1
+            AddHandler timer.Tick, Sub()
+                                       timer.Stop()
+                                       estimates.SmartDatasetCurrent = estimates.Get("T09_R1_1")
+                                       GetType(FormWorkSpace).GetMethod("RibbonGroupBtnEstimateDuplicClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(workspace, {Nothing, EventArgs.Empty})
+                                       Application.DoEvents()
+                                       waiting = Application.OpenForms.OfType(Of Frm_Wait)().Count()
+                                       workspace.Close()
+                                   End Sub
+            timer.Start()
+            workspace.ShowDialog()
+            wm.Kill()
+            Assert.Equal(0, waiting)
             Assert.Equal(2, CInt(Sql("SELECT Revision FROM Compteurs_Revision WHERE EstimateId = 'T09_R1'")))
             Assert.Equal("T09_rev|T09_C1|T09_U", Sql("SELECT CONCAT_WS('|', Designation, CustomerId, CreatedBy) FROM Estimates WHERE EstimateId = 'T09_R1_2'"))
             Assert.Equal("T09_R1_2", CStr(estimates.SmartDatasetCurrent("EstimateId").Value))
