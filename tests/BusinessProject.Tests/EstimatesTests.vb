@@ -147,6 +147,15 @@ Public Class EstimatesTests
     End Sub
 
     <Fact>
+    Public Sub CancelledEditKeepsTheCreatedDate()
+        Sql("UPDATE Estimates SET CreatedDate = '2020-01-02 03:04:05' WHERE EstimateId = 'T09_E1'")
+        Dim estimates = CommandsHelper.SmartDatasetCollectionEstimates
+        estimates.SmartDatasetCurrent = estimates.Get("T09_E1")
+        WithDialog(Of FormEstimateEdit)(AddressOf CommandsHelper.EditEstimate, Sub(f) Find(Of Button)(f, "BtnCancel").PerformClick())
+        Assert.Equal(#1/2/2020 3:04:05 AM#, estimates.SmartDatasetCurrent("CreatedDate").Value)
+    End Sub
+
+    <Fact>
     Public Sub OkIsRefusedWithoutACustomer()
         Dim before = Counter()
         CommandsHelper.SmartDatasetCollectionCustomers.SmartDatasetCurrent = Nothing

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Globalization;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using Minetec.SmartDataset;
@@ -45,7 +46,10 @@ namespace Minetec.Components
             if (old != null) control.DataBindings.Remove(old);
             var binding = new Binding(smartBinding.PropertyName, smartData, string.IsNullOrEmpty(smartBinding.DataMember) ? "Value" : smartBinding.DataMember,
                 smartBinding.FormattingEnabled, (DataSourceUpdateMode)smartBinding.DataSourceUpdateMode, smartBinding.NullValue, smartBinding.FormatString ?? "", smartBinding.FormatInfo);
-            binding.Parse += (sender, e) => e.Value = SmartDataHelper.ConvertTosdTypeValue(smartData.DataType.sdType, e.Value);
+            // A date reads back from the text it is shown as (ConvertTosdTypeValue reads XML dates only).
+            binding.Parse += (sender, e) => e.Value = smartData.DataType.sdType == SDType.sdDateTime && e.Value is string text
+                && DateTime.TryParse(text, binding.FormatInfo ?? CultureInfo.CurrentCulture, DateTimeStyles.None, out DateTime date)
+                ? date : SmartDataHelper.ConvertTosdTypeValue(smartData.DataType.sdType, e.Value);
             control.DataBindings.Add(binding);
             return () => control.DataBindings.Remove(binding);
         }
