@@ -68,6 +68,20 @@ Public Class EstimatesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheCustomerFilterOffersACustomerMadeAfterTheListOpened()
+        Using form As New FormEstimates()
+            form.Show()
+            Sql("INSERT INTO Customers (CustomerId, CompanyName, PostalCode) VALUES ('T09_C3', 'T09_Bernard', '69000')")
+            Sql("INSERT INTO Estimates (EstimateId, Designation, CustomerId, PostalCode, Inactif) VALUES ('T09_E4', 'T09_d', 'T09_C3', '69000', 0)")
+            Dim customers = Find(Of Minetec.Components.ComboBox)(form, "comboBox1")
+            customers.DroppedDown = True
+            customers.SelectedItem = customers.Items.OfType(Of KeyText)().Single(Function(k) k.Key = "T09_C3")
+            customers.DroppedDown = False
+            Assert.Equal({"T09_E4"}, ListedIds(form))
+        End Using
+    End Sub
+
     Private Shared Function Counter() As Integer
         Return CInt(Sql("SELECT Valeur FROM Compteurs WHERE Type_Compteur = 'EstimateId'"))
     End Function

@@ -58,14 +58,26 @@ namespace Minetec.Components
             {
                 _key = value ?? "";
                 if (Site?.DesignMode == true || (SelectedItem as KeyText)?.Key == _key) return;
-                _settingKey = true;
-                try
-                {
-                    FillItems();
-                    SelectedItem = Items.OfType<KeyText>().FirstOrDefault(kt => kt.Key == _key);
-                }
-                finally { _settingKey = false; }
+                ShowKey();
             }
+        }
+
+        private void ShowKey()
+        {
+            _settingKey = true;
+            try
+            {
+                FillItems();
+                SelectedItem = Items.OfType<KeyText>().FirstOrDefault(kt => kt.Key == _key);
+            }
+            finally { _settingKey = false; }
+        }
+
+        // The list is read again when it drops down: it offers the rows there are now.
+        protected override void OnDropDown(System.EventArgs e)
+        {
+            ShowKey();
+            base.OnDropDown(e);
         }
 
         private void FillItems()
