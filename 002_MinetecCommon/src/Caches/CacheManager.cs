@@ -46,12 +46,14 @@ namespace Minetec.Common.Caches
 
     public ICache<ICacheable> Get (string cacheName) {
       ICache<ICacheable> cache = null;
-      _caches.TryGetValue (cacheName, out cache);
+      lock (_Lock)
+        _caches.TryGetValue (cacheName, out cache);
       return cache;
     }
 
     public IEnumerable<ICache<ICacheable>> GetAll () {
-      return _caches.Values;
+      lock (_Lock)
+        return new List<ICache<ICacheable>> (_caches.Values);
     }
 
     public ICacheable GetValue (ICacheable key) {
@@ -61,7 +63,10 @@ namespace Minetec.Common.Caches
     public bool TryGetValue (ICacheable key, out ICacheable value) {
       value = null;
       ICache<ICacheable> cache;
-      if (_caches.TryGetValue (key.CacheName, out cache)) {
+      bool found;
+      lock (_Lock)
+        found = _caches.TryGetValue (key.CacheName, out cache);
+      if (found) {
         return cache.TryGet (key, out value);
       }
 
