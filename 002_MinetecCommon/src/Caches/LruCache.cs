@@ -228,11 +228,14 @@ namespace Minetec.Common.Caches
 
         public virtual void Remove(Key key)
         {
-            KeyValuePair<LinkedListNode<Key>, Value> iLru;
-            if (_KeyedValues.TryGetValue(key, out iLru))
+            lock (_Lock)
             {
-                _LRU.Remove(iLru.Key);
-                _KeyedValues.Remove(key);
+                KeyValuePair<LinkedListNode<Key>, Value> iLru;
+                if (_KeyedValues.TryGetValue(key, out iLru))
+                {
+                    _LRU.Remove(iLru.Key);
+                    _KeyedValues.Remove(key);
+                }
             }
         }
 
