@@ -161,7 +161,7 @@ namespace Minetec.Common
                      where iProperty.Name == attributeName
                      select iProperty).First();
                 // A string property is written only when Necessary is set or its value differs
-                // from the declared default; a null value or null default throws on ToString.
+                // from the declared default; a null value is compared as an empty string.
                 if (attribute.GetCustomAttributes(typeof(ConfigurableAttribute), false).Any())
                 {
                     switch (property.PropertyType.Name)
@@ -169,8 +169,8 @@ namespace Minetec.Common
                         case "String":
                             if (((ConfigurableAttribute)attribute.GetCustomAttributes(typeof(ConfigurableAttribute), false).First()).Necessary
                                 ||
-                                property.GetValue(instance, null).ToString() !=
-                                ((ConfigurableAttribute)attribute.GetCustomAttributes(typeof(ConfigurableAttribute), false).First()).DefaultValue.ToString())
+                                Convert.ToString(property.GetValue(instance, null)) !=
+                                Convert.ToString(((ConfigurableAttribute)attribute.GetCustomAttributes(typeof(ConfigurableAttribute), false).First()).DefaultValue))
                                 element.SetAttributeValue(attributeName, property.GetValue(instance, null));
                             break;
                         default:
