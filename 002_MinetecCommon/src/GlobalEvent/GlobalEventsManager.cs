@@ -67,7 +67,7 @@ namespace Minetec.Common.GlobalEvent
                     foreach (var iKeyValuePair in _UnRegisterList)
                     {
                         KeyValuePair<Type, WeakReference<IGlobalWeakHandler>> _KeyValuePair = iKeyValuePair;
-                        _Listerner.Remove(_KeyValuePair);
+                        _Listerner.RemoveAll(keyValuePair => new GlobalWeakHandlerComparer().Equals(keyValuePair, _KeyValuePair));
                     }
                     _UnRegisterList.Clear();
                 }
@@ -118,7 +118,7 @@ namespace Minetec.Common.GlobalEvent
                 if (_LockRegister)
                     _UnRegisterList.Add(new KeyValuePair<Type, WeakReference<IGlobalWeakHandler>>(typeof(TEventArgs), new WeakReference<IGlobalWeakHandler>(globalWeakHandler)));
                 else
-                    _Listerner.Remove(new KeyValuePair<Type, WeakReference<IGlobalWeakHandler>>(typeof(TEventArgs), new WeakReference<IGlobalWeakHandler>(globalWeakHandler)));
+                    _Listerner.RemoveAll(keyValuePair => new GlobalWeakHandlerComparer().Equals(keyValuePair, new KeyValuePair<Type, WeakReference<IGlobalWeakHandler>>(typeof(TEventArgs), new WeakReference<IGlobalWeakHandler>(globalWeakHandler))));
             }
         }
 
