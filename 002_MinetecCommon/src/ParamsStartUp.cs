@@ -169,13 +169,14 @@ namespace Minetec.Common
 
                 // Avec Clickone, le Parsing est fait dans le programme .exe chargé par ClickOne
                 // donc Netnotif ne reçoit plus de ligne de commande
-                if (src.Length <= 0)
+                if (src.Length <= 1)
                 {
                     // Dans ce ca récupérer la ligne de commandes par http
                     if (ParamsStartUp.IsSmartClient())
                     {
-                        src = ConversionLigneCommandshttp();
-                        if (src == null) return false;
+                        string[] srcHttp = ConversionLigneCommandshttp();
+                        if (srcHttp != null) src = srcHttp;
+                        else if (src.Length <= 0) return false;
                     }
                 }
                 if (src == null) return false;
