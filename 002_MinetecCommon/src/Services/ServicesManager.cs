@@ -166,7 +166,8 @@ namespace Minetec.Common.Services
                         var sw = new Stopwatch();
                         var name = this.GetType().Name;
                         sw.Start();
-                        rServiceInstance.Start(this);
+                        if (!rServiceInstance.IsStarted)
+                            rServiceInstance.Start(this);
                         sw.Stop();
                     }
                 }
