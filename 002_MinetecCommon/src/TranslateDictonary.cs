@@ -117,10 +117,16 @@ namespace Minetec.Common
             }
             set
             {
-                // Clears the old owner of this value from the reverse map; a replaced old value
-                // for the same key stays in the reverse map.
-                if (_ValueDic.ContainsKey(value))
+                // Clears the old owner of this value from both maps, and the replaced old value
+                // for the same key from the reverse map.
+                string oldValue, oldKey;
+                if (_KeyDic.TryGetValue(key, out oldValue))
+                    _ValueDic.Remove(oldValue);
+                if (_ValueDic.TryGetValue(value, out oldKey))
+                {
                     _ValueDic.Remove(value);
+                    _KeyDic.Remove(oldKey);
+                }
                 _KeyDic[key] = value;
                 _ValueDic[value] = key;
             }
