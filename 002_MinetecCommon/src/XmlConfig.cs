@@ -40,7 +40,7 @@ namespace Minetec.Common
     /// Le Xml Root ici permet de rajouter une tag Balise XML pour capsuler le fichier
     /// </summary>
     [XmlRoot("Configuration")]
-    class XmlConfig : IXmlConfig
+    public class XmlConfig : IXmlConfig
     {
         private ArrayList _sections;
         private string _filename;

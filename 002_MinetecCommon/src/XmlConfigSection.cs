@@ -10,7 +10,7 @@ namespace Minetec.Common
     /// Named configuration section, serialized to XML with its parameters as repeated "Parameter"
     /// elements; parameters keep insertion order.
     /// </summary>
-    internal class XmlConfigSection : IXmlConfigSection
+    public class XmlConfigSection : IXmlConfigSection
     {
         // Fields
         private String _name;
