@@ -503,7 +503,10 @@ namespace Minetec.Components
                 _Items.Clear();
                 _Items.AddRange(dataTable.Rows);
 
+                bindingSource1.PositionChanged -= bindingSource1_PositionChanged;
                 bindingSource1.DataSource = dataTable;
+                PositionItem(_Key);
+                bindingSource1.PositionChanged += bindingSource1_PositionChanged;
 
                 i = -1;
                 foreach (DataGridViewColumn dataGridViewColumn in DataGridView.Columns)
