@@ -514,7 +514,7 @@ namespace Minetec.Components
                 Image img = Clipboard.GetImage();
                 MemoryStream tempMemorystream = new MemoryStream();
                 img.Save(tempMemorystream, System.Drawing.Imaging.ImageFormat.Jpeg);
-                Rows[MenuEventArgs.RowIndex].Cells[MenuEventArgs.ColumnIndex].Value = tempMemorystream.GetBuffer();
+                Rows[MenuEventArgs.RowIndex].Cells[MenuEventArgs.ColumnIndex].Value = tempMemorystream.ToArray();
             }
             catch (Exception exc)
             {
