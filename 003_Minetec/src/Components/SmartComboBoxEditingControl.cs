@@ -207,7 +207,9 @@ namespace Minetec.Components
         protected override void OnSelectedIndexChanged(EventArgs e)
         {
             // The key is stored before the grid is notified, so a commit reads the new key.
-            this._Value = ((KeyText)this.SelectedItem).Key;
+            KeyText selected = this.SelectedItem as KeyText;
+            if (selected != null)
+                this._Value = selected.Key;
             this.editingControlValueChanged = true;
             EditingControlDataGridView.NotifyCurrentCellDirty(true);
             base.OnSelectedIndexChanged(e);
