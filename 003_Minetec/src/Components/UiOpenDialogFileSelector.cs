@@ -10,7 +10,7 @@ namespace Minetec.Components
     /// </summary>
     internal class UiOpenDialogFileSelector : FileNameEditor
     {
-        private UiOpenDialogFileSelector() {}
+        public UiOpenDialogFileSelector() {}
 
         protected override void InitializeDialog(OpenFileDialog _OpenFileDialog)
         {
