@@ -148,6 +148,7 @@ namespace Minetec.Components {
                 UiSelectorSmartPage ListBox = new UiSelectorSmartPage();
 
                 //show the dropdown
+                _SmartPageSelected = value as string ?? _Nothing;
                 myDropDownListBox.DropDownControl(ListBox);
                 ListBox = null;
 
