@@ -169,8 +169,10 @@ namespace Minetec.DataLinks.UI
             {
                 _Collection.Add(((ISmartDataset)value));
                 MapValueChanged((ISmartDataset)value);
-                // The index is taken after adding, in sort order. No ListChanged is raised here.
-                return _SortedSmartDatasets.ElementIndex((ISmartDataset)value);
+                // The index is taken after adding, in sort order, and reported with ItemAdded.
+                var index = _SortedSmartDatasets.ElementIndex((ISmartDataset)value);
+                if (ListChanged != null) ListChanged(this, new ListChangedEventArgs(ListChangedType.ItemAdded, index));
+                return index;
             }
             else throw new NotSupportedException();
         }
@@ -197,7 +199,10 @@ namespace Minetec.DataLinks.UI
                 // Handlers are detached before removal so the removed dataset no longer raises
                 // ItemChanged.
                 UnMapValueChanged((ISmartDataset)value);
+                var index = _SortedSmartDatasets.ElementIndex((ISmartDataset)value);
                 _Collection.Remove((ISmartDataset)value);
+                if ((ISmartDataset)value == _SmartDatasetAddNew) _SmartDatasetAddNew = null;
+                if (ListChanged != null && index >= 0) ListChanged(this, new ListChangedEventArgs(ListChangedType.ItemDeleted, index));
             }
             else throw new NotSupportedException();
         }
@@ -208,6 +213,7 @@ namespace Minetec.DataLinks.UI
             var smartDataset = _SortedSmartDatasets.ElementAt(index);
             UnMapValueChanged(smartDataset);
             _Collection.Remove(smartDataset);
+            if (smartDataset == _SmartDatasetAddNew) _SmartDatasetAddNew = null;
             // ItemDeleted carries the position from before the removal, taken from the sorted
             // view.
             if (ListChanged != null) ListChanged(this, new ListChangedEventArgs(ListChangedType.ItemDeleted, index));
@@ -252,6 +258,8 @@ namespace Minetec.DataLinks.UI
             // removed items.
             foreach (var smartDataset in _Collection) UnMapValueChanged(smartDataset);
             _Collection.Clear();
+            _SmartDatasetAddNew = null;
+            if (ListChanged != null) ListChanged(this, new ListChangedEventArgs(ListChangedType.Reset, -1));
         }
 
         public bool IsReadOnly { get { return false; } }
