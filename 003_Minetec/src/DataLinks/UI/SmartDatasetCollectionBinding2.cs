@@ -110,7 +110,12 @@ namespace Minetec.DataLinks.UI
                 case SmartEditChangedAction.CancelEdit:
                     
                     if (!smartDatasetPresenter.Added && smartDatasetPresenter.Modified)
-                        smartDatasetPresenter.Inner = _SmartDatasetCollection.Get(smartDatasetPresenter.PrimaryKey.Value);
+                    {
+                        if (smartDatasetPresenter.PrimaryKeyModified && smartDatasetPresenter.OldPrimaryKeyValue != "")
+                            smartDatasetPresenter.Inner = _SmartDatasetCollection.Get(smartDatasetPresenter.OldPrimaryKeyValue);
+                        else
+                            smartDatasetPresenter.Inner = _SmartDatasetCollection.Get(smartDatasetPresenter.PrimaryKey.Value);
+                    }
                     if (_Steppers != null)
                         _Steppers.Stop();
                     break;
@@ -172,6 +177,8 @@ namespace Minetec.DataLinks.UI
                 return;
 
             Initialize();
+            if (ListChanged != null)
+                ListChanged(this, new ListChangedEventArgs(ListChangedType.Reset, -1));
         }
 
         public void Start()
@@ -370,6 +377,13 @@ namespace Minetec.DataLinks.UI
             if (value is SmartDatasetPresenter)
             {
                 _SmartDatasetCollection.Remove(((SmartDatasetPresenter)value).Inner);
+                int index = _SortedSmartDatasets.IndexOf((SmartDatasetPresenter)value);
+                if (index >= 0)
+                {
+                    _SortedSmartDatasets.RemoveAt(index);
+                    if (ListChanged != null)
+                        ListChanged(this, new ListChangedEventArgs(ListChangedType.ItemDeleted, index));
+                }
             }
             else
                 throw new NotImplementedException();
@@ -487,6 +501,9 @@ namespace Minetec.DataLinks.UI
         public void Clear()
         {
             _SmartDatasetCollection.Clear();
+            _SortedSmartDatasets.Clear();
+            if (ListChanged != null)
+                ListChanged(this, new ListChangedEventArgs(ListChangedType.Reset, -1));
         }
 
         public bool IsReadOnly
@@ -511,7 +528,7 @@ namespace Minetec.DataLinks.UI
             {
                 RemoveAt(itemIndex);
                 if (ListChanged != null)
-                    ListChanged(this, new ListChangedEventArgs(ListChangedType.ItemChanged, itemIndex));
+                    ListChanged(this, new ListChangedEventArgs(ListChangedType.ItemDeleted, itemIndex));
             }
         }
 
@@ -539,6 +556,9 @@ namespace Minetec.DataLinks.UI
                 else
                 {
                     RemoveAt(itemIndex);
+                    if (ListChanged != null)
+                        ListChanged(this, new ListChangedEventArgs(ListChangedType.ItemDeleted, itemIndex));
+                    return;
                 }
                 if (ListChanged != null)
                 {
