@@ -196,10 +196,10 @@ namespace Minetec.SmartDataset.UI
 			if (childName.Contains('/'))
 			{
 				string firstPart = childName.Split('/').First();
-				// The + 2 skips the separator after the first segment together with one more
-				// character. For "a/b/c", firstPart is "a" and uri starts at index 3.
-				string uri = childName.Substring(firstPart.Length + 2);
-				_SmartDatasets = smartDataset.Childs.Where(cSmartDataset => cSmartDataset.Name == childName && cSmartDataset.Find(uri) != null).Select(cSmartDataset => cSmartDataset.Find(uri));
+				// The + 1 skips the separator after the first segment. For "a/b/c", firstPart is
+				// "a" and uri starts at index 2.
+				string uri = childName.Substring(firstPart.Length + 1);
+				_SmartDatasets = smartDataset.Childs.Where(cSmartDataset => cSmartDataset.Name == firstPart && cSmartDataset.Find(uri) != null).Select(cSmartDataset => cSmartDataset.Find(uri));
 				string lastPart = childName.Split('/').Last();
 				// The field set comes from the last path segment only, and only when the schema
 				// knows it. Otherwise _ComplexType stays null and GetItemProperties returns no
