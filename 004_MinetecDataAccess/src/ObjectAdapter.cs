@@ -72,7 +72,7 @@ namespace Minetec.DataAccess
                     // the i-th mapped column and T has that property. This works because the
                     // SELECT list was built from the same dictionary in the same order.
                     if (dictionary.ElementAt(i).Value == dataReader.GetName(i) && 
-                        dataReader.GetValue(i) != null && typeof(T).GetProperty(dictionary.ElementAt(i).Key)!=null)
+                        dataReader.GetValue(i) != null && !(dataReader.GetValue(i) is DBNull) && typeof(T).GetProperty(dictionary.ElementAt(i).Key)!=null)
                         typeof(T).GetProperty(dictionary.ElementAt(i).Key).SetValue(newObject, dataReader.GetValue(i), null);
                 }
                 list.Add(newObject);
