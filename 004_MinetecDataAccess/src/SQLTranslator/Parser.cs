@@ -734,8 +734,7 @@ namespace Minetec.DataAccess.SQLTranslator
                     return item;
                 }
                 item = new ParseTreeNode(type2);
-                // With DISTINCT only a Distinct child is added. The argument and the closing ")"
-                // are not read in this branch.
+                // With DISTINCT a Distinct child is added before the argument.
                 if (type == TokenType.Distinct)
                 {
                     item.Add(new ParseTreeNode(TokenType.Distinct));
@@ -743,18 +742,18 @@ namespace Minetec.DataAccess.SQLTranslator
                 else
                 {
                     this._tokenizer.UngetToken();
-                    ParseTreeNode node3 = this.ParseExpr();
-                    if (node3 == null)
-                    {
-                        this.SyntaxError(ErrorCode.E_MISSING_EXP);
-                        return null;
-                    }
-                    item.Add(node3);
-                    if ((type = this._tokenizer.GetToken()) != TokenType.Cpar)
-                    {
-                        this.SyntaxError(ErrorCode.E_MISSING_PAR);
-                        return null;
-                    }
+                }
+                ParseTreeNode node3 = this.ParseExpr();
+                if (node3 == null)
+                {
+                    this.SyntaxError(ErrorCode.E_MISSING_EXP);
+                    return null;
+                }
+                item.Add(node3);
+                if ((type = this._tokenizer.GetToken()) != TokenType.Cpar)
+                {
+                    this.SyntaxError(ErrorCode.E_MISSING_PAR);
+                    return null;
                 }
                 return item;
             }
@@ -1779,7 +1778,11 @@ namespace Minetec.DataAccess.SQLTranslator
                 ParseTreeNode node;
                 if ((node = this.ParseExpr()) == null)
                 {
-                    node = this.ParseDataType();
+                    if (this._tokenizer.GetToken() != TokenType.Cpar)
+                    {
+                        this._tokenizer.UngetToken();
+                        node = this.ParseDataType();
+                    }
                 }
                 if (node != null)
                 {

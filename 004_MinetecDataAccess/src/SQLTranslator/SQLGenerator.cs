@@ -223,7 +223,7 @@ namespace Minetec.DataAccess.SQLTranslator
                 case TokenType.Min:
                 case TokenType.Sum:
                 case TokenType.Avg:
-                    return n.GetTokenText().ToUpper() + "(" + List(n, ctx) + ")";
+                    return n.GetTokenText().ToUpper() + "(" + (n.GetChildCount() > 1 && n[0].GetToken() == TokenType.Distinct ? "DISTINCT " + Child(n, 1, ctx) : List(n, ctx)) + ")";
                 case TokenType.FunctionCall:
                     return (n[0].GetToken() == TokenType.Ident ? n[0].GetTokenText() : Child(n, 0, ctx)) + "(" + Child(n, 1, ctx) + ")";
                 case TokenType.Case:

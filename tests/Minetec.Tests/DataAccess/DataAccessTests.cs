@@ -111,6 +111,8 @@ namespace Minetec.Tests.DataAccess
                 changeSql.ChangeSQL("SELECT Id, COUNT(*) n FROM Customers c WHERE Name LIKE @Name AND NOT Id IN (1, 2) GROUP BY Id ORDER BY Id DESC"));
             Assert.Equal("UPDATE [Compteurs] SET [Valeur] = [Valeur] + 1 WHERE [Type] = 'EstimateId'",
                 changeSql.ChangeSQL("UPDATE Compteurs SET Valeur = Valeur + 1 WHERE Type = \"EstimateId\""));
+            Assert.Equal("SELECT COUNT(DISTINCT [CustomerId]) FROM [Estimates]",
+                changeSql.ChangeSQL("SELECT COUNT(DISTINCT CustomerId) FROM Estimates"));
 
             var harmony = new DBChangeSQL(IDataBaseType.DataBaseType_HARMONY);
             Assert.Equal("DELETE FROM Lines WHERE Id = ? AND Line > ?",
