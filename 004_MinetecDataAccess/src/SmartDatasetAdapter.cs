@@ -239,12 +239,11 @@ namespace Minetec.DataAccess
       IDataAccess da = ServicesManager.Services.GetService<IDataAccessManager>().GetDataAccess(dataAccessName);
       using (IDataReader r = da.GetDataReader(query))
       {
-        // A template child is added so it picks up its schema-driven defaults, then removed. This
-        // assumes the dataset had no children, because RemoveAt(0) removes whatever child is
-        // first.
+        // A template child is added so it picks up its schema-driven defaults, then removed. The
+        // template is the last child, so existing children are kept.
         ISmartDataset newChild = smartDataset.Childs.Add(childName);
         string xmlNewChild = SmartDatasetXmlSerializer.SerializeToString(newChild);
-        smartDataset.Childs.RemoveAt(0);
+        smartDataset.Childs.RemoveAt(smartDataset.Childs.Count - 1);
         Debug.Print("Durée {0} GetDataReader\n", localStopWatch.ElapsedMilliseconds);
         while (r.Read())
         {
