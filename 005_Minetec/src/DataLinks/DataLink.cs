@@ -121,6 +121,7 @@ namespace Minetec.DataLinks
 					return GetSlaveRows();
 				DelegateItem delegateItem;
                 //存储字典中查询DelegateItem
+				lock (_DelegateCachLock)
 				if (_DelegaterCach.ContainsKey(delegateCachKey))
 					delegateItem = _DelegaterCach[delegateCachKey];
 				else
