@@ -113,13 +113,14 @@ namespace Minetec.SmartDatasetCollection
 			{
 				throw new SmartServiceManagerException(String.Format(Properties.Resources.SMARTSCHEMA_NOT_EXIST_CAUSE, oldName), "", String.Format(Properties.Resources.SMARTSCHEMA_VERFY_CODE_TODO, oldName));
 			}
+			bool movedCollection = false;
 			if (_SmartDatasetCollection.ContainsKey(oldName) && !_SmartDatasetCollectionDescriptions.ContainsKey(newName))
 			{
-				// Renames the cached instance as well, so its Name stays equal to its dictionary
-				// key.
+				// Moves the cached instance as well; its Name is set below, once the description
+				// has moved, so it stays equal to its dictionary key.
 				_SmartDatasetCollection[newName] = _SmartDatasetCollection[oldName];
 				_SmartDatasetCollection.Remove(oldName);
-                ((_SmartDatasetCollection[newName] as ISmartDatasetCollectionAdmin)).Name = newName;
+				movedCollection = true;
 			}
 			if (_SmartDatasetCollectionDescriptions.ContainsKey(oldName) && !_SmartDatasetCollectionDescriptions.ContainsKey(newName))
 			{
@@ -127,6 +128,8 @@ namespace Minetec.SmartDatasetCollection
 				_SmartDatasetCollectionDescriptions.Remove(oldName);
                 _SmartDatasetCollectionDescriptions[newName].Name = newName;
 			}
+			if (movedCollection)
+                ((_SmartDatasetCollection[newName] as ISmartDatasetCollectionAdmin)).Name = newName;
 
 		}
 
