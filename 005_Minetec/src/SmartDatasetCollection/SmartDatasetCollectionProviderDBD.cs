@@ -212,10 +212,9 @@ namespace Minetec.SmartDatasetCollection
                     throw new SmartDatasetCollectionException(string.Format(Properties.Resources.SMARTCOLLECTION_ELEMENT_EXIST_CAUSE, smartDataset.PrimaryKey.Value), Properties.Resources.SMARTCOLLECTION_UPDATE_FAILEDACTION, Properties.Resources.SMARTCOLLECTION_ELEMENT_TODO);
             }
 
-            // The WHERE targets PrimaryFieldName (table prefix plus "_ID"), not the translated
-            // primary key column that PrimaryWhereClause uses, so the update matches only when the
-            // translated key column is that same column.
-            string whereClause = PrimaryFieldName.Brackets() + " = @OldKey";
+            // The WHERE targets the translated primary key column, the same column that
+            // PrimaryWhereClause uses.
+            string whereClause = TranslatedColumns[_PrimaryKeyName].Brackets() + " = @OldKey";
             List<IDataAccessParameter> whereClauseParam;
             if (_PrimaryIsInteger)
                 whereClauseParam = new List<IDataAccessParameter> { new DataAccessParameter("OldKey", int.Parse(oldPrimaryKey), SDType.Int32) };
@@ -363,8 +362,8 @@ namespace Minetec.SmartDatasetCollection
 
                 return this.GetSmartDatasets(whereClause, sortProperties, daparameter);
             }
-            // With an empty filter, sortProperties is ignored and rows come back unsorted.
-            return this.GetSmartDatasets("", null);
+            // With an empty filter, every row is returned, ordered by sortProperties.
+            return this.GetSmartDatasets("", sortProperties, null);
 
         }
         public void Add(ISmartDataset element)

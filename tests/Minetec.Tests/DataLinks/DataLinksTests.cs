@@ -138,6 +138,11 @@ namespace Minetec.Tests.DataLinks
             Assert.False(estimates.Exists("D1"));
             Assert.Equal("C2", estimates.Get("D2")["Customer"].Value);
             Assert.Equal("Poteau", estimates.Get("D2").Childs.Single()["Article"].Value);
+
+            ISmartDataset other = estimates.CreateNormalized();
+            other["EstimateId"].Value = "D3";
+            estimates.Add(other);
+            Assert.Equal(new object[] { "D3", "D2" }, estimates.Select("", new[] { "-EstimateId" }).Select(e => e["EstimateId"].Value));
         }
 
         [Fact]
