@@ -118,7 +118,7 @@ namespace Minetec.SmartDataset.Presenter
        
         /// <summary>
         /// Adds a public sealed presenter class for one complex type. Each scalar field gets a
-        /// backing field plus a notifying property; no rule methods are emitted here.
+        /// backing field plus a notifying property, and a rule method for each rule it defines.
         /// </summary>
         private CodeTypeDeclaration BuildTypeDeclaration(CodeNamespace codeNamespace, ISmartDataComplexType complexType, SupportedLanguage supportedLanguage)
         {
@@ -159,10 +159,10 @@ namespace Minetec.SmartDataset.Presenter
 			        property.HasSet = true;
                     // The setter only stores the value and raises OnPropertyChanged when the value
                     // differs from the field, so setting the same value again fires no
-                    // notification. The comparison uses IdentityInequality on the field and on
-                    // value.
+                    // notification. The comparison tests ValueEquality of the field and value
+                    // against false, which CodeDom writes for value types in both languages.
                     CodeConditionStatement ccs = new CodeConditionStatement(
-                        new CodeBinaryOperatorExpression(field1, CodeBinaryOperatorType.IdentityInequality, new CodeArgumentReferenceExpression("value")),
+                        new CodeBinaryOperatorExpression(new CodeBinaryOperatorExpression(field1, CodeBinaryOperatorType.ValueEquality, new CodeArgumentReferenceExpression("value")), CodeBinaryOperatorType.ValueEquality, new CodePrimitiveExpression(false)),
                         new CodeAssignStatement(
 					        field1,
 					        new CodeArgumentReferenceExpression("value")
@@ -170,6 +170,10 @@ namespace Minetec.SmartDataset.Presenter
                     );
                     property.SetStatements.Add(ccs);
                     classDeclaration.Members.Add(property);
+                    if (dataType.DefinedRule != "")
+                        classDeclaration.Members.Add(GetDefinedRule(complexType.Name, dataType, supportedLanguage));
+                    if (dataType.ChangedRule != "")
+                        classDeclaration.Members.Add(GetChangedRule(complexType.Name, dataType, supportedLanguage));
                 }
             }
 
