@@ -467,7 +467,7 @@ namespace Minetec.SmartDataset
             // Items are added without setting their Parent and without raising OnChanged. A
             // duplicate name makes OrderedDictionary throw ArgumentException, and items added
             // before it stay in the list.
-            foreach (ISmartDataType dataType in collection) _List.Add(dataType.Name, dataType);
+            foreach (ISmartDataType dataType in collection) List.Add(dataType.Name, dataType);
         }
 
         public ISmartDataComplexType Clone()
