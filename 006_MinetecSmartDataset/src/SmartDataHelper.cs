@@ -59,8 +59,10 @@ namespace Minetec.SmartDataset
                         if (value.ToString() == "NaN") return 0;
 
                         // Int32 is returned unchanged; short and long go through Convert.ToInt32,
-                        // so a long above int range throws and the catch turns it into null.
+                        // except a long beyond int range, which is returned as a long.
                         if (value.GetType().Name == "Int32") return value;
+                        if (value.GetType().Equals(typeof(long)) && ((long)value > int.MaxValue || (long)value < int.MinValue))
+                            return value;
 
                         if (value.GetType().Equals(typeof(short))
                             || value.GetType().Equals(typeof(int))
@@ -150,9 +152,9 @@ namespace Minetec.SmartDataset
 
                 case SDType.sdXOString: {
                         // Only the exact text "X" is true; everything else, "x" included, is
-                        // false. The result is a bool, while GetDefaultValue returns "-" for this
-                        // type.
-                        return (value.ToString() == "X");
+                        // false. The result is the text "X" or "-", matching GetDefaultValue for
+                        // this type.
+                        return (value.ToString() == "X") ? "X" : "-";
                 }
                 
                 case SDType.sdString:{
