@@ -175,7 +175,8 @@ namespace Minetec.SmartDataset {
                 _SmartDataHistory = null;
                 _GlobalSmartDataStack = null;
 
-                // The read-only handlers wired by Start are not detached here.
+                // The read-only handlers wired by Start are detached here as well.
+                UnconnectReadOnlyEvents(_SmartDataset);
                 UnconnectChildsChangedEvents(_SmartDataset);
                 UnconnectChangedRuleEvents(_SmartDataset);
 
