@@ -259,12 +259,13 @@ namespace Minetec.SmartDataset
 
             if (nodeData != null)
             {
-                // With no Data element, the second child node of the document is read as the root
-                // record.
+                // With no Data element, the second child node of the document, or the document
+                // element when there is no second child, is read as the root record.
                 if (nodeData.Count == 0 && xmlDocument.ChildNodes != null)
                 {
-                    retSD = new SmartDataset(xmlDocument.ChildNodes[1].Name, sCH);
-                    RDeserialize(retSD, xmlDocument.ChildNodes[1]);
+                    XmlNode rootNode = xmlDocument.ChildNodes.Count > 1 ? xmlDocument.ChildNodes[1] : xmlDocument.DocumentElement;
+                    retSD = new SmartDataset(rootNode.Name, sCH);
+                    RDeserialize(retSD, rootNode);
                 }
                 else if (nodeData[0].ChildNodes != null)
                 {
