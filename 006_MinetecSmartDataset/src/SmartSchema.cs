@@ -300,11 +300,18 @@ namespace Minetec.SmartDataset
 
         private static IEnumerable<ISmartDataComplexType> GetUsingComplexType(ISmartDataComplexType complexType)
         {
+            return SmartSchema.GetUsingComplexType(complexType, new HashSet<ISmartDataComplexType>());
+        }
+
+        private static IEnumerable<ISmartDataComplexType> GetUsingComplexType(ISmartDataComplexType complexType, HashSet<ISmartDataComplexType> visited)
+        {
+            if (!visited.Add(complexType))
+                return Enumerable.Empty<ISmartDataComplexType>();
             var usingComplexTypes = from c in complexType where c.sdType == SDType.ComplexType select complexType.Parent[c.Name];
             IEnumerable<ISmartDataComplexType> returnValue = new List<ISmartDataComplexType>() { complexType }; 
             returnValue = returnValue.Union(usingComplexTypes);
             foreach(var cType in usingComplexTypes)
-                returnValue = returnValue.Union(SmartSchema.GetUsingComplexType(cType));
+                returnValue = returnValue.Union(SmartSchema.GetUsingComplexType(cType, visited));
 
             return returnValue;
         }
@@ -420,7 +427,8 @@ namespace Minetec.SmartDataset
                 _Language = this._Language, 
                 _RuleHelper = this._RuleHelper, 
                 _Summary = this._Summary,
-                _MatchException = this._MatchException 
+                _MatchException = this._MatchException,
+                _ExecuteMode = this._ExecuteMode
             };
 
             foreach (ISmartDataComplexType e in this.List.Values)
