@@ -266,7 +266,7 @@ namespace Minetec.SmartDataset {
 
         public bool FriendNextExist<T>() where T : class, ISmartDataset, IWrapSmartDataset, new() {
             if (Parent == null) throw new SmartDatasetException(string.Format("{0} n'a pas de parent !", Name), Uri + ".GetFriend", "Vérifier la règle");
-            return GetIndex() < Parent.Childs.Count - 1;
+            return GetIndex() < Parent.Childs.Count - 1 && Parent.Childs.ExistByName(typeof(T).Name, GetIndex() + 1);
         }
         // ReSharper disable once InconsistentNaming
         public bool FNE<T>() where T : class, ISmartDataset, IWrapSmartDataset, new() {
@@ -660,7 +660,7 @@ namespace Minetec.SmartDataset {
         /// any, and otherwise from the field's own data type.
         /// </summary>
         public IEnumerable<KeyText> GetSmartKeys(string smartDataName) {
-            IEnumerable<ISmartDataset> rows=null;
+            IEnumerable<ISmartDataset> rows=Enumerable.Empty<ISmartDataset>();
             var smartData = Fields[smartDataName];
             if(smartData.DataType.Parent.SmartKeys.Any()) rows= smartData.DataType.GetDataLinkParentRows(smartData);
             else if(smartData.DataType.SmartKeys.Any()) rows = smartData.DataType.GetDataLinkRows(smartData);
