@@ -100,14 +100,14 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 Debug("ParseDelete\n");
             }
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (errorCode != TokenType.Delete)
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (tokenType != TokenType.Delete)
             {
                 this._tokenizer.UngetToken();
                 return null;
             }
-            ParseTreeNode tableName = new ParseTreeNode(errorCode);
-            if ((errorCode = this._tokenizer.GetToken()) != TokenType.From)
+            ParseTreeNode tableName = new ParseTreeNode(tokenType);
+            if ((tokenType = this._tokenizer.GetToken()) != TokenType.From)
             {
                 this._tokenizer.UngetToken();
             }
@@ -118,7 +118,7 @@ namespace Minetec.DataAccess.SQLTranslator
             }
             tableName.Add(node2);
             // A token other than WHERE after the table is consumed and not pushed back.
-            if ((errorCode = this._tokenizer.GetToken()) == TokenType.Where)
+            if ((tokenType = this._tokenizer.GetToken()) == TokenType.Where)
             {
                 ParseTreeNode node3 = this.ParseCondition();
                 if (node3 == null)
@@ -141,13 +141,13 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 Debug("ParseInsert\n");
             }
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (errorCode != TokenType.Insert)
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (tokenType != TokenType.Insert)
             {
                 this._tokenizer.UngetToken();
                 return null;
             }
-            ParseTreeNode item = new ParseTreeNode(errorCode);
+            ParseTreeNode item = new ParseTreeNode(tokenType);
             if (this._tokenizer.GetToken() != TokenType.Into)
             {
                 this._tokenizer.UngetToken();
@@ -159,17 +159,17 @@ namespace Minetec.DataAccess.SQLTranslator
             ParseTreeNode node4 = null;
             // When the token here is none of VALUES, SELECT or "(", it is consumed and not pushed
             // back.
-            if ((errorCode = this._tokenizer.GetToken()) == TokenType.Values)
+            if ((tokenType = this._tokenizer.GetToken()) == TokenType.Values)
             {
                 node4 = this.ParseValueList();
             }
-            else if (errorCode == TokenType.Select)
+            else if (tokenType == TokenType.Select)
             {
                 // Pushed back because ParseSelect expects to read the SELECT keyword itself.
                 this._tokenizer.UngetToken();
                 node4 = this.ParseSelect();
             }
-            else if (errorCode == TokenType.Opar)
+            else if (tokenType == TokenType.Opar)
             {
                 // The parenthesised form is only accepted as a subquery. On failure the stream is
                 // restored to just after "(" and the whole insert yields null.
@@ -237,8 +237,8 @@ namespace Minetec.DataAccess.SQLTranslator
         private ParseTreeNode ParseIdentList()
         {
             ParseTreeNode item = null;
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (errorCode != TokenType.Opar)
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (tokenType != TokenType.Opar)
             {
                 this._tokenizer.UngetToken();
                 return null;
@@ -246,20 +246,20 @@ namespace Minetec.DataAccess.SQLTranslator
             item = new ParseTreeNode(TokenType.IdentList);
             do
             {
-                if ((errorCode = this._tokenizer.GetToken()) == TokenType.Ident)
+                if ((tokenType = this._tokenizer.GetToken()) == TokenType.Ident)
                 {
                     ParseTreeNode node = new ParseTreeNode(TokenType.Ident, this._tokenizer.GetTokenText());
                     item.Add(node);
                 }
-                else if (errorCode == TokenType.Param)
+                else if (tokenType == TokenType.Param)
                 {
                     ParseTreeNode node3 = new ParseTreeNode(TokenType.Param, this._tokenizer.GetTokenText());
                     item.Add(node3);
                 }
-                errorCode = this._tokenizer.GetToken();
+                tokenType = this._tokenizer.GetToken();
             }
-            while (errorCode == TokenType.Comma);
-            if (errorCode != TokenType.Cpar)
+            while (tokenType == TokenType.Comma);
+            if (tokenType != TokenType.Cpar)
             {
                 this._tokenizer.UngetToken();
                 return null;
@@ -273,14 +273,14 @@ namespace Minetec.DataAccess.SQLTranslator
         /// </summary>
         private ParseTreeNode ParseValueList()
         {
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (errorCode != TokenType.Opar)
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (tokenType != TokenType.Opar)
             {
                 this._tokenizer.UngetToken();
                 return null;
             }
             ParseTreeNode node = this.ParseExprList();
-            if ((errorCode = this._tokenizer.GetToken()) != TokenType.Cpar)
+            if ((tokenType = this._tokenizer.GetToken()) != TokenType.Cpar)
             {
                 this._tokenizer.UngetToken();
                 return null;
@@ -299,20 +299,20 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 Debug("ParseUpdate\n");
             }
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (errorCode != TokenType.Update)
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (tokenType != TokenType.Update)
             {
                 this._tokenizer.UngetToken();
                 return null;
             }
-            ParseTreeNode tableName = new ParseTreeNode(errorCode);
+            ParseTreeNode tableName = new ParseTreeNode(tokenType);
             ParseTreeNode node2 = this.ParseTableName();
             if (node2 == null)
             {
                 return null;
             }
             tableName.Add(node2);
-            if ((errorCode = this._tokenizer.GetToken()) != TokenType.Set)
+            if ((tokenType = this._tokenizer.GetToken()) != TokenType.Set)
             {
                 this._tokenizer.UngetToken();
                 return null;
@@ -327,11 +327,11 @@ namespace Minetec.DataAccess.SQLTranslator
                 item.Add(node2);
                 // The token that ends the assignment loop is kept, then tested for WHERE below.
                 // Any other token is consumed and not pushed back.
-                errorCode = this._tokenizer.GetToken();
+                tokenType = this._tokenizer.GetToken();
             }
-            while (errorCode == TokenType.Comma);
+            while (tokenType == TokenType.Comma);
             tableName.Add(item);
-            if (errorCode == TokenType.Where)
+            if (tokenType == TokenType.Where)
             {
                 ParseTreeNode node3 = this.ParseCondition();
                 if (node3 == null)
@@ -349,13 +349,13 @@ namespace Minetec.DataAccess.SQLTranslator
         /// </summary>
         private ParseTreeNode ParseAffectation()
         {
-            TokenType errorCode;
-            if ((errorCode = this._tokenizer.GetToken()) != TokenType.Ident)
+            TokenType tokenType;
+            if ((tokenType = this._tokenizer.GetToken()) != TokenType.Ident)
             {
                 return null;
             }
-            ParseTreeNode item = new ParseTreeNode(errorCode, this._tokenizer.GetTokenText());
-            if ((errorCode = this._tokenizer.GetToken()) != TokenType.Eq)
+            ParseTreeNode item = new ParseTreeNode(tokenType, this._tokenizer.GetTokenText());
+            if ((tokenType = this._tokenizer.GetToken()) != TokenType.Eq)
             {
                 return null;
             }
@@ -381,32 +381,32 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 Debug("ParseSelect\n");
             }
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (errorCode != TokenType.Select)
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (tokenType != TokenType.Select)
             {
                 this._tokenizer.UngetToken();
                 return null;
             }
             ParseTreeNode parseTree = new ParseTreeNode(TokenType.Select);
-            if (((errorCode = this._tokenizer.GetToken()) == TokenType.Distinct) || (errorCode == TokenType.Unique))
+            if (((tokenType = this._tokenizer.GetToken()) == TokenType.Distinct) || (tokenType == TokenType.Unique))
             {
-                parseTree.Add(new ParseTreeNode(errorCode));
+                parseTree.Add(new ParseTreeNode(tokenType));
             }
-            else if (errorCode == TokenType.All)
+            else if (tokenType == TokenType.All)
             {
-                parseTree.Add(new ParseTreeNode(errorCode));
+                parseTree.Add(new ParseTreeNode(tokenType));
             }
-            else if (errorCode == TokenType.Ddtop)
+            else if (tokenType == TokenType.Ddtop)
             {
-                ParseTreeNode node = new ParseTreeNode(errorCode);
-                if ((errorCode = this._tokenizer.GetToken()) != TokenType.Number)
+                ParseTreeNode node = new ParseTreeNode(tokenType);
+                if ((tokenType = this._tokenizer.GetToken()) != TokenType.Number)
                 {
                     // Throws ParserException, so the return below is not reached.
                     this.SyntaxError(ErrorCode.E_MISSING_EXP, "##TOP n##");
                     return null;
                 }
                 node.SetTokenText(this._tokenizer.GetTokenText());
-                if ((errorCode = this._tokenizer.GetToken()) != TokenType.Dd)
+                if ((tokenType = this._tokenizer.GetToken()) != TokenType.Dd)
                 {
                 }
                 parseTree.Add(node);
@@ -421,19 +421,19 @@ namespace Minetec.DataAccess.SQLTranslator
                 return null;
             }
             parseTree.Add(node2);
-            errorCode = this._tokenizer.GetToken();
-            if (errorCode != TokenType.From)
+            tokenType = this._tokenizer.GetToken();
+            if (tokenType != TokenType.From)
             {
                 this._tokenizer.UngetToken();
                 return null;
             }
             ParseTreeNode node3 = new ParseTreeNode(TokenType.From);
-            // On the first pass errorCode holds From, so nothing is pushed back. On later passes a
+            // On the first pass tokenType holds From, so nothing is pushed back. On later passes a
             // join keyword that ended the previous pass is pushed back so that ParseTableReference
             // can read it again.
             do
             {
-                if ((errorCode == TokenType.Inner) || (errorCode == TokenType.Left) || (errorCode == TokenType.Right) || (errorCode == TokenType.Full))
+                if ((tokenType == TokenType.Inner) || (tokenType == TokenType.Left) || (tokenType == TokenType.Right) || (tokenType == TokenType.Full))
                 {
                     this._tokenizer.UngetToken();
                 }
@@ -443,9 +443,9 @@ namespace Minetec.DataAccess.SQLTranslator
                     return null;
                 }
                 node3.Add(node4);
-                errorCode = this._tokenizer.GetToken();
+                tokenType = this._tokenizer.GetToken();
             }
-            while ((errorCode == TokenType.Comma) || (errorCode == TokenType.Inner) || (errorCode == TokenType.Left) || (errorCode == TokenType.Right) || (errorCode == TokenType.Full));
+            while ((tokenType == TokenType.Comma) || (tokenType == TokenType.Inner) || (tokenType == TokenType.Left) || (tokenType == TokenType.Right) || (tokenType == TokenType.Full));
             // Gives back the token that ended the table list (for example WHERE) for the clause
             // parsers that follow.
             this._tokenizer.UngetToken();
@@ -492,12 +492,12 @@ namespace Minetec.DataAccess.SQLTranslator
                 Debug("ParseSelectList\n");
             }
             ParseTreeNode item = new ParseTreeNode(TokenType.SelectList);
-            TokenType errorCode;
+            TokenType tokenType;
             do
             {
                 ParseTreeNode node = null;
-                errorCode = this._tokenizer.GetToken();
-                if (errorCode == TokenType.Star)
+                tokenType = this._tokenizer.GetToken();
+                if (tokenType == TokenType.Star)
                 {
                     node = new ParseTreeNode(TokenType.Star);
                 }
@@ -506,12 +506,12 @@ namespace Minetec.DataAccess.SQLTranslator
                     this._tokenizer.UngetToken();
                     node = this.ParseExpr();
                 }
-                errorCode = this._tokenizer.GetToken();
-                if (errorCode == TokenType.As)
+                tokenType = this._tokenizer.GetToken();
+                if (tokenType == TokenType.As)
                 {
-                    errorCode = this._tokenizer.GetToken();
+                    tokenType = this._tokenizer.GetToken();
                 }
-                if (errorCode == TokenType.Ident)
+                if (tokenType == TokenType.Ident)
                 {
                     if (node != null)
                     {
@@ -526,9 +526,9 @@ namespace Minetec.DataAccess.SQLTranslator
                 {
                     item.Add(node);
                 }
-                errorCode = this._tokenizer.GetToken();
+                tokenType = this._tokenizer.GetToken();
             }
-            while (errorCode == TokenType.Comma);
+            while (tokenType == TokenType.Comma);
             this._tokenizer.UngetToken();
             return item;
         }
@@ -541,7 +541,7 @@ namespace Minetec.DataAccess.SQLTranslator
         public ParseTreeNode ParseExpr()
         {
             ParseTreeNode node;
-            TokenType errorCode;
+            TokenType tokenType;
             if (bDebug)
             {
                 Debug("ParseExpr\n");
@@ -550,14 +550,14 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 return null;
             }
-            while (((errorCode = this._tokenizer.GetToken()) == TokenType.Star) || (errorCode == TokenType.Div) || (errorCode == TokenType.Plus) || (errorCode == TokenType.Minus) || (errorCode == TokenType.Concat))
+            while (((tokenType = this._tokenizer.GetToken()) == TokenType.Star) || (tokenType == TokenType.Div) || (tokenType == TokenType.Plus) || (tokenType == TokenType.Minus) || (tokenType == TokenType.Concat))
             {
                 ParseTreeNode node2 = this.ParseExpr2();
-                if (errorCode == TokenType.Star)
+                if (tokenType == TokenType.Star)
                 {
-                    errorCode = TokenType.Mul;
+                    tokenType = TokenType.Mul;
                 }
-                ParseTreeNode item = new ParseTreeNode(errorCode);
+                ParseTreeNode item = new ParseTreeNode(tokenType);
                 item.Add(node);
                 item.Add(node2);
                 node = item;
@@ -579,9 +579,9 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 Debug("ParseExpr2\n");
             }
-            TokenType errorCode = this._tokenizer.GetToken();
+            TokenType tokenType = this._tokenizer.GetToken();
             ParseTreeNode node = null;
-            if (errorCode == TokenType.Opar)
+            if (tokenType == TokenType.Opar)
             {
                 // Context saved just after "(" so that a failed subquery attempt can be rewound
                 // and parsed again as an expression.
@@ -602,39 +602,39 @@ namespace Minetec.DataAccess.SQLTranslator
                 }
                 node = new ParseTreeNode(TokenType.Opar, node);
             }
-            else if (errorCode == TokenType.Minus)
+            else if (tokenType == TokenType.Minus)
             {
                 // Unary minus binds to the whole ParseExpr that follows, so -a + b parses as
                 // Minus(Plus(a, b)).
-                node = new ParseTreeNode(errorCode, this._tokenizer.GetTokenText());
+                node = new ParseTreeNode(tokenType, this._tokenizer.GetTokenText());
                 ParseTreeNode node3 = this.ParseExpr();
                 node.Add(node3);
             }
-            else if (((errorCode == TokenType.Ident) || (errorCode == TokenType.Dddp)) || ((errorCode == TokenType.Param) || (errorCode == TokenType.ParamWithInterrogation)))
+            else if (((tokenType == TokenType.Ident) || (tokenType == TokenType.Dddp)) || ((tokenType == TokenType.Param) || (tokenType == TokenType.ParamWithInterrogation)))
             {
-                node = new ParseTreeNode(errorCode, this._tokenizer.GetTokenText());
+                node = new ParseTreeNode(tokenType, this._tokenizer.GetTokenText());
                 // Dotted names: the first element becomes the first child of a Dot node and each
                 // later part is appended, with "*" allowed as a part (t.*). A part that is neither
                 // Ident nor "*" throws a syntax error.
-                if ((errorCode = this._tokenizer.GetToken()) == TokenType.Dot)
+                if ((tokenType = this._tokenizer.GetToken()) == TokenType.Dot)
                 {
                     node = new ParseTreeNode(TokenType.Dot, node, this._tokenizer.GetTokenText());
                     bool flag = false;
-                    while (errorCode == TokenType.Dot)
+                    while (tokenType == TokenType.Dot)
                     {
-                        errorCode = this._tokenizer.GetToken();
-                        if ((errorCode != TokenType.Ident) && (errorCode != TokenType.Star))
+                        tokenType = this._tokenizer.GetToken();
+                        if ((tokenType != TokenType.Ident) && (tokenType != TokenType.Star))
                         {
                             this.SyntaxError(ErrorCode.E_MISSING_EXP);
                             return null;
                         }
-                        node.Add(new ParseTreeNode(errorCode, this._tokenizer.GetTokenText()));
-                        // After "*" errorCode stays Star, which ends the loop without reading
+                        node.Add(new ParseTreeNode(tokenType, this._tokenizer.GetTokenText()));
+                        // After "*" tokenType stays Star, which ends the loop without reading
                         // ahead. After an Ident one extra token is read, and the flag records that
                         // it must be pushed back.
-                        if (errorCode == TokenType.Ident)
+                        if (tokenType == TokenType.Ident)
                         {
-                            errorCode = this._tokenizer.GetToken();
+                            tokenType = this._tokenizer.GetToken();
                             flag = true;
                         }
                     }
@@ -648,10 +648,10 @@ namespace Minetec.DataAccess.SQLTranslator
                     this._tokenizer.UngetToken();
                 }
                 // An identifier followed by "(" becomes FunctionCall(name, params).
-                if ((errorCode = this._tokenizer.GetToken()) == TokenType.Opar)
+                if ((tokenType = this._tokenizer.GetToken()) == TokenType.Opar)
                 {
                     ParseTreeNode node4 = this.ParseParamList();
-                    if ((errorCode = this._tokenizer.GetToken()) != TokenType.Cpar)
+                    if ((tokenType = this._tokenizer.GetToken()) != TokenType.Cpar)
                     {
                         this._tokenizer.UngetToken();
                         return null;
@@ -664,24 +664,24 @@ namespace Minetec.DataAccess.SQLTranslator
                     this._tokenizer.UngetToken();
                 }
             }
-            else if (errorCode == TokenType.String)
+            else if (tokenType == TokenType.String)
             {
                 node = new ParseTreeNode(TokenType.String, this._tokenizer.GetTokenText());
             }
-            else if (errorCode == TokenType.Bracket)
+            else if (tokenType == TokenType.Bracket)
             {
                 node = new ParseTreeNode(TokenType.Bracket, this._tokenizer.GetTokenText());
             }
-            else if (errorCode == TokenType.Number)
+            else if (tokenType == TokenType.Number)
             {
                 node = new ParseTreeNode(TokenType.Number, this._tokenizer.GetTokenText());
             }
-            else if (errorCode == TokenType.Cast)
+            else if (tokenType == TokenType.Cast)
             {
                 this._tokenizer.UngetToken();
                 return this.ParseCast();
             }
-            else if (errorCode == TokenType.Case)
+            else if (tokenType == TokenType.Case)
             {
                 this._tokenizer.UngetToken();
                 return this.ParseCaseExpression();
@@ -1104,11 +1104,11 @@ namespace Minetec.DataAccess.SQLTranslator
                 Debug("ParseDataType\n");
             }
             ParseTreeNode item = null;
-            TokenType errorCode = this._tokenizer.GetToken();
-            if ((errorCode == TokenType.Char) || (errorCode == TokenType.Varchar) || (errorCode == TokenType.Nchar) || (errorCode == TokenType.Nvarchar))
+            TokenType tokenType = this._tokenizer.GetToken();
+            if ((tokenType == TokenType.Char) || (tokenType == TokenType.Varchar) || (tokenType == TokenType.Nchar) || (tokenType == TokenType.Nvarchar))
             {
-                item = new ParseTreeNode(errorCode, this._tokenizer.GetTokenText());
-                if ((errorCode = this._tokenizer.GetToken()) != TokenType.Opar)
+                item = new ParseTreeNode(tokenType, this._tokenizer.GetTokenText());
+                if ((tokenType = this._tokenizer.GetToken()) != TokenType.Opar)
                 {
                     this._tokenizer.UngetToken();
                     return item;
@@ -1120,7 +1120,7 @@ namespace Minetec.DataAccess.SQLTranslator
                     return null;
                 }
                 item.Add(node);
-                if ((errorCode = this._tokenizer.GetToken()) != TokenType.Cpar)
+                if ((tokenType = this._tokenizer.GetToken()) != TokenType.Cpar)
                 {
                     this.SyntaxError(ErrorCode.E_MISSING_PAR);
                     return null;
@@ -1128,7 +1128,7 @@ namespace Minetec.DataAccess.SQLTranslator
             }
             else
             {
-                item = new ParseTreeNode(errorCode, this._tokenizer.GetTokenText());
+                item = new ParseTreeNode(tokenType, this._tokenizer.GetTokenText());
             }
             return item;
         }
@@ -1146,18 +1146,18 @@ namespace Minetec.DataAccess.SQLTranslator
                 Debug("ParseTableReference\n");
             }
             ParseTreeNode node = null;
-            TokenType errorCode = TokenType.Ident;
+            TokenType tokenType = TokenType.Ident;
             // Saved so that a failed table/subquery attempt can be rewound. The "(" branch below
             // then retries the same text as a parenthesised join.
             TokenizerContext context = this._tokenizer.GetContext();
             if ((node = this.ParseQueryTableExpression()) != null)
             {
-                errorCode = this._tokenizer.GetToken();
-                if (errorCode == TokenType.As)
+                tokenType = this._tokenizer.GetToken();
+                if (tokenType == TokenType.As)
                 {
-                    errorCode = this._tokenizer.GetToken();
+                    tokenType = this._tokenizer.GetToken();
                 }
-                if (errorCode == TokenType.Ident)
+                if (tokenType == TokenType.Ident)
                 {
                     node.SetAlias(this._tokenizer.GetTokenText());
                 }
@@ -1176,7 +1176,7 @@ namespace Minetec.DataAccess.SQLTranslator
             }
             // Reached both after a table was read and after a rewind. In the first case "(" here
             // is consumed as a grouped join, and its result replaces the table node already read.
-            if ((errorCode = this._tokenizer.GetToken()) == TokenType.Opar)
+            if ((tokenType = this._tokenizer.GetToken()) == TokenType.Opar)
             {
                 if (((node = this.ParseJoinedTable()) == null) || (this._tokenizer.GetToken() != TokenType.Cpar))
                 {
@@ -1188,20 +1188,20 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 // INNER requires JOIN straight after it. A bare JOIN is not accepted and ends the
                 // table reference through the push-back below.
-                if (errorCode == TokenType.Inner)
+                if (tokenType == TokenType.Inner)
                 {
                     if (this._tokenizer.GetToken() != TokenType.Join)
                     {
                         return null;
                     }
-                    ParseTreeNode item = new ParseTreeNode(errorCode);
+                    ParseTreeNode item = new ParseTreeNode(tokenType);
                     item.Add(node);
                     ParseTreeNode node3 = this.ParseTableReference();
                     if (node3 == null)
                     {
                         return null;
                     }
-                    if ((errorCode = this._tokenizer.GetToken()) != TokenType.On)
+                    if ((tokenType = this._tokenizer.GetToken()) != TokenType.On)
                     {
                         return null;
                     }
@@ -1214,7 +1214,7 @@ namespace Minetec.DataAccess.SQLTranslator
                     item.Add(node4);
                     return item;
                 }
-                if (((errorCode != TokenType.Left) && (errorCode != TokenType.Right)) && (errorCode != TokenType.Full))
+                if (((tokenType != TokenType.Left) && (tokenType != TokenType.Right)) && (tokenType != TokenType.Full))
                 {
                     this._tokenizer.UngetToken();
                     return node;
@@ -1228,14 +1228,14 @@ namespace Minetec.DataAccess.SQLTranslator
                 {
                     return null;
                 }
-                ParseTreeNode node5 = new ParseTreeNode(errorCode);
+                ParseTreeNode node5 = new ParseTreeNode(tokenType);
                 node5.Add(node);
                 ParseTreeNode node6 = this.ParseTableReference();
                 if (node6 == null)
                 {
                     return null;
                 }
-                if ((errorCode = this._tokenizer.GetToken()) != TokenType.On)
+                if ((tokenType = this._tokenizer.GetToken()) != TokenType.On)
                 {
                     return null;
                 }
@@ -1266,36 +1266,36 @@ namespace Minetec.DataAccess.SQLTranslator
                 Debug("ParseQueryTableExpression\n");
             }
             ParseTreeNode item = null;
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (errorCode == TokenType.Opar)
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (tokenType == TokenType.Opar)
             {
                 item = new ParseTreeNode(TokenType.Opar);
                 ParseTreeNode node2 = this.ParseSelect();
                 if (node2 != null)
                 {
                     item.Add(node2);
-                    errorCode = this._tokenizer.GetToken();
-                    if (errorCode == TokenType.Cpar)
+                    tokenType = this._tokenizer.GetToken();
+                    if (tokenType == TokenType.Cpar)
                     {
                         return item;
                     }
                 }
                 return null;
             }
-            if ((errorCode != TokenType.Ident) && (errorCode != TokenType.Dddp))
+            if ((tokenType != TokenType.Ident) && (tokenType != TokenType.Dddp))
             {
                 return null;
             }
-            if (errorCode == TokenType.Ident)
+            if (tokenType == TokenType.Ident)
             {
-                errorCode = TokenType.TableIdent;
+                tokenType = TokenType.TableIdent;
             }
-            item = new ParseTreeNode(errorCode, this._tokenizer.GetTokenText());
-            for (errorCode = this._tokenizer.GetToken(); errorCode == TokenType.Dot; errorCode = this._tokenizer.GetToken())
+            item = new ParseTreeNode(tokenType, this._tokenizer.GetTokenText());
+            for (tokenType = this._tokenizer.GetToken(); tokenType == TokenType.Dot; tokenType = this._tokenizer.GetToken())
             {
                 item = new ParseTreeNode(TokenType.Dot, item, this._tokenizer.GetTokenText());
-                errorCode = this._tokenizer.GetToken();
-                if (errorCode == TokenType.Ident)
+                tokenType = this._tokenizer.GetToken();
+                if (tokenType == TokenType.Ident)
                 {
                     item.Add(new ParseTreeNode(TokenType.TableIdent, this._tokenizer.GetTokenText()));
                 }
@@ -1319,9 +1319,9 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 return null;
             }
-            TokenType errorCode = this._tokenizer.GetToken();
-            TokenType type2 = errorCode;
-            if (errorCode == TokenType.Inner)
+            TokenType tokenType = this._tokenizer.GetToken();
+            TokenType type2 = tokenType;
+            if (tokenType == TokenType.Inner)
             {
                 if (this._tokenizer.GetToken() != TokenType.Join)
                 {
@@ -1330,17 +1330,17 @@ namespace Minetec.DataAccess.SQLTranslator
             }
             else
             {
-                if ((errorCode != TokenType.Left) && (errorCode != TokenType.Right) && (errorCode != TokenType.Full))
+                if ((tokenType != TokenType.Left) && (tokenType != TokenType.Right) && (tokenType != TokenType.Full))
                 {
                     this._tokenizer.UngetToken();
                     return node;
                 }
-                errorCode = this._tokenizer.GetToken();
-                if (errorCode == TokenType.Outer)
+                tokenType = this._tokenizer.GetToken();
+                if (tokenType == TokenType.Outer)
                 {
-                    errorCode = this._tokenizer.GetToken();
+                    tokenType = this._tokenizer.GetToken();
                 }
-                if (errorCode != TokenType.Join)
+                if (tokenType != TokenType.Join)
                 {
                     return null;
                 }
@@ -1352,7 +1352,7 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 return null;
             }
-            if ((errorCode = this._tokenizer.GetToken()) != TokenType.On)
+            if ((tokenType = this._tokenizer.GetToken()) != TokenType.On)
             {
                 return null;
             }
@@ -1391,8 +1391,8 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 Debug("ParseGroupByClause\n");
             }
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (errorCode != TokenType.Group)
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (tokenType != TokenType.Group)
             {
                 this._tokenizer.UngetToken();
                 return null;
@@ -1419,8 +1419,8 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 Debug("ParseHavingClause\n");
             }
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (errorCode != TokenType.Having)
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (tokenType != TokenType.Having)
             {
                 this._tokenizer.UngetToken();
                 return null;
@@ -1516,8 +1516,8 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 Debug("ParseOrderByClause\n");
             }
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (errorCode != TokenType.Order)
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (tokenType != TokenType.Order)
             {
                 this._tokenizer.UngetToken();
                 return null;
@@ -1536,13 +1536,13 @@ namespace Minetec.DataAccess.SQLTranslator
                 {
                     parseTree.Add(node);
                 }
-                if (((errorCode = this._tokenizer.GetToken()) == TokenType.Asc) || (errorCode == TokenType.Desc))
+                if (((tokenType = this._tokenizer.GetToken()) == TokenType.Asc) || (tokenType == TokenType.Desc))
                 {
-                    parseTree.Add(new ParseTreeNode(errorCode));
-                    errorCode = this._tokenizer.GetToken();
+                    parseTree.Add(new ParseTreeNode(tokenType));
+                    tokenType = this._tokenizer.GetToken();
                 }
             }
-            while ((node != null) && (errorCode == TokenType.Comma));
+            while ((node != null) && (tokenType == TokenType.Comma));
             this._tokenizer.UngetToken();
             parseTree.SetToken(TokenType.Order);
             return parseTree;
@@ -1666,22 +1666,22 @@ namespace Minetec.DataAccess.SQLTranslator
             {
                 return null;
             }
-            TokenType errorCode = this._tokenizer.GetToken();
-            if (((((errorCode == TokenType.Lt) || (errorCode == TokenType.Le)) || (errorCode == TokenType.Gt)) || (errorCode == TokenType.Ge)) || ((errorCode == TokenType.Eq) || (errorCode == TokenType.Ne)))
+            TokenType tokenType = this._tokenizer.GetToken();
+            if (((((tokenType == TokenType.Lt) || (tokenType == TokenType.Le)) || (tokenType == TokenType.Gt)) || (tokenType == TokenType.Ge)) || ((tokenType == TokenType.Eq) || (tokenType == TokenType.Ne)))
             {
-                item = new ParseTreeNode(errorCode, item);
+                item = new ParseTreeNode(tokenType, item);
                 // A missing right operand is added as a null child.
                 item.Add(this.ParseExpr());
                 return item;
             }
-            if (errorCode == TokenType.Not)
+            if (tokenType == TokenType.Not)
             {
                 flag = true;
-                errorCode = this._tokenizer.GetToken();
+                tokenType = this._tokenizer.GetToken();
             }
-            if (errorCode == TokenType.In)
+            if (tokenType == TokenType.In)
             {
-                if ((errorCode = this._tokenizer.GetToken()) != TokenType.Opar)
+                if ((tokenType = this._tokenizer.GetToken()) != TokenType.Opar)
                 {
                     return null;
                 }
@@ -1704,13 +1704,13 @@ namespace Minetec.DataAccess.SQLTranslator
                 }
                 item = new ParseTreeNode(flag ? TokenType.Notin : TokenType.In, item);
                 item.Add(node2);
-                if ((errorCode = this._tokenizer.GetToken()) != TokenType.Cpar)
+                if ((tokenType = this._tokenizer.GetToken()) != TokenType.Cpar)
                 {
                     return null;
                 }
                 return item;
             }
-            if (errorCode == TokenType.Between)
+            if (tokenType == TokenType.Between)
             {
                 item = new ParseTreeNode(flag ? TokenType.NotBetween : TokenType.Between, item);
                 ParseTreeNode node3 = this.ParseExpr();
@@ -1721,7 +1721,7 @@ namespace Minetec.DataAccess.SQLTranslator
                 }
                 // This AND belongs to BETWEEN. It is read here, before ParseCondition can treat it
                 // as a logical AND.
-                if ((errorCode = this._tokenizer.GetToken()) != TokenType.And)
+                if ((tokenType = this._tokenizer.GetToken()) != TokenType.And)
                 {
                     this.SyntaxError(ErrorCode.E_MISSING_KWD, "And");
                     return null;
@@ -1736,7 +1736,7 @@ namespace Minetec.DataAccess.SQLTranslator
                 item.Add(node4);
                 return item;
             }
-            if (errorCode == TokenType.Like)
+            if (tokenType == TokenType.Like)
             {
                 ParseTreeNode node5 = this.ParseExpr();
                 if (node5 == null)
@@ -1748,14 +1748,14 @@ namespace Minetec.DataAccess.SQLTranslator
                 item.Add(node5);
                 return item;
             }
-            if (errorCode == TokenType.Is)
+            if (tokenType == TokenType.Is)
             {
-                if ((errorCode = this._tokenizer.GetToken()) == TokenType.Not)
+                if ((tokenType = this._tokenizer.GetToken()) == TokenType.Not)
                 {
                     flag = true;
-                    errorCode = this._tokenizer.GetToken();
+                    tokenType = this._tokenizer.GetToken();
                 }
-                if (errorCode != TokenType.Null)
+                if (tokenType != TokenType.Null)
                 {
                     this.SyntaxError(ErrorCode.E_MISSING_KWD, "Null");
                     return null;
