@@ -62,11 +62,8 @@ namespace Minetec.Common.Caches
 
     public bool TryGetValue (ICacheable key, out ICacheable value) {
       value = null;
-      ICache<ICacheable> cache;
-      bool found;
-      lock (_Lock)
-        found = _caches.TryGetValue (key.CacheName, out cache);
-      if (found) {
+      ICache<ICacheable> cache = Get (key.CacheName);
+      if (cache != null) {
         return cache.TryGet (key, out value);
       }
 

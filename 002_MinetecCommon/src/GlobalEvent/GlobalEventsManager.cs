@@ -118,7 +118,10 @@ namespace Minetec.Common.GlobalEvent
                 if (_LockRegister)
                     _UnRegisterList.Add(new KeyValuePair<Type, WeakReference<IGlobalWeakHandler>>(typeof(TEventArgs), new WeakReference<IGlobalWeakHandler>(globalWeakHandler)));
                 else
-                    _Listerner.RemoveAll(keyValuePair => new GlobalWeakHandlerComparer().Equals(keyValuePair, new KeyValuePair<Type, WeakReference<IGlobalWeakHandler>>(typeof(TEventArgs), new WeakReference<IGlobalWeakHandler>(globalWeakHandler))));
+                {
+                    var entry = new KeyValuePair<Type, WeakReference<IGlobalWeakHandler>>(typeof(TEventArgs), new WeakReference<IGlobalWeakHandler>(globalWeakHandler));
+                    _Listerner.RemoveAll(keyValuePair => new GlobalWeakHandlerComparer().Equals(keyValuePair, entry));
+                }
             }
         }
 
