@@ -23,8 +23,9 @@ Public Class BusinessHelper
 	Public Shared IdLogin As String
 
 	Public Shared Sub AfficherSmartDataset(ByVal sd As ISmartDataset)
-		Dim form As New FormEditSmartDataset(sd)
-		form.ShowDialog()
+		Using form As New FormEditSmartDataset(sd)
+			form.ShowDialog()
+		End Using
 	End Sub
 
 	Public Shared Function GetTypeForm(ByVal formName As String) As Type
@@ -82,8 +83,9 @@ Public Class BusinessHelper
 		End If
 		If type IsNot Nothing Then
 			Try
-				Dim f As Form = DirectCast(System.Activator.CreateInstance(type, paramList), Form)
-				res = f.ShowDialog()
+				Using f As Form = DirectCast(System.Activator.CreateInstance(type, paramList), Form)
+					res = f.ShowDialog()
+				End Using
 			Catch ex As Exception
 				[Error](ex.Message & vbLf & ex.StackTrace, "Erreur")
 			End Try
