@@ -129,21 +129,21 @@ Public Class ClsBindingControlLookUp
             ' Rebuild when no control is current yet, or when the current control has no
             ' lookup link.
             BChangerControl = _ControlCurrent Is Nothing OrElse SmartDataOfControlCurrent Is Nothing
-            ' Rebuild when moving to a different control that is not Nothing.
-            If Not BChangerControl Then BChangerControl = Not value Is Nothing AndAlso _ControlCurrent IsNot value
+            ' Rebuild when moving to a different control, or to Nothing.
+            If Not BChangerControl Then BChangerControl = _ControlCurrent IsNot value
             If Not BChangerControl Then
-                ' Same control, or Nothing: rebuild only if its linked field now has a
+                ' Same control: rebuild only if its linked field now has a
                 ' different Uri from the current one.
                 Dim _SdControlOwner As ISmartData = GetSmartDataAyantLink(value)
                 If Not _SdControlOwner Is Nothing Then BChangerControl = _SdControlOwner.Uri <> SmartDataOfControlCurrent.Uri
             End If
             If BChangerControl Then
+                RemoveHandler ObjSmartBindingSource.PositionChanged, AddressOf ObjSmartBindingSourcePositionChanged
+                RemoveHandler ObjDatagridView.CellClick, AddressOf DataGridViewCellClick
                 If Not _ControlCurrent Is Nothing Then
                     '   enlever les handlers existant 
                     RemoveHandler _ControlCurrent.TextChanged, AddressOf ControlTextChanged
                     RemoveHandler _ControlCurrent.Leave, AddressOf ControlLeave
-                    RemoveHandler ObjSmartBindingSource.PositionChanged, AddressOf ObjSmartBindingSourcePositionChanged
-                    RemoveHandler ObjDatagridView.CellClick, AddressOf DataGridViewCellClick
                     If Not ObjSmartBindingSource Is Nothing Then
                         ObjSmartBindingSource.DataSource = Nothing
                         ObjSmartBindingSource.Filter = ""
@@ -499,6 +499,8 @@ Public Class ClsBindingControlLookUp
 
     Public Sub AddHandlerControlAutre(ByVal myObject As Control)
         Debug.Print("myObject.Name=" + myObject.Name)
+        RemoveHandler myObject.Enter, AddressOf ControlsAutresEnter
+        RemoveHandler myObject.KeyPress, AddressOf ControlsAutresKeyPress
         AddHandler myObject.Enter, AddressOf ControlsAutresEnter
         AddHandler myObject.KeyPress, AddressOf ControlsAutresKeyPress
     End Sub
@@ -883,10 +885,10 @@ Public Class ClsBindingControlLookUp
         End If
         Try
             ObjDatagridView.SuspendLayout()
-            ' Prefix match on the bound column, with single quotes doubled for the filter
-            ' expression. For example, typing O'B while bound to Text gives "Text Like
-            ' 'O''B%'".
-            ObjSmartBindingSource.Filter = SmartDataOfControlCurrent.Name & " Like '" & ControlCurrent.Text.Replace("'", "''") & "%'"
+            ' Prefix match on the bound column, with single quotes doubled and wildcard and
+            ' bracket characters enclosed in brackets for the filter expression. For example,
+            ' typing O'B while bound to Text gives "Text Like 'O''B%'".
+            ObjSmartBindingSource.Filter = SmartDataOfControlCurrent.Name & " Like '" & EscapeLikeValue(ControlCurrent.Text) & "%'"
             ' Makes the first match current, so Enter, Tab or leaving the control picks it up.
             ObjSmartBindingSource.Position = 0
         Catch ex As Exception
@@ -895,6 +897,20 @@ Public Class ClsBindingControlLookUp
         ObjDatagridView.ResumeLayout()
         AddHandler ObjSmartBindingSource.PositionChanged, AddressOf ObjSmartBindingSourcePositionChanged
     End Sub
+
+    Private Shared Function EscapeLikeValue(ByVal value As String) As String
+        Dim sb As New System.Text.StringBuilder()
+        For Each c As Char In value
+            If c = "["c OrElse c = "]"c OrElse c = "*"c OrElse c = "%"c Then
+                sb.Append("["c).Append(c).Append("]"c)
+            ElseIf c = "'"c Then
+                sb.Append("''")
+            Else
+                sb.Append(c)
+            End If
+        Next
+        Return sb.ToString()
+    End Function
 
     Public Sub DataGridViewCellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
         Debug.Print("Control {0}", ControlCurrent.Name)
@@ -967,7 +983,7 @@ Public Class ClsBindingControlLookUp
         ' the row are kept, so the table may have fewer columns.
         If Columns = "" Or Columns = "*" Then
             For Each smData As ISmartData In smartDataset
-                col = New DataColumn(smData.Name, smData.Value.GetType())
+                col = New DataColumn(smData.Name, If(smData.Value Is Nothing, GetType(Object), smData.Value.GetType()))
                 col.DefaultValue = smData.DataType.Default
                 toreturn.Columns.Add(col)
             Next
@@ -975,7 +991,7 @@ Public Class ClsBindingControlLookUp
             Dim colsArray() As String = Split(Columns, ",")
             For Each str As String In colsArray
                 If smartDataset.Contains(str.Trim()) Then
-                    col = New DataColumn(str, smartDataset(str.Trim).Value.GetType())
+                    col = New DataColumn(str, If(smartDataset(str.Trim).Value Is Nothing, GetType(Object), smartDataset(str.Trim).Value.GetType()))
                     col.DefaultValue = smartDataset(str.Trim).DataType.Default
                     toreturn.Columns.Add(col)
                 End If
