@@ -68,21 +68,15 @@ Partial Public Class FormCustomerEdit
 			txtCountry.Enabled = False
 		End If
 		
-		' Runs on every load, for edits too; only region "00" users can then change these fields.
-		Me._SmartDataset.Item("Region").Value = SmartUser.Region
-		Me._SmartDataset.Item("Country").Value = SmartUser.Country
+		' Runs only for a new customer; only region "00" users can then change these fields.
+		If Me._IsNew Then
+			Me._SmartDataset.Item("Region").Value = SmartUser.Region
+			Me._SmartDataset.Item("Country").Value = SmartUser.Country
+		End If
 	End sub
 
     Private Sub BtnOkClick(ByVal sender As Object, ByVal e As EventArgs)
         Try
-			'INCREMENTER  VALEUR COMPTEUR**
-				Dim query As IDbQueryManager = Services.ServicesManager.Services.GetService(Of IDbQueryManager)()
-				Dim dam As IDataAccessManager = Services.ServicesManager.Services.GetService(Of Minetec.DataAccess.IDataAccessManager)()
-				' Advances the stored counter on every OK click, new or edited, before the
-				' empty-key check.
-				Dim req As String = query.GetQuery("Update_Compteur","CustomerId")			
-				dam.GetDataAccess("System").ExecuteScalar(req)
-				
             Dim value As String = CStr(Me._SmartDataset(SmartDatasetCollectionCustomers.PrimaryKeyName).ToString)
             SmartCustomer.LoadData(_SmartDataset)
 
@@ -92,6 +86,12 @@ Partial Public Class FormCustomerEdit
                     SmartCustomer.Update()
                 Else
                     SmartCustomer.Add()
+                    'INCREMENTER  VALEUR COMPTEUR**
+                    Dim query As IDbQueryManager = Services.ServicesManager.Services.GetService(Of IDbQueryManager)()
+                    Dim dam As IDataAccessManager = Services.ServicesManager.Services.GetService(Of Minetec.DataAccess.IDataAccessManager)()
+                    ' Advances the stored counter only once a new customer has been added.
+                    Dim req As String = query.GetQuery("Update_Compteur","CustomerId")
+                    dam.GetDataAccess("System").ExecuteScalar(req)
                 End If
 
                 SmartDatasetCollectionCustomers.SmartDatasetCurrent = Me._SmartDataset
