@@ -63,8 +63,8 @@ Partial Public Class FormEditSmartDataset
                 Me.positionLigne = treeDatagridView1.CurrentCell.RowIndex
             End If
 
-            isloading = True
             Me.AddOrRemoveHandler(False)
+            isloading = True
             ' Must be cleared before the rows are rebuilt, or the Add calls in
             ' DisplaySmartDatasetInTreeGridView throw on Uris already present.
             Me.smartDataDictionary.Clear()
@@ -171,6 +171,7 @@ Partial Public Class FormEditSmartDataset
             ' Dictionary.Add throws on a duplicate Uri, so every rebuild must clear the
             ' dictionary first. Lazily expanded sets add their entries here too.
             smartDataDictionary.Add(smartdata.Uri, nodeSmartData)
+            If Not isloading Then AddHandler smartdata.ValueChanged, AddressOf SmartDataValueChanged
 
             Try
                 Me.AffecteValueCell(nodeSmartData, 1, smartdata, True)
@@ -419,7 +420,7 @@ Partial Public Class FormEditSmartDataset
                 Else
                     If nodeSmartDataset.Tag.GetType.Name = "SmartData" Then
                         Dim smartData As Minetec.SmartDataset.ISmartData = DirectCast(nodeSmartDataset.Tag, Minetec.SmartDataset.ISmartDataAdmin)
-                        If Not nodeSmartDataset.Cells(1).Value.Equals(smartData.Value) Then
+                        If Not Object.Equals(nodeSmartDataset.Cells(1).Value, smartData.Value) Then
 
 
                             Try
@@ -457,12 +458,12 @@ Partial Public Class FormEditSmartDataset
 
         Try
 
-            ' Set first so cell writes during shutdown are ignored.
+            Me.AddOrRemoveHandler(False)
+
+            ' Set so cell writes during shutdown are ignored.
             isloading = True
 
             Me.timer1.Stop()
-
-            Me.AddOrRemoveHandler(False)
 
             ' Detached so the dataset no longer calls back into a closed form.
             RemoveHandler _SmartDatasetConfiguration.Changed, AddressOf SmartDatasetConfiguration_Changed
@@ -575,7 +576,9 @@ Partial Public Class FormEditSmartDataset
 
                 ' Only the shown set changes; the binding source still holds the set given to
                 ' the constructor.
+                RemoveHandler _SmartDatasetConfiguration.Changed, AddressOf SmartDatasetConfiguration_Changed
                 _SmartDatasetConfiguration = _SmartDatasetConfiguration.Parent
+                AddHandler _SmartDatasetConfiguration.Changed, AddressOf SmartDatasetConfiguration_Changed
                 Me.DisplaySmartDataset()
             End If
 
@@ -623,11 +626,11 @@ Partial Public Class FormEditSmartDataset
             Dim Text As String = Clipboard.GetText
             Dim ds As Minetec.SmartDataset.ISmartDataset = BusinessProject.BusinessHelper.CreateSmartDataSetFromText(Text)
 
-            ' Any failure in reading, parsing or injecting is discarded without a message.
+            ' Any failure in reading, parsing or injecting is shown in a message.
             Minetec.SmartDataset.Injection.SmartDatasetInjectionExtension.Inject(Me._SmartDatasetConfiguration.Root, ds)
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
