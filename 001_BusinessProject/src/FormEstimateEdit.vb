@@ -18,6 +18,7 @@ Public Partial Class FormEstimateEdit
 	Private _SmartDataset As ISmartDataset
 	
 	Private SmartEstimate As ISmartEstimate = Nothing
+	Private _CompteurAvance As Boolean = False
 	
 	Public ID_Devis_pour_Revision As String
 	Private frmWait As Frm_Wait
@@ -43,9 +44,11 @@ Public Partial Class FormEstimateEdit
 		
 		_SmartDataset = smartDataset
 		' When no dataset is passed, the binding source keeps the dataset it loaded from its
-		' designer file, and _SmartDataset stays Nothing.
+		' designer file, and _SmartDataset takes that dataset.
 		If Not _SmartDataset Is Nothing Then
 			smartDataSetBindingSource1.smartDataset = _SmartDataset
+		Else
+			_SmartDataset = smartDataSetBindingSource1.smartDataset
 		End If
 		_IsNew = isNew
 		If _IsNew Then
@@ -105,12 +108,16 @@ Public Partial Class FormEstimateEdit
 				Dim dba As IDataAccessManager = ServicesManager.Services.GetService(Of IDataAccessManager)()
 				' The counter is advanced only when a new estimate is saved, consuming the
 				' number reserved in the constructor.
-				Dim query As String = dbquery.GetQuery("Update_Compteur", "EstimateId")
-				dba.GetDataAccess("System").ExecuteScalar(query)
+				Dim query As String
+				If Not _CompteurAvance Then
+					query = dbquery.GetQuery("Update_Compteur", "EstimateId")
+					dba.GetDataAccess("System").ExecuteScalar(query)
+					_CompteurAvance = True
 
-				' The revision counter is keyed by the number assigned in the constructor, not
-				' by the key the estimate ends up saved under.
-				Creation_Compteur_Revision(ID_Devis_pour_Revision)
+					' The revision counter is keyed by the number assigned in the constructor, not
+					' by the key the estimate ends up saved under.
+					Creation_Compteur_Revision(ID_Devis_pour_Revision)
+				End If
 				
 				query = dbquery.GetQuery("DBQ_SECTEUR", BusinessHelper.IdLogin)
 				Dim region = dba.GetDataAccess("System").ExecuteScalar(query)
@@ -170,7 +177,7 @@ Public Partial Class FormEstimateEdit
 	Private Sub BtnSearchCustomerClick(sender As Object, e As EventArgs)
 		Dim key As String = _SmartDataset(SmartDatasetCollectionCustomers.PrimaryKeyName).ToString
 		Dim sdsCustomer As ISmartDataset = Nothing
-		If (key <> "") OrElse SmartDatasetCollectionCustomers.Exists(key) Then
+		If (key <> "") AndAlso SmartDatasetCollectionCustomers.Exists(key) Then
 			sdsCustomer = SmartDatasetCollectionCustomers.Get(key)
 			SmartDatasetCollectionCustomers.SmartDatasetCurrent = sdsCustomer
 		End If
@@ -259,7 +266,7 @@ Public Partial Class FormEstimateEdit
 	Public Sub RechercheClient()
 		Dim key As String = _SmartDataset(SmartDatasetCollectionCustomers.PrimaryKeyName).ToString
 		Dim sdsCustomer As ISmartDataset = Nothing
-		If (key <> "") OrElse SmartDatasetCollectionCustomers.Exists(key) Then
+		If (key <> "") AndAlso SmartDatasetCollectionCustomers.Exists(key) Then
 			sdsCustomer = SmartDatasetCollectionCustomers.Get(key)
 			SmartDatasetCollectionCustomers.SmartDatasetCurrent = sdsCustomer
 		End If
