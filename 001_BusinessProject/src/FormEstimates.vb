@@ -56,15 +56,19 @@ Partial Public Class FormEstimates
             ' ColTelephone has no DataPropertyName, so its values are lost whenever rows are
             ' rebuilt and must be filled again here.
             For Each r As DataGridViewRow In Me.datagridView1.Rows
-                id = CType(r.Cells(customerIdDataGridViewTextBoxColumn.Name).Value, String)
-                smartdataset = CommandsHelper.SmartDatasetCollectionCustomers.Get(id)
-                If smartdataset IsNot Nothing Then
-                    r.Cells(ColTelephone.Name).Value = smartdataset.Item("Phone").Value
-                End If
+                Try
+                    id = CType(r.Cells(customerIdDataGridViewTextBoxColumn.Name).Value, String)
+                    smartdataset = CommandsHelper.SmartDatasetCollectionCustomers.Get(id)
+                    If smartdataset IsNot Nothing Then
+                        r.Cells(ColTelephone.Name).Value = smartdataset.Item("Phone").Value
+                    End If
+                Catch ex As Exception
+                    BusinessHelper.TraceErreur("actualiseColTelephone : " & ex.Message)
+                End Try
             Next
             Me.datagridView1.Refresh()
         Catch ex As Exception
-
+            BusinessHelper.TraceErreur("actualiseColTelephone : " & ex.Message)
         End Try
 
     End Sub
@@ -124,7 +128,8 @@ Partial Public Class FormEstimates
                     End If
                 End If
             End If
-        Catch
+        Catch ex As Exception
+            BusinessHelper.TraceErreur("SmartBindingSourcePositionChanged : " & ex.Message)
         End Try
 
     End Sub
