@@ -144,14 +144,14 @@ Partial Class FormUsers
 		'firstNameDataGridViewTextBoxColumn
 		'
 		Me.firstNameDataGridViewTextBoxColumn.DataPropertyName = "FirstName"
-		Me.firstNameDataGridViewTextBoxColumn.HeaderText = "Nom"
+		Me.firstNameDataGridViewTextBoxColumn.HeaderText = "Prénom"
 		Me.firstNameDataGridViewTextBoxColumn.Name = "firstNameDataGridViewTextBoxColumn"
 		Me.firstNameDataGridViewTextBoxColumn.ReadOnly = true
 		'
 		'lastNameDataGridViewTextBoxColumn
 		'
 		Me.lastNameDataGridViewTextBoxColumn.DataPropertyName = "LastName"
-		Me.lastNameDataGridViewTextBoxColumn.HeaderText = "Prénom"
+		Me.lastNameDataGridViewTextBoxColumn.HeaderText = "Nom"
 		Me.lastNameDataGridViewTextBoxColumn.Name = "lastNameDataGridViewTextBoxColumn"
 		Me.lastNameDataGridViewTextBoxColumn.ReadOnly = true
 		'
