@@ -87,6 +87,9 @@ Partial Public Class Frm_Config
         If _SmartDatasetConfiguration IsNot Nothing Then
             smartDataSetBindingSourceConfiguration.SmartDataset = _SmartDatasetConfiguration
         End If
+        If _SmartDatasetTechnicalData IsNot Nothing Then
+            smartDataSetBindingSourceTechnicalData.SmartDataset = _SmartDatasetTechnicalData
+        End If
 
 
 
@@ -110,8 +113,8 @@ Partial Public Class Frm_Config
     End Sub
 
     ''' <summary>
-    ''' The output properties are read from the binding sources, so the technical data given to the
-    ''' constructor is replaced by whatever its binding source holds.
+    ''' The output properties are read from the binding sources, which hold the datasets given to
+    ''' the constructor.
     ''' </summary>
     Private Sub BtnOkClick(sender As Object, e As EventArgs)
         ' on set les variables de sortie
@@ -298,6 +301,7 @@ Partial Public Class Frm_Config
         If choice.SelectedPath <> "" Then
             textBox1.Text = choice.SelectedPath
         End If
+        choice.Dispose()
     End Sub
 
 #End Region
