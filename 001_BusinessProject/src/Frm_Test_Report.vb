@@ -96,6 +96,10 @@ Private Sub FormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.smartDataSetBindingSourceConfiguration.SmartDataset = Me._SmartDatasetConfiguration
     End If
 
+    If Me._SmartDatasetTechnicalData IsNot Nothing Then
+        Me.smartDataSetBindingSourceTechnicalData.SmartDataset = Me._SmartDatasetTechnicalData
+    End If
+
 End Sub
 
 ''' <summary>
