@@ -261,25 +261,20 @@ Namespace SCH_Definition
         End Function
 
 		''' <summary>
-		''' A change of model key resets every dependent choice list: bay widths, decks, base jacks,
+		''' A change of model key checks every dependent choice list: bay widths, decks, base jacks,
 		''' guardrails, both access types and the consoles of each level. Each block follows the
 		''' same rule and must keep it if a list is added.
 		''' </summary>
 		Public Sub KeyChangedRule(root As ISmartDataset, value As String)
-            ' The key is captured before the loop and is not refreshed after a reset. The loop
-            ' stops at the first listed key equal to it. A selection equal to the first listed key
-            ' is kept, and any other selection is reset to the second listed key.
+            ' The key is captured before the check. A selection found among the listed keys is
+            ' kept, and any other selection is reset to the second listed key.
             Dim strkeyLargeurTravee As String = GP(Of Echafaudage).Largeur_Travees.Key
             ' ElementAt(1) is only reached inside this Count > 1 branch, which keeps the index in
             ' range.
             If GP(Of Echafaudage).Largeur_Travees.GetSmartKeys.Count > 1 Then
-                For Each keytext In GP(Of Echafaudage).Largeur_Travees.GetSmartKeys
-                    If Not strkeyLargeurTravee = keytext.Key Then
-                        RAZ_SmartDataset(GP(Of Echafaudage).Largeur_Travees, True, GP(Of Echafaudage).Largeur_Travees.GetSmartKeys.ElementAt(1).Key)
-                    Else
-                        Exit For
-                    End If
-                Next
+                If Not GP(Of Echafaudage).Largeur_Travees.GetSmartKeys.Any(Function(keytext) strkeyLargeurTravee = keytext.Key) Then
+                    RAZ_SmartDataset(GP(Of Echafaudage).Largeur_Travees, True, GP(Of Echafaudage).Largeur_Travees.GetSmartKeys.ElementAt(1).Key)
+                End If
             Else
                 ' With one available key or none there is no second key to fall back on, so the
                 ' list is reset with Nothing instead.
@@ -288,78 +283,54 @@ Namespace SCH_Definition
 
             Dim strKeyPlancher As String = GP(Of Echafaudage).Plancher.Key
             If GP(Of Echafaudage).Plancher.GetSmartKeys.Count > 1 Then
-                For Each keytext In GP(Of Echafaudage).Plancher.GetSmartKeys
-                    If Not strKeyPlancher = keytext.Key Then
-                        RAZ_SmartDataset(GP(Of Echafaudage).Plancher, True, GP(Of Echafaudage).Plancher.GetSmartKeys.ElementAt(1).Key)
-                    Else
-                        Exit For
-                    End If
-                Next
+                If Not GP(Of Echafaudage).Plancher.GetSmartKeys.Any(Function(keytext) strKeyPlancher = keytext.Key) Then
+                    RAZ_SmartDataset(GP(Of Echafaudage).Plancher, True, GP(Of Echafaudage).Plancher.GetSmartKeys.ElementAt(1).Key)
+                End If
             Else
                 RAZ_SmartDataset(GP(Of Echafaudage).Plancher, True, Nothing)
             End If
 
             Dim strKeyVerinDepart As String = GP(Of Echafaudage).Verin_Depart.Key
             If GP(Of Echafaudage).Verin_Depart.GetSmartKeys.Count > 1 Then
-                For Each keytext In GP(Of Echafaudage).Verin_Depart.GetSmartKeys
-                    If Not strKeyVerinDepart = keytext.Key Then
-                        RAZ_SmartDataset(GP(Of Echafaudage).Verin_Depart, True, GP(Of Echafaudage).Verin_Depart.GetSmartKeys.ElementAt(1).Key)
-                    Else
-                        Exit For
-                    End If
-                Next
+                If Not GP(Of Echafaudage).Verin_Depart.GetSmartKeys.Any(Function(keytext) strKeyVerinDepart = keytext.Key) Then
+                    RAZ_SmartDataset(GP(Of Echafaudage).Verin_Depart, True, GP(Of Echafaudage).Verin_Depart.GetSmartKeys.ElementAt(1).Key)
+                End If
             Else
                 RAZ_SmartDataset(GP(Of Echafaudage).Verin_Depart, True, Nothing)
             End If
 
             Dim strKeyVerinDepart2 As String = GP(Of Echafaudage).Verin_Depart.Key
             If GP(Of Echafaudage).Verin_Depart.GetSmartKeys.Count > 1 Then
-                For Each keytext In GP(Of Echafaudage).Verin_Depart.GetSmartKeys
-                    If Not strKeyVerinDepart2 = keytext.Key Then
-                        RAZ_SmartDataset(GP(Of Echafaudage).Verin_Depart, True, GP(Of Echafaudage).Verin_Depart.GetSmartKeys.ElementAt(1).Key)
-                    Else
-                        Exit For
-                    End If
-                Next
+                If Not GP(Of Echafaudage).Verin_Depart.GetSmartKeys.Any(Function(keytext) strKeyVerinDepart2 = keytext.Key) Then
+                    RAZ_SmartDataset(GP(Of Echafaudage).Verin_Depart, True, GP(Of Echafaudage).Verin_Depart.GetSmartKeys.ElementAt(1).Key)
+                End If
             Else
                 RAZ_SmartDataset(GP(Of Echafaudage).Verin_Depart, True, Nothing)
             End If
 
             Dim strKeyGardeCorps As String = GP(Of Echafaudage).Garde_Corps.Key
             If GP(Of Echafaudage).Garde_Corps.GetSmartKeys.Count > 1 Then
-                For Each keytext In GP(Of Echafaudage).Garde_Corps.GetSmartKeys
-                    If Not strKeyGardeCorps = keytext.Key Then
-                        RAZ_SmartDataset(GP(Of Echafaudage).Garde_Corps, True, GP(Of Echafaudage).Garde_Corps.GetSmartKeys.ElementAt(1).Key)
-                    Else
-                        Exit For
-                    End If
-                Next
+                If Not GP(Of Echafaudage).Garde_Corps.GetSmartKeys.Any(Function(keytext) strKeyGardeCorps = keytext.Key) Then
+                    RAZ_SmartDataset(GP(Of Echafaudage).Garde_Corps, True, GP(Of Echafaudage).Garde_Corps.GetSmartKeys.ElementAt(1).Key)
+                End If
             Else
                 RAZ_SmartDataset(GP(Of Echafaudage).Garde_Corps, True, Nothing)
             End If
 
             Dim strKeyAccesLisse As String = GP(Of Echafaudage).Acces_Lisse.Key
             If GP(Of Echafaudage).Acces_Lisse.GetSmartKeys.Count > 1 Then
-                For Each keytext In GP(Of Echafaudage).Acces_Lisse.GetSmartKeys
-                    If Not strKeyAccesLisse = keytext.Key Then
-                        RAZ_SmartDataset(GP(Of Echafaudage).Acces_Lisse, True, GP(Of Echafaudage).Acces_Lisse.GetSmartKeys.ElementAt(1).Key)
-                    Else
-                        Exit For
-                    End If
-                Next
+                If Not GP(Of Echafaudage).Acces_Lisse.GetSmartKeys.Any(Function(keytext) strKeyAccesLisse = keytext.Key) Then
+                    RAZ_SmartDataset(GP(Of Echafaudage).Acces_Lisse, True, GP(Of Echafaudage).Acces_Lisse.GetSmartKeys.ElementAt(1).Key)
+                End If
             Else
                 RAZ_SmartDataset(GP(Of Echafaudage).Acces_Lisse, True, Nothing)
             End If
 
             Dim strKeyAccesSimple As String = GP(Of Echafaudage).Acces_Simple.Key
             If GP(Of Echafaudage).Acces_Simple.GetSmartKeys.Count > 1 Then
-                For Each keytext In GP(Of Echafaudage).Acces_Simple.GetSmartKeys
-                    If Not strKeyAccesSimple = keytext.Key Then
-                        RAZ_SmartDataset(GP(Of Echafaudage).Acces_Simple, True, GP(Of Echafaudage).Acces_Simple.GetSmartKeys.ElementAt(1).Key)
-                    Else
-                        Exit For
-                    End If
-                Next
+                If Not GP(Of Echafaudage).Acces_Simple.GetSmartKeys.Any(Function(keytext) strKeyAccesSimple = keytext.Key) Then
+                    RAZ_SmartDataset(GP(Of Echafaudage).Acces_Simple, True, GP(Of Echafaudage).Acces_Simple.GetSmartKeys.ElementAt(1).Key)
+                End If
             Else
                 RAZ_SmartDataset(GP(Of Echafaudage).Acces_Simple, True, Nothing)
             End If
@@ -372,13 +343,9 @@ Namespace SCH_Definition
                 For Each nv In tv.NIVEAUX.GetChilds(Of NIVEAU)
                     strKeyConsoles = nv.CONSOLES.Key
                     If nv.CONSOLES.GetSmartKeys.Count > 1 Then
-                        For Each keytext In nv.CONSOLES.GetSmartKeys
-                            If Not strKeyConsoles = keytext.Key Then
-                                RAZ_SmartDataset(nv.CONSOLES, True, nv.CONSOLES.GetSmartKeys.ElementAt(1).Key)
-                            Else
-                                Exit For
-                            End If
-                        Next
+                        If Not nv.CONSOLES.GetSmartKeys.Any(Function(keytext) strKeyConsoles = keytext.Key) Then
+                            RAZ_SmartDataset(nv.CONSOLES, True, nv.CONSOLES.GetSmartKeys.ElementAt(1).Key)
+                        End If
                     Else
                         RAZ_SmartDataset(nv.CONSOLES, True, Nothing)
                     End If
