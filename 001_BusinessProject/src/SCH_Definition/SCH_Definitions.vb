@@ -16,7 +16,7 @@ Public NotInheritable Class GARDE_CORPS_GAUCHE
             If index = 0 Then
                 Return Me
             Else
-                Return DirectCast(CObj(Parent.Childs(String.Format("GARDE_CORPS_GAUCHE[{0}]", index))), GARDE_CORPS_GAUCHE)
+                Return New GARDE_CORPS_GAUCHE(Parent.Childs(String.Format("GARDE_CORPS_GAUCHE[{0}]", index)))
             End If
         End Get
     End Property
