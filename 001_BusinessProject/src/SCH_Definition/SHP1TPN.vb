@@ -239,7 +239,7 @@ Public NotInheritable Class SHP1TPN
     Default Public ReadOnly Property this(ByVal index As Integer) As SHP1TPN
         Get
             If (index = 0) Then Return Me
-            Return Parent.Childs("SHP1TPN[" + index.ToString + "]")
+            Return New SHP1TPN(Parent.Childs("SHP1TPN[" + index.ToString + "]"))
         End Get
     End Property
 
