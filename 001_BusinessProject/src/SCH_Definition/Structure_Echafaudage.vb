@@ -25,7 +25,7 @@ Namespace SCH_Definition
 		Default Public ReadOnly Property this(ByVal index as Integer) As Structure_Echafaudage
 		Get
 			If index = 0 Then Return Me
-			Return Parent.Childs("Structure_Echafaudage[" & index & "]")
+			Return New Structure_Echafaudage(Parent.Childs("Structure_Echafaudage[" & index & "]"))
 		End Get
 		End Property
 		#End Region
