@@ -26,7 +26,7 @@ Namespace SCH_Nomenclature
         End Function
         Default Public ReadOnly Property this(ByVal index As Integer) As Document
             Get
-                Return If(index = 0, Me, CType(Parent.Childs.[Get](String.Format("Document[{0}]", index)), Document))
+                Return If(index = 0, Me, New Document(Parent.Childs.[Get](String.Format("Document[{0}]", index))))
             End Get
         End Property
 
@@ -87,7 +87,7 @@ Namespace SCH_Nomenclature
         End Function
         Default Public ReadOnly Property this(ByVal index As Integer) As Data
             Get
-                Return If(index = 0, Me, CType(Parent.Childs.[Get](String.Format("Data[{0}]", index)), Data))
+                Return If(index = 0, Me, New Data(Parent.Childs.[Get](String.Format("Data[{0}]", index))))
             End Get
         End Property
 
@@ -132,7 +132,7 @@ Namespace SCH_Nomenclature
         End Function
         Default Public ReadOnly Property this(ByVal index As Integer) As Liste_Nomenclature
             Get
-                Return If(index = 0, Me, CType(Parent.Childs.[Get](String.Format("Liste_Nomenclature[{0}]", index)), Liste_Nomenclature))
+                Return If(index = 0, Me, New Liste_Nomenclature(Parent.Childs.[Get](String.Format("Liste_Nomenclature[{0}]", index))))
             End Get
         End Property
 
