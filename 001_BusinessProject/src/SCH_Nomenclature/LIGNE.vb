@@ -29,9 +29,9 @@ Public NotInheritable Class LIGNE
       If index = 0 Then
         Return Me
       End If
-      ' Index 0 is this node. Other indexes name a sibling "LIGNE[n]" under Parent. DirectCast
-      ' throws if that child is not already a LIGNE, whereas At wraps it.
-      Return DirectCast(Parent.Childs(String.Format("LIGNE[{0}]", index)), LIGNE)
+      ' Index 0 is this node. Other indexes name a sibling "LIGNE[n]" under Parent, wrapped the
+      ' same way At wraps it.
+      Return New LIGNE(Parent.Childs(String.Format("LIGNE[{0}]", index)))
     End Get
   End Property
 
@@ -451,9 +451,9 @@ Public NotInheritable Class LIGNE
 
   Public Sub Prix_Vente_NetChangedRule(ByVal root As ISmartDataset, ByVal value As Double)
     Dim prix_Vente_Net_Saisi_ As Boolean = False
-    ' Any price other than PCCom counts as a manual entry and clears the margin entry. A price
-    ' equal to PCCom counts as not entered.
-    If value <> PCCom Then
+    ' Any price other than PCCom or the computed price counts as a manual entry and clears the
+    ' margin entry. A price equal to either counts as not entered.
+    If value <> PCCom And value <> Prix_Vente_Net_Calcule Then
       prix_Vente_Net_Saisi_ = True
       TauxDeMarge_Saisi = False
     Else
@@ -461,8 +461,8 @@ Public NotInheritable Class LIGNE
 
     End If
     Me.Prix_Vente_Net_Saisi = prix_Vente_Net_Saisi_
-    ' This only runs when the price equals PCCom and is not zero. If the list's net total is below
-    ' its commercial cost total, the price is reset to PCCom. That value takes the not-entered
+    ' This only runs when the price equals PCCom or the computed price and is not zero. If the
+    ' list's net total is below its commercial cost total, the price is reset to PCCom. That value takes the not-entered
     ' branch again.
     If Not prix_Vente_Net_Saisi_ And Not value = 0.0 Then
       If Me.GP(Of Liste_Nomenclature)().LIGNES.Total_Prix_Net < Me.GP(Of Liste_Nomenclature)().LIGNES.Total_PC_Com Then
