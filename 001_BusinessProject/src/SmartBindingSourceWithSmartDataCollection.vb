@@ -63,7 +63,7 @@ Public Class SmartBindingSourceWithSmartDataCollection
         RemoveHandler _SmartBindingSource.PositionChanged, AddressOf _SmartBindingSourcePositionChanged
         _SmartBindingSource.SmartDatasetCollection = ""
         _SmartBindingSource.SmartDatasetCollection = _SmartDatasetCollectionName
-        Dim ipos As Integer = GetPositionSmartDataset(_SmartDatasetCollection.SmartDatasetCurrent, False)
+        Dim ipos As Integer = GetPositionSmartDataset(_SmartDatasetCollection.SmartDatasetCurrent, True)
 
         ' If the current record is not in the rebound list, falls back to the first row (errors
         ' ignored, as on an empty list) and makes that row current, possibly Nothing.
@@ -77,6 +77,9 @@ Public Class SmartBindingSourceWithSmartDataCollection
 
             End If
             _SmartDatasetCollection.SmartDatasetCurrent = TryCast(_SmartBindingSource.Current, ISmartDataset)
+            ' SmartDatasetCurrentChanged may have reattached it; detached again before the single
+            ' reattach below.
+            RemoveHandler _SmartBindingSource.PositionChanged, AddressOf _SmartBindingSourcePositionChanged
         End If
 
         AddHandler _SmartBindingSource.PositionChanged, AddressOf _SmartBindingSourcePositionChanged
