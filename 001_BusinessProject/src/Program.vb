@@ -251,13 +251,12 @@ Namespace Sch_Choix_Client_Pour_Devis
         End Property
         ''' <summary>
         ''' Index 0 is this instance. Any other index reads the sibling named by position under the
-        ''' parent, e.g. 2 reads "Document[2]". The indexer casts the child itself, while At wraps
-        ''' it in a new Document.
+        ''' parent, e.g. 2 reads "Document[2]", wrapped in a new Document as At does.
         ''' </summary>
         Default Public Overloads ReadOnly Property this(ByVal index As Integer) As Document
             Get
                 If index = 0 Then Return Me
-                Return CType(Me.Parent.Childs(String.Format("Document[{0}]", index)), Document)
+                Return New Document(Me.Parent.Childs(String.Format("Document[{0}]", index)))
             End Get
         End Property
         ''' <summary>
@@ -291,7 +290,7 @@ Namespace Sch_Choix_Client_Pour_Devis
         Default Public Overloads ReadOnly Property this(ByVal index As Integer) As Data
             Get
                 If index = 0 Then Return Me
-                Return CType(Me.Parent.Childs(String.Format("Data[{0}]", index)), Data)
+                Return New Data(Me.Parent.Childs(String.Format("Data[{0}]", index)))
             End Get
         End Property
         ''' <summary>
@@ -364,7 +363,7 @@ Namespace Sch_Choix_Client_Pour_Devis
         Default Public Overloads ReadOnly Property this(ByVal index As Integer) As Client
             Get
                 If index = 0 Then Return Me
-                Return CType(Me.Parent.Childs(String.Format("Client[{0}]", index)), Client)
+                Return New Client(Me.Parent.Childs(String.Format("Client[{0}]", index)))
             End Get
         End Property
         Public Shared Function CreateInstance(ByVal smartDataset As Minetec.SmartDataset.ISmartDataset) As Client
@@ -470,7 +469,7 @@ Namespace SCH_Definition
         Default Public Overloads ReadOnly Property this(ByVal index As Integer) As Document
             Get
                 If index = 0 Then Return Me
-                Return CType(Me.Parent.Childs(String.Format("Document[{0}]", index)), Document)
+                Return New Document(Me.Parent.Childs(String.Format("Document[{0}]", index)))
             End Get
         End Property
         ''' <summary>
@@ -503,7 +502,7 @@ Namespace SCH_Definition
         Default Public Overloads ReadOnly Property this(ByVal index As Integer) As Data
             Get
                 If index = 0 Then Return Me
-                Return CType(Me.Parent.Childs(String.Format("Data[{0}]", index)), Data)
+                Return New Data(Me.Parent.Childs(String.Format("Data[{0}]", index)))
             End Get
         End Property
         ''' <summary>

@@ -25,7 +25,7 @@ Namespace SCH_Definition
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("Type_Facade_Support[{0}]", index)), Type_Facade_Support)
+                    Return New Type_Facade_Support(Me.Parent.Childs(String.Format("Type_Facade_Support[{0}]", index)))
                 End If
             End Get
         End Property
@@ -103,7 +103,7 @@ Namespace SCH_Definition
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("TRAVEE[{0}]", index)), TRAVEE)
+                    Return New TRAVEE(Me.Parent.Childs(String.Format("TRAVEE[{0}]", index)))
                 End If
             End Get
         End Property
@@ -352,7 +352,7 @@ Namespace SCH_Definition
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("TRAVEES[{0}]", index)), TRAVEES)
+                    Return New TRAVEES(Me.Parent.Childs(String.Format("TRAVEES[{0}]", index)))
                 End If
             End Get
         End Property
@@ -511,7 +511,7 @@ Namespace SCH_Definition
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("NIVEAUX[{0}]", index)), NIVEAUX)
+                    Return New NIVEAUX(Me.Parent.Childs(String.Format("NIVEAUX[{0}]", index)))
                 End If
             End Get
         End Property

@@ -31,7 +31,7 @@ Public NotInheritable Class CONSOLES
             If index = 0 Then
                 Return Me
             Else
-                Return Me.Parent.Childs("CONSOLES[" & index & "]")
+                Return New CONSOLES(Me.Parent.Childs("CONSOLES[" & index & "]"))
             End If
         End Get
     End Property
@@ -139,7 +139,7 @@ Public NotInheritable Class ANCRAGES
             If index = 0 Then
                 Return Me
             Else
-                Return Me.Parent.Childs("ANCRAGES[" & index & "]")
+                Return New ANCRAGES(Me.Parent.Childs("ANCRAGES[" & index & "]"))
             End If
         End Get
     End Property
@@ -208,7 +208,7 @@ Public NotInheritable Class AMARRAGE
             If index = 0 Then
                 Return Me
             Else
-                Return Me.Parent.Childs("AMARRAGE[" & index & "]")
+                Return New AMARRAGE(Me.Parent.Childs("AMARRAGE[" & index & "]"))
             End If
         End Get
     End Property
@@ -270,7 +270,7 @@ Public NotInheritable Class Donnees_Construction_3D
             If index = 0 Then
                 Return Me
             Else
-                Return Me.Parent.Childs("Donnees_Construction_3D[" & index & "]")
+                Return New Donnees_Construction_3D(Me.Parent.Childs("Donnees_Construction_3D[" & index & "]"))
             End If
         End Get
     End Property
@@ -491,7 +491,7 @@ Public NotInheritable Class Donnees_Configuration_Visualisateur
             If index = 0 Then
                 Return Me
             Else
-                Return Me.Parent.Childs("Donnees_Configuration_Visualisateur[" & index & "]")
+                Return New Donnees_Configuration_Visualisateur(Me.Parent.Childs("Donnees_Configuration_Visualisateur[" & index & "]"))
             End If
         End Get
     End Property

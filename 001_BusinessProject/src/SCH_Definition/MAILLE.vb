@@ -16,7 +16,7 @@ Public NotInheritable Class MAILLE
             Else
                 ' Index 0 is this cell itself. Any other index looks up the sibling named
                 ' "MAILLE[n]" under the same parent.
-                Return DirectCast(Me.Parent.Childs(String.Format("MAILLE[{0}]", index)), MAILLE)
+                Return New MAILLE(Me.Parent.Childs(String.Format("MAILLE[{0}]", index)))
             End If
         End Get
     End Property
@@ -519,7 +519,7 @@ Public NotInheritable Class MAILLES
             If (index = 0) Then
                 Return Me
             Else
-                Return DirectCast(Me.Parent.Childs(String.Format("MAILLES[{0}]", index)), MAILLES)
+                Return New MAILLES(Me.Parent.Childs(String.Format("MAILLES[{0}]", index)))
             End If
         End Get
     End Property

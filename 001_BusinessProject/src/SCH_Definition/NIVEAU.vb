@@ -25,7 +25,7 @@ Namespace SCH_Definition
 		Default Public ReadOnly Property this(ByVal index as Integer) As NIVEAU
 		Get
 			If index = 0 Then Return Me
-			Return Parent.Childs("NIVEAU[" & index & "]")
+			Return New NIVEAU(Parent.Childs("NIVEAU[" & index & "]"))
 		End Get
 		End Property
 		#End Region

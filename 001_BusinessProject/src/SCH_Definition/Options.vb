@@ -24,7 +24,7 @@ Namespace SCH_Definition
 		Default Public ReadOnly Property this(ByVal index as Integer) As Options
 		Get
 			If index = 0 Then Return Me
-			Return Parent.Childs("Options[" & index & "]")
+			Return New Options(Parent.Childs("Options[" & index & "]"))
 		End Get
 		End Property
 		#End Region

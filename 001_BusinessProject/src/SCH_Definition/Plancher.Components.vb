@@ -19,8 +19,7 @@ Public NotInheritable Class Plancher
         Get
             ' Index 0 returns this instance without any lookup. Any other index reads the sibling
             ' named "Plancher[n]" from the parent's children, so index 2 reads "Plancher[2]".
-            ' CType throws InvalidCastException unless that child already is a Plancher.
-            If index = 0 Then Return Me Else Return CType(Me.Parent.Childs.Item(String.Format("Plancher[{0}]", index)), [Plancher])
+            If index = 0 Then Return Me Else Return New Plancher(Me.Parent.Childs.Item(String.Format("Plancher[{0}]", index)))
         End Get
     End Property
 
@@ -77,9 +76,8 @@ Public NotInheritable Class Plinthes
 
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As [Plinthes]
         Get
-            ' Index 0 is this instance. Other indices are cast with CType and throw unless the
-            ' child already is a Plinthes.
-            If index = 0 Then Return Me Else Return CType(Me.Parent.Childs.Item(String.Format("Plinthes[{0}]", index)), [Plinthes])
+            ' Index 0 is this instance. Other indices wrap the sibling in a new Plinthes.
+            If index = 0 Then Return Me Else Return New Plinthes(Me.Parent.Childs.Item(String.Format("Plinthes[{0}]", index)))
         End Get
     End Property
 
@@ -133,9 +131,8 @@ Public NotInheritable Class Garde_Corps
 
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As [Garde_Corps]
         Get
-            ' Index 0 is this instance. Other indices are cast with CType and throw unless the
-            ' child already is a Garde_Corps.
-            If index = 0 Then Return Me Else Return CType(Me.Parent.Childs.Item(String.Format("Garde_Corps[{0}]", index)), [Garde_Corps])
+            ' Index 0 is this instance. Other indices wrap the sibling in a new Garde_Corps.
+            If index = 0 Then Return Me Else Return New Garde_Corps(Me.Parent.Childs.Item(String.Format("Garde_Corps[{0}]", index)))
         End Get
     End Property
 
@@ -189,9 +186,8 @@ Public NotInheritable Class Ancrage
 
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As [Ancrage]
         Get
-            ' Index 0 is this instance. Other indices are cast with CType and throw unless the
-            ' child already is an Ancrage.
-            If index = 0 Then Return Me Else Return CType(Me.Parent.Childs.Item(String.Format("Ancrage[{0}]", index)), [Ancrage])
+            ' Index 0 is this instance. Other indices wrap the sibling in a new Ancrage.
+            If index = 0 Then Return Me Else Return New Ancrage(Me.Parent.Childs.Item(String.Format("Ancrage[{0}]", index)))
         End Get
     End Property
 
@@ -290,7 +286,7 @@ Public NotInheritable Class LONG1
 
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As [LONG1]
         Get
-            If index = 0 Then Return Me Else Return CType(Me.Parent.Childs.Item(String.Format("LONG1[{0}]", index)), [LONG1])
+            If index = 0 Then Return Me Else Return New LONG1(Me.Parent.Childs.Item(String.Format("LONG1[{0}]", index)))
         End Get
     End Property
 
@@ -370,7 +366,7 @@ Public NotInheritable Class LONG2
 
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As [LONG2]
         Get
-            If index = 0 Then Return Me Else Return CType(Me.Parent.Childs.Item(String.Format("LONG2[{0}]", index)), [LONG2])
+            If index = 0 Then Return Me Else Return New LONG2(Me.Parent.Childs.Item(String.Format("LONG2[{0}]", index)))
         End Get
     End Property
 
@@ -436,7 +432,7 @@ Public NotInheritable Class HAUT1
 
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As [HAUT1]
         Get
-            If index = 0 Then Return Me Else Return CType(Me.Parent.Childs.Item(String.Format("HAUT1[{0}]", index)), [HAUT1])
+            If index = 0 Then Return Me Else Return New HAUT1(Me.Parent.Childs.Item(String.Format("HAUT1[{0}]", index)))
         End Get
     End Property
 
@@ -509,7 +505,7 @@ Public NotInheritable Class HAUT2
 
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As [HAUT2]
         Get
-            If index = 0 Then Return Me Else Return CType(Me.Parent.Childs.Item(String.Format("HAUT2[{0}]", index)), [HAUT2])
+            If index = 0 Then Return Me Else Return New HAUT2(Me.Parent.Childs.Item(String.Format("HAUT2[{0}]", index)))
         End Get
     End Property
 
@@ -574,7 +570,7 @@ Public NotInheritable Class HAUT3
 
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As [HAUT3]
         Get
-            If index = 0 Then Return Me Else Return CType(Me.Parent.Childs.Item(String.Format("HAUT3[{0}]", index)), [HAUT3])
+            If index = 0 Then Return Me Else Return New HAUT3(Me.Parent.Childs.Item(String.Format("HAUT3[{0}]", index)))
         End Get
     End Property
 

@@ -34,7 +34,7 @@ Namespace SCH_Definition
         Default Public ReadOnly Property this(ByVal index As Integer) As Echafaudage
             Get
                 If index = 0 Then Return Me
-                Return DirectCast(DirectCast(Parent.Childs, ISmartKeyListUse(Of ISmartDataset)).Item(String.Format("Echafaudage[{0}]", index)), Echafaudage)
+                Return New Echafaudage(DirectCast(Parent.Childs, ISmartKeyListUse(Of ISmartDataset)).Item(String.Format("Echafaudage[{0}]", index)))
             End Get
         End Property
 
@@ -216,7 +216,7 @@ Namespace SCH_Definition
         Default Public ReadOnly Property this(ByVal index As Integer) As Modele
             Get
                 If index = 0 Then Return Me
-                Return DirectCast(DirectCast(Parent.Childs, ISmartKeyListUse(Of ISmartDataset)).Item(String.Format("Modele[{0}]", index)), Modele)
+                Return New Modele(DirectCast(Parent.Childs, ISmartKeyListUse(Of ISmartDataset)).Item(String.Format("Modele[{0}]", index)))
             End Get
         End Property
 
@@ -372,7 +372,7 @@ Namespace SCH_Definition
         Default Public ReadOnly Property this(ByVal index As Integer) As Largeur_Travees
             Get
                 If index = 0 Then Return Me
-                Return DirectCast(DirectCast(Parent.Childs, ISmartKeyListUse(Of ISmartDataset)).Item(String.Format("Largeur_Travees[{0}]", index)), Largeur_Travees)
+                Return New Largeur_Travees(DirectCast(Parent.Childs, ISmartKeyListUse(Of ISmartDataset)).Item(String.Format("Largeur_Travees[{0}]", index)))
             End Get
         End Property
 
@@ -431,7 +431,7 @@ Namespace SCH_Definition
         Default Public ReadOnly Property this(ByVal index As Integer) As Verin_Depart
             Get
                 If index = 0 Then Return Me
-                Return DirectCast(DirectCast(Parent.Childs, ISmartKeyListUse(Of ISmartDataset)).Item(String.Format("Verin_Depart[{0}]", index)), Verin_Depart)
+                Return New Verin_Depart(DirectCast(Parent.Childs, ISmartKeyListUse(Of ISmartDataset)).Item(String.Format("Verin_Depart[{0}]", index)))
             End Get
         End Property
 

@@ -14,15 +14,15 @@ Namespace SCH_Definition
     End Function
 
     ''' <summary>
-    ''' Index 0 is this item. Any other index reads the sibling "Facade[n]" under Parent and casts
-    ''' it directly, so that child must already be a Facade.
+    ''' Index 0 is this item. Any other index reads the sibling "Facade[n]" under Parent and wraps
+    ''' it in a new Facade.
     ''' </summary>
     Default Public ReadOnly Property this(ByVal index As Integer) As Facade
       Get
         If index = 0 Then
           Return Me
         End If
-        Return DirectCast(Parent.Childs(String.Format("Facade[{0}]", index)), Facade)
+        Return New Facade(Parent.Childs(String.Format("Facade[{0}]", index)))
       End Get
     End Property
 
@@ -237,14 +237,14 @@ Namespace SCH_Definition
     End Function
 
     ''' <summary>
-    ''' Index 0 is this item. Other indexes read "Sol[n]" from Parent and cast it directly.
+    ''' Index 0 is this item. Other indexes read "Sol[n]" from Parent and wrap it.
     ''' </summary>
     Default Public ReadOnly Property this(ByVal index As Integer) As Sol
       Get
         If index = 0 Then
           Return Me
         End If
-        Return DirectCast(Parent.Childs(String.Format("Sol[{0}]", index)), Sol)
+        Return New Sol(Parent.Childs(String.Format("Sol[{0}]", index)))
       End Get
     End Property
 
@@ -375,15 +375,14 @@ Namespace SCH_Definition
     End Function
 
     ''' <summary>
-    ''' Index 0 is this item. Other indexes read "BandeauNiveau[n]" from Parent and cast it
-    ''' directly.
+    ''' Index 0 is this item. Other indexes read "BandeauNiveau[n]" from Parent and wrap it.
     ''' </summary>
     Default Public ReadOnly Property this(ByVal index As Integer) As BandeauNiveau
       Get
         If index = 0 Then
           Return Me
         End If
-        Return DirectCast(Parent.Childs(String.Format("BandeauNiveau[{0}]", index)), BandeauNiveau)
+        Return New BandeauNiveau(Parent.Childs(String.Format("BandeauNiveau[{0}]", index)))
       End Get
     End Property
 
@@ -467,15 +466,14 @@ Namespace SCH_Definition
     End Function
 
     ''' <summary>
-    ''' Index 0 is this item. Other indexes read "BandeauTravee[n]" from Parent and cast it
-    ''' directly.
+    ''' Index 0 is this item. Other indexes read "BandeauTravee[n]" from Parent and wrap it.
     ''' </summary>
     Default Public ReadOnly Property this(ByVal index As Integer) As BandeauTravee
       Get
         If index = 0 Then
           Return Me
         End If
-        Return DirectCast(Parent.Childs(String.Format("BandeauTravee[{0}]", index)), BandeauTravee)
+        Return New BandeauTravee(Parent.Childs(String.Format("BandeauTravee[{0}]", index)))
       End Get
     End Property
 

@@ -234,7 +234,7 @@ Public NotInheritable Class GARDE_CORPS_DROITE
             If index = 0 Then
                 Return Me
             Else
-                Return DirectCast(CObj(Parent.Childs(String.Format("GARDE_CORPS_DROITE[{0}]", index))), GARDE_CORPS_DROITE)
+                Return New GARDE_CORPS_DROITE(Parent.Childs(String.Format("GARDE_CORPS_DROITE[{0}]", index)))
             End If
         End Get
     End Property
@@ -431,7 +431,7 @@ Public NotInheritable Class Hauteur_Premier_Plancher
             If index = 0 Then
                 Return Me
             Else
-                Return DirectCast(CObj(Parent.Childs(String.Format("Hauteur_Premier_Plancher[{0}]", index))), Hauteur_Premier_Plancher)
+                Return New Hauteur_Premier_Plancher(Parent.Childs(String.Format("Hauteur_Premier_Plancher[{0}]", index)))
             End If
         End Get
     End Property
@@ -572,7 +572,7 @@ Public NotInheritable Class Acces_Simple
             If index = 0 Then
                 Return Me
             Else
-                Return DirectCast(CObj(Parent.Childs(String.Format("Acces_Simple[{0}]", index))), Acces_Simple)
+                Return New Acces_Simple(Parent.Childs(String.Format("Acces_Simple[{0}]", index)))
             End If
         End Get
     End Property

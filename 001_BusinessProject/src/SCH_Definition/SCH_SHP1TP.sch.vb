@@ -234,7 +234,7 @@ Namespace SCH_Definition
           Return Me
         End If
 
-        Return CType(Me.Parent.Childs(Me.GetType.Name & "[" & index & "]"), SHP1TP)
+        Return New SHP1TP(Me.Parent.Childs(Me.GetType.Name & "[" & index & "]"))
       End Get
     End Property
 

@@ -17,9 +17,8 @@ Public NotInheritable Class SHP1P
 				Return Me
 			Else
 				' This looks up a sibling under the key "SHP1P[n]" in the parent's children. It
-				' needs a non-null Parent. CType throws InvalidCastException if that child is not
-				' already an SHP1P instance.
-				Return CType(DirectCast(Parent.Childs, Minetec.Common.ISmartKeyListUse(Of Minetec.SmartDataset.ISmartDataset))(String.Format("SHP1P[{0}]", index)), SHP1P)
+				' needs a non-null Parent, and wraps that child in a new SHP1P.
+				Return New SHP1P(DirectCast(Parent.Childs, Minetec.Common.ISmartKeyListUse(Of Minetec.SmartDataset.ISmartDataset))(String.Format("SHP1P[{0}]", index)))
 			End If
 		End Get
 	End Property

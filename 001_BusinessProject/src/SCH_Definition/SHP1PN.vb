@@ -13,7 +13,7 @@ Partial Public NotInheritable Class SHP1PN
             ' under the name "SHP1PN[n]".
             If index = 0 Then Return Me
 
-            Return DirectCast(Parent.Childs(String.Format("SHP1PN[{0}]", index)), SHP1PN)
+            Return New SHP1PN(Parent.Childs(String.Format("SHP1PN[{0}]", index)))
         End Get
     End Property
 

@@ -28,7 +28,7 @@ Partial Public NotInheritable Class SHP1PP
             If index = 0 Then
                 Return Me
             Else
-                Return CType(Parent.Childs("SHP1PP[" & index & "]"), SHP1PP)
+                Return New SHP1PP(Parent.Childs("SHP1PP[" & index & "]"))
             End If
         End Get
     End Property

@@ -25,7 +25,7 @@ Public NotInheritable Class SHP1R
             If (index = 0) Then
                 Return Me
             Else
-                Return Me.Parent.Childs(String.Format("SHP1R[{0}]", index))
+                Return New SHP1R(Me.Parent.Childs(String.Format("SHP1R[{0}]", index)))
             End If
         End Get
     End Property

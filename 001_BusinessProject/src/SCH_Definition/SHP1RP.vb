@@ -26,7 +26,7 @@ Public NotInheritable Class SHP1RP
 			If index = 0 Then
 				Return Me
 			End If
-			Return Parent.Childs(String.Format("SHP1RP[{0}]", index))
+			Return New SHP1RP(Parent.Childs(String.Format("SHP1RP[{0}]", index)))
 		End Get
 	End Property
 #End Region

@@ -18,9 +18,7 @@ Namespace SCH_Definition
         Public Default ReadOnly Property This(ByVal index As Integer) As SHP1TR
             Get
                 If index = 0 Then Return Me
-                ' DirectCast throws InvalidCastException if the child named "SHP1TR[n]" is not an
-                ' SHP1TR.
-                Return DirectCast(Parent.Childs(String.Format("SHP1TR[{0}]", index)), SHP1TR)
+                Return New SHP1TR(Parent.Childs(String.Format("SHP1TR[{0}]", index)))
             End Get
         End Property
         

@@ -15,7 +15,7 @@ Namespace SCH_Definition
                 ' Index 0 is this record itself. Any other index looks up the parent's child by
                 ' name, e.g. index 2 gives "SHP2P[2]".
                 If index = 0 Then Return Me
-                Return Parent.Childs(String.Format("SHP2P[{0}]", index))
+                Return New SHP2P(Parent.Childs(String.Format("SHP2P[{0}]", index)))
             End Get
         End Property
         Public Sub New()

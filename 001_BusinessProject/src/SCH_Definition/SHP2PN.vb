@@ -19,15 +19,14 @@ Partial Public NotInheritable Class SHP2PN
     End Function
     ''' <summary>
     ''' Index 0 is this instance. Any other index looks up the parent's child by name, for example 2
-    ''' gives "SHP2PN[2]". DirectCast needs that child to already be an SHP2PN, otherwise it throws
-    ''' InvalidCastException.
+    ''' gives "SHP2PN[2]". That child is wrapped in a new SHP2PN.
     ''' </summary>
     Default Public Shadows ReadOnly Property this(index As Integer) As SHP2PN
         Get
             If index = 0 Then
                 Return Me
             Else
-                Return DirectCast(Parent.Childs(String.Format("SHP2PN[{0}]", index)), SHP2PN)
+                Return New SHP2PN(Parent.Childs(String.Format("SHP2PN[{0}]", index)))
             End If
         End Get
     End Property

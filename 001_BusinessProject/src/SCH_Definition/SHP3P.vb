@@ -18,10 +18,9 @@ Namespace SCH_Definition
                 If index = 0 Then
                     Return Me
                 Else
-                    ' Index 0 means this record itself. CType needs the child stored under
-                    ' "SHP3P[index]" to already be an SHP3P, while At wraps whatever dataset is
-                    ' there.
-                    Return CType(Parent.Childs("SHP3P[" & index & "]"), SHP3P)
+                    ' Index 0 means this record itself. Other indexes wrap the child stored under
+                    ' "SHP3P[index]", as At does.
+                    Return New SHP3P(Parent.Childs("SHP3P[" & index & "]"))
                 End If
             End Get
         End Property

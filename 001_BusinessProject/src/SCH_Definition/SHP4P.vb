@@ -36,9 +36,9 @@ Namespace SCH_Definition
 				End If
 
 				' Index 0 is this element itself and never touches Parent. Other indexes look up
-				' the sibling "SHP4P[n]", e.g. "SHP4P[2]". DirectCast throws InvalidCastException
-				' if that child is not already a SHP4P object.
-				Return DirectCast(CObj(Me.Parent.Childs(String.Format("SHP4P[{0}]", index))), SHP4P)
+				' the sibling "SHP4P[n]", e.g. "SHP4P[2]". That child is wrapped
+				' in a new SHP4P.
+				Return New SHP4P(Me.Parent.Childs(String.Format("SHP4P[{0}]", index)))
 			End Get
 		End Property
 

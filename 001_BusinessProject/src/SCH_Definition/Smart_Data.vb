@@ -19,10 +19,8 @@ Public NotInheritable Class Acces_Lisse
             If index = 0 Then
                 Return Me
             End If
-            ' Unlike At, this casts the stored child instead of wrapping it. It works only when
-            ' that child object is itself an Acces_Lisse, and otherwise DirectCast throws
-            ' InvalidCastException.
-            Return DirectCast(CObj(Parent.Childs.Item("Acces_Lisse["+index.ToString()+"]")), Acces_Lisse)
+            ' Like At, this wraps the stored child in a new Acces_Lisse.
+            Return New Acces_Lisse(Parent.Childs.Item("Acces_Lisse["+index.ToString()+"]"))
         End Get
     End Property
 
@@ -108,9 +106,8 @@ Public NotInheritable Class SURFACE
             If index = 0 Then
                 Return Me
             End If
-            ' Same rule as the Acces_Lisse indexer: the child must already be a SURFACE or
-            ' DirectCast throws InvalidCastException.
-            Return DirectCast(CObj(Parent.Childs.Item("SURFACE["+index.ToString()+"]")), SURFACE)
+            ' Same rule as the Acces_Lisse indexer: the child is wrapped in a new SURFACE.
+            Return New SURFACE(Parent.Childs.Item("SURFACE["+index.ToString()+"]"))
         End Get
     End Property
 
@@ -195,9 +192,8 @@ Public NotInheritable Class Donnees_Document
             If index = 0 Then
                 Return Me
             End If
-            ' Index 0 returns this node. Other indexes cast the sibling "Donnees_Document[n]" and
-            ' throw InvalidCastException if it is not of this type.
-            Return DirectCast(CObj(Parent.Childs.Item("Donnees_Document["+index.ToString()+"]")), Donnees_Document)
+            ' Index 0 returns this node. Other indexes wrap the sibling "Donnees_Document[n]".
+            Return New Donnees_Document(Parent.Childs.Item("Donnees_Document["+index.ToString()+"]"))
         End Get
     End Property
 
@@ -321,9 +317,8 @@ Public NotInheritable Class Gestion_Decalage
             If index = 0 Then
                 Return Me
             End If
-            ' Index 0 returns this node. Other indexes cast the sibling "Gestion_Decalage[n]" and
-            ' throw InvalidCastException if it is not of this type.
-            Return DirectCast(CObj(Parent.Childs.Item("Gestion_Decalage["+index.ToString()+"]")), Gestion_Decalage)
+            ' Index 0 returns this node. Other indexes wrap the sibling "Gestion_Decalage[n]".
+            Return New Gestion_Decalage(Parent.Childs.Item("Gestion_Decalage["+index.ToString()+"]"))
         End Get
     End Property
 
@@ -420,7 +415,7 @@ Public NotInheritable Class Gestion_Decalages_GCG
             If index = 0 Then
                 Return Me
             End If
-            Return DirectCast(CObj(Parent.Childs.Item("Gestion_Decalages_GCG["+index.ToString()+"]")), Gestion_Decalages_GCG)
+            Return New Gestion_Decalages_GCG(Parent.Childs.Item("Gestion_Decalages_GCG["+index.ToString()+"]"))
         End Get
     End Property
 
@@ -514,7 +509,7 @@ Public NotInheritable Class Gestion_Decalages_GCD
             If index = 0 Then
                 Return Me
             End If
-            Return DirectCast(CObj(Parent.Childs.Item("Gestion_Decalages_GCD["+index.ToString()+"]")), Gestion_Decalages_GCD)
+            Return New Gestion_Decalages_GCD(Parent.Childs.Item("Gestion_Decalages_GCD["+index.ToString()+"]"))
         End Get
     End Property
 
@@ -608,10 +603,9 @@ Public NotInheritable Class Protections_Interieures
             If index = 0 Then
                 Return Me
             End If
-            ' Index 0 returns this node. Other indexes cast the sibling
-            ' "Protections_Interieures[n]" and throw InvalidCastException if it is not of this
-            ' type.
-            Return DirectCast(CObj(Parent.Childs.Item("Protections_Interieures["+index.ToString()+"]")), Protections_Interieures)
+            ' Index 0 returns this node. Other indexes wrap the sibling
+            ' "Protections_Interieures[n]".
+            Return New Protections_Interieures(Parent.Childs.Item("Protections_Interieures["+index.ToString()+"]"))
         End Get
     End Property
 

@@ -18,7 +18,7 @@ Namespace SCH_Filtres_Recherche_Devis
 				If index = 0 Then
 					Return Me
 				End If
-				Return CType(Me.Parent.Childs((String.Format("Document[{0}]", index))), Document)
+				Return New Document(Me.Parent.Childs((String.Format("Document[{0}]", index))))
 			End Get
 		End Property
 		
@@ -71,7 +71,7 @@ Namespace SCH_Filtres_Recherche_Devis
 				If index = 0 Then
 					Return Me
 				End If
-				Return CType(Me.Parent.Childs((String.Format("Data[{0}]", index))), Data)
+				Return New Data(Me.Parent.Childs((String.Format("Data[{0}]", index))))
 			End Get
 		End Property
 		
@@ -119,7 +119,7 @@ Namespace SCH_Filtres_Recherche_Devis
 				If index = 0 Then
 					Return Me
 				End If
-				Return CType(Me.Parent.Childs((String.Format("Filtres[{0}]", index))), Filtres)
+				Return New Filtres(Me.Parent.Childs((String.Format("Filtres[{0}]", index))))
 			End Get
 		End Property
 		
@@ -238,14 +238,14 @@ Namespace SCH_Filtres_Recherche_Devis
 		
 		''' <summary>
 		''' Index 0 is this object itself. Other indexes are looked up as "CustomerId[n]" among the
-		''' parent's children and cast to this type.
+		''' parent's children and wrapped in this type.
 		''' </summary>
 		Default Public ReadOnly Property [this](index As Integer) As CustomerId
 			Get
 				If index = 0 Then
 					Return Me
 				End If
-				Return CType(Me.Parent.Childs((String.Format("CustomerId[{0}]", index))), CustomerId)
+				Return New CustomerId(Me.Parent.Childs((String.Format("CustomerId[{0}]", index))))
 			End Get
 		End Property
 		

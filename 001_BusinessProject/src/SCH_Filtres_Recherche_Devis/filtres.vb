@@ -21,7 +21,7 @@ Namespace SCH_Filtres_Recherche_Devis
         End Function
         Default Public ReadOnly Property this(ByVal index As Integer) As PostalCode
             Get
-                Return If(index = 0, Me, CType(Parent.Childs.[Get](String.Format("PostalCode[{0}]", index)), PostalCode))
+                Return If(index = 0, Me, New PostalCode(Parent.Childs.[Get](String.Format("PostalCode[{0}]", index))))
             End Get
         End Property
 
@@ -102,7 +102,7 @@ Namespace SCH_Filtres_Recherche_Devis
         End Function
         Default Public ReadOnly Property this(ByVal index As Integer) As Inactif
             Get
-                Return If(index = 0, Me, CType(Parent.Childs.[Get](String.Format("Inactif[{0}]", index)), Inactif))
+                Return If(index = 0, Me, New Inactif(Parent.Childs.[Get](String.Format("Inactif[{0}]", index))))
             End Get
         End Property
 
@@ -154,7 +154,7 @@ Namespace SCH_Filtres_Recherche_Devis
         End Function
         Default Public ReadOnly Property this(ByVal index As Integer) As User
             Get
-                Return If(index = 0, Me, CType(Parent.Childs.[Get](String.Format("User[{0}]", index)), User))
+                Return If(index = 0, Me, New User(Parent.Childs.[Get](String.Format("User[{0}]", index))))
             End Get
         End Property
 

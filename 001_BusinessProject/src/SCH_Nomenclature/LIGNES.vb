@@ -41,7 +41,7 @@ Public NotInheritable Class LIGNES
 			If index = 0 Then
 				Return Me
 			End If
-			Return CType(Parent.Childs(String.Format("LIGNES[{0}]", index)), LIGNES)
+			Return New LIGNES(Parent.Childs(String.Format("LIGNES[{0}]", index)))
 		End Get
 	End Property
 

@@ -58,7 +58,7 @@ Namespace Sch_Filtre_Clients
           Return Me
         End If
 
-        Return CType(Me.Parent.Childs(Me.GetType.Name & "[" & index & "]"), Document)
+        Return New Document(Me.Parent.Childs(Me.GetType.Name & "[" & index & "]"))
       End Get
     End Property
 
@@ -103,7 +103,7 @@ Namespace Sch_Filtre_Clients
           Return Me
         End If
 
-        Return CType(Me.Parent.Childs(Me.GetType.Name & "[" & index & "]"), Data)
+        Return New Data(Me.Parent.Childs(Me.GetType.Name & "[" & index & "]"))
       End Get
     End Property
 
@@ -195,7 +195,7 @@ Namespace Sch_Filtre_Clients
           Return Me
         End If
 
-        Return CType(Me.Parent.Childs(Me.GetType.Name & "[" & index & "]"), Filtres)
+        Return New Filtres(Me.Parent.Childs(Me.GetType.Name & "[" & index & "]"))
       End Get
     End Property
 
@@ -284,7 +284,7 @@ Namespace Sch_Filtre_Clients
           Return Me
         End If
 
-        Return CType(Me.Parent.Childs(Me.GetType.Name & "[" & index & "]"), User)
+        Return New User(Me.Parent.Childs(Me.GetType.Name & "[" & index & "]"))
       End Get
     End Property
 

@@ -13,15 +13,15 @@ Namespace Sch_Filtre_Recherche_Client
 		
 		''' <summary>
 		''' Index 0 is this row itself. Any other index is looked up among the parent's children as
-		''' "ContactClientSansFiltre[n]" and cast, so that child must already be of this type. At
-		''' wraps it in a new instance instead.
+		''' "ContactClientSansFiltre[n]" and wrapped in a new instance, as At
+		''' does.
 		''' </summary>
 		Default Public ReadOnly Property [this](index As Integer) As ContactClientSansFiltre
 			Get
 				If index = 0 Then
 					Return Me
 				End If
-				Return CType(Me.Parent.Childs((String.Format("ContactClientSansFiltre[{0}]", index))), ContactClientSansFiltre)
+				Return New ContactClientSansFiltre(Me.Parent.Childs((String.Format("ContactClientSansFiltre[{0}]", index))))
 			End Get
 		End Property
 		

@@ -16,14 +16,14 @@ Namespace Sch_Filtre_Recherche_Client
         End Function
         ''' <summary>
         ''' Index 0 is this node itself. Any other index looks up the sibling named "Document[n]"
-        ''' under the parent and casts it. At, by contrast, wraps that child in a new instance.
+        ''' under the parent and wraps it in a new instance, as At does.
         ''' </summary>
         Default Overloads ReadOnly Property this(ByVal index As Integer) As Document
             Get
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("Document[{0}]", index)), Document)
+                    Return New Document(Me.Parent.Childs(String.Format("Document[{0}]", index)))
                 End If
             End Get
         End Property
@@ -85,7 +85,7 @@ Namespace Sch_Filtre_Recherche_Client
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("Data[{0}]", index)), Data)
+                    Return New Data(Me.Parent.Childs(String.Format("Data[{0}]", index)))
                 End If
             End Get
         End Property
@@ -131,7 +131,7 @@ Namespace Sch_Filtre_Recherche_Client
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("Filtres[{0}]", index)), Filtres)
+                    Return New Filtres(Me.Parent.Childs(String.Format("Filtres[{0}]", index)))
                 End If
             End Get
         End Property
@@ -283,7 +283,7 @@ Namespace Sch_Filtre_Recherche_Client
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("User[{0}]", index)), User)
+                    Return New User(Me.Parent.Childs(String.Format("User[{0}]", index)))
                 End If
             End Get
         End Property
@@ -339,7 +339,7 @@ Namespace Sch_Filtre_Recherche_Client
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("Customer[{0}]", index)), Customer)
+                    Return New Customer(Me.Parent.Childs(String.Format("Customer[{0}]", index)))
                 End If
             End Get
         End Property
@@ -438,7 +438,7 @@ Namespace Sch_Filtre_Recherche_Client
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("ContactClient[{0}]", index)), ContactClient)
+                    Return New ContactClient(Me.Parent.Childs(String.Format("ContactClient[{0}]", index)))
                 End If
             End Get
         End Property
@@ -547,7 +547,7 @@ Namespace Sch_Filtre_Recherche_Client
                 If index = 0 Then
                     Return Me
                 Else
-                    Return CType(Me.Parent.Childs(String.Format("CustomerSansFiltre[{0}]", index)), CustomerSansFiltre)
+                    Return New CustomerSansFiltre(Me.Parent.Childs(String.Format("CustomerSansFiltre[{0}]", index)))
                 End If
             End Get
         End Property

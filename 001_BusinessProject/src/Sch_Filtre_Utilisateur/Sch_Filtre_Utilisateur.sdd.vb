@@ -22,7 +22,7 @@ Namespace Sch_Filtre_Utilisateur
 				If index = 0 Then
 					Return Me
 				End If
-				Return CType(Me.Parent.Childs((String.Format("Document[{0}]", index))), Document)
+				Return New Document(Me.Parent.Childs((String.Format("Document[{0}]", index))))
 			End Get
 		End Property
 		
@@ -79,7 +79,7 @@ Namespace Sch_Filtre_Utilisateur
 				If index = 0 Then
 					Return Me
 				End If
-				Return CType(Me.Parent.Childs((String.Format("Data[{0}]", index))), Data)
+				Return New Data(Me.Parent.Childs((String.Format("Data[{0}]", index))))
 			End Get
 		End Property
 		
@@ -123,7 +123,7 @@ Namespace Sch_Filtre_Utilisateur
 				If index = 0 Then
 					Return Me
 				End If
-				Return CType(Me.Parent.Childs((String.Format("Filtres[{0}]", index))), Filtres)
+				Return New Filtres(Me.Parent.Childs((String.Format("Filtres[{0}]", index))))
 			End Get
 		End Property
 		
@@ -203,7 +203,7 @@ Namespace Sch_Filtre_Utilisateur
 				If index = 0 Then
 					Return Me
 				End If
-				Return CType(Me.Parent.Childs((String.Format("User[{0}]", index))), User)
+				Return New User(Me.Parent.Childs((String.Format("User[{0}]", index))))
 			End Get
 		End Property
 		

@@ -28,9 +28,9 @@ Public NotInheritable Class Document
       If index = 0 Then
         Return Me
       End If
-      ' Index 0 is this node. Other indexes name a sibling "Document[n]" under Parent. DirectCast
-      ' throws if that child is not already a Document.
-      Return DirectCast(Parent.Childs(String.Format("Document[{0}]", index)), Document)
+      ' Index 0 is this node. Other indexes name a sibling "Document[n]" under Parent. That child
+      ' is wrapped in a new Document.
+      Return New Document(Parent.Childs(String.Format("Document[{0}]", index)))
     End Get
   End Property
 
@@ -92,7 +92,7 @@ Public NotInheritable Class Data
       If index = 0 Then
         Return Me
       End If
-      Return DirectCast(Parent.Childs(String.Format("Data[{0}]", index)), Data)
+      Return New Data(Parent.Childs(String.Format("Data[{0}]", index)))
     End Get
   End Property
 
@@ -144,7 +144,7 @@ Public NotInheritable Class Donnees_Reporting
       If index = 0 Then
         Return Me
       End If
-      Return DirectCast(Parent.Childs(String.Format("Donnees_Reporting[{0}]", index)), Donnees_Reporting)
+      Return New Donnees_Reporting(Parent.Childs(String.Format("Donnees_Reporting[{0}]", index)))
     End Get
   End Property
 

@@ -14,13 +14,12 @@ Public NotInheritable Class Infos_Devis
 
     ''' <summary>
     ''' Index 0 is this node. Any other index fetches the parent's "Infos_Devis[n]" child, so 2
-    ''' gives "Infos_Devis[2]". DirectCast needs that child to already be an Infos_Devis, otherwise
-    ''' it throws InvalidCastException.
+    ''' gives "Infos_Devis[2]". That child is wrapped in a new Infos_Devis.
     ''' </summary>
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As Infos_Devis
         Get
             If index <> 0 Then
-                Return DirectCast(MyBase.Parent.Childs(String.Format("Infos_Devis[{0}]", index)), Infos_Devis)
+                Return New Infos_Devis(MyBase.Parent.Childs(String.Format("Infos_Devis[{0}]", index)))
             Else
                 Return Me
             End If

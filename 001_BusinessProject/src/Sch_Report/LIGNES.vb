@@ -16,13 +16,13 @@ Public NotInheritable Class LIGNES
     End Function
 
     ''' <summary>
-    ''' Index 0 is this node. Other indexes cast the parent's "LIGNES[n]" child, so 3 gives
-    ''' "LIGNES[3]", and throw InvalidCastException unless that child is already a LIGNES.
+    ''' Index 0 is this node. Other indexes wrap the parent's "LIGNES[n]" child, so 3 gives
+    ''' "LIGNES[3]".
     ''' </summary>
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As LIGNES
         Get
             If index <> 0 Then
-                Return DirectCast(MyBase.Parent.Childs(String.Format("LIGNES[{0}]", index)), LIGNES)
+                Return New LIGNES(MyBase.Parent.Childs(String.Format("LIGNES[{0}]", index)))
             Else
                 Return Me
             End If

@@ -10,13 +10,13 @@ Public NotInheritable Class Type_Facade_Support
     End Function
 
     ''' <summary>
-    ''' Index 0 returns this node. Other indexes cast the parent's "Type_Facade_Support[n]" child,
-    ''' which must already be this type, otherwise InvalidCastException is thrown.
+    ''' Index 0 returns this node. Other indexes wrap the parent's "Type_Facade_Support[n]"
+    ''' child.
     ''' </summary>
     Default Public Overloads ReadOnly Property this(ByVal index As Integer) As Type_Facade_Support
         Get
             If index <> 0 Then
-                Return DirectCast(MyBase.Parent.Childs(String.Format("Type_Facade_Support[{0}]", index)), Type_Facade_Support)
+                Return New Type_Facade_Support(MyBase.Parent.Childs(String.Format("Type_Facade_Support[{0}]", index)))
             Else
                 Return Me
             End If

@@ -41,10 +41,8 @@ Namespace Sch_Report
                 If index = 0 Then
                     Return Me
                 Else
-                    ' DirectCast only succeeds if the stored child is already a LIGNE object. A
-                    ' child held as any other ISmartDataset throws InvalidCastException here,
-                    ' whereas At wraps whatever it finds.
-                    Return DirectCast(CObj(Me.Parent.Childs(String.Format("LIGNE[{0}]", index))), LIGNE)
+                    ' The stored child is wrapped in a new LIGNE, as At does.
+                    Return New LIGNE(Me.Parent.Childs(String.Format("LIGNE[{0}]", index)))
                 End If
             End Get
         End Property
@@ -323,15 +321,15 @@ Namespace Sch_Report
         End Function
 
         ''' <summary>
-        ''' Index 0 returns this instance without touching Parent. Other indexes need the stored
-        ''' child to already be a Customers object, or the DirectCast throws InvalidCastException.
+        ''' Index 0 returns this instance without touching Parent. Other indexes wrap the stored
+        ''' child in a new Customers.
         ''' </summary>
         Default Public Shadows ReadOnly Property This(ByVal index As Int32) As Customers
             Get
                 If index = 0 Then
                     Return Me
                 Else
-                    Return DirectCast(CObj(Me.Parent.Childs(String.Format("Customers[{0}]", index))), Customers)
+                    Return New Customers(Me.Parent.Childs(String.Format("Customers[{0}]", index)))
                 End If
             End Get
         End Property
@@ -570,15 +568,15 @@ Namespace Sch_Report
         End Function
 
         ''' <summary>
-        ''' Index 0 returns this instance without touching Parent. Other indexes need the stored
-        ''' child to already be a Users object, or the DirectCast throws InvalidCastException.
+        ''' Index 0 returns this instance without touching Parent. Other indexes wrap the stored
+        ''' child in a new Users.
         ''' </summary>
         Default Public Shadows ReadOnly Property This(ByVal index As Int32) As Users
             Get
                 If index = 0 Then
                     Return Me
                 Else
-                    Return DirectCast(CObj(Me.Parent.Childs(String.Format("Users[{0}]", index))), Users)
+                    Return New Users(Me.Parent.Childs(String.Format("Users[{0}]", index)))
                 End If
             End Get
         End Property
