@@ -1285,10 +1285,11 @@ Partial Public Class FormWorkSpace
     End Function
 
     Public Sub MinetecRibbonGroupButton4Click(ByVal sender As Object, ByVal e As EventArgs)
-        Dim ChargeConf As New Frm_Config()
+        Using ChargeConf As New Frm_Config()
 
 
-        ChargeConf.ShowDialog()
+            ChargeConf.ShowDialog()
+        End Using
     End Sub
 
     Public Sub MinetecRibbonGroupButton6Click(ByVal sender As Object, ByVal e As EventArgs)
