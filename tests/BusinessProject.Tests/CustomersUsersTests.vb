@@ -222,6 +222,12 @@ Public Class CustomersUsersTests
                                           End Sub))
         Assert.Equal("Annecy", Customer("T08_C1", "City"))
         Assert.Equal("T08 SIRET", Customer("T08_C1", "WebSite"))
+        ' A customer of another country keeps it, and an edit takes no customer number.
+        Dim counter = Sql("SELECT Valeur FROM Compteurs WHERE Type_Compteur = 'CustomerId'")
+        CommandsHelper.SmartDatasetCollectionCustomers.SmartDatasetCurrent = CommandsHelper.SmartDatasetCollectionCustomers.Get("T08_C2")
+        Modal(Sub() CommandsHelper.EditCustomer(), OnForm(Of FormCustomerEdit)(Sub(f) Click(f, "BtnOk")))
+        Assert.Equal("T8X", Customer("T08_C2", "Country"))
+        Assert.Equal(counter, Sql("SELECT Valeur FROM Compteurs WHERE Type_Compteur = 'CustomerId'"))
     End Sub
 
     <Fact>

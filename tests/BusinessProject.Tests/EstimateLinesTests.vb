@@ -125,6 +125,10 @@ Public Class EstimateLinesTests
             Assert.Equal(480.0, lignes.TotalTTC)
             Assert.Equal(120.0, lignes.Marge_PC_Com_Valeur)
             Assert.Equal(30.0, lignes.Marge_PC_Com_Pourcentage)
+            ' The price copied from the list price is not an entry: it follows a new list price.
+            l1.ShortText = 120
+            Assert.Equal(120.0, l1.Prix_Vente_Net)
+            l1.ShortText = 100
             ' An entered net price: the line's discount follows.
             l1.Prix_Vente_Net = 80
             Assert.True(l1.Prix_Vente_Net_Saisi)
