@@ -109,6 +109,10 @@ Public Class CustomersUsersTests
         Return ws
     End Function
 
+    Private Shared Function Counter() As Integer
+        Return CInt(Sql("SELECT Valeur FROM Compteurs WHERE Type_Compteur = 'CustomerId'"))
+    End Function
+
     Private Shared Function Customer(id As String, column As String) As String
         Return CStr(Sql("SELECT " & column & " FROM Customers WHERE CustomerId = '" & id & "'"))
     End Function
@@ -191,7 +195,7 @@ Public Class CustomersUsersTests
     <Fact>
     Public Sub NewCustomerFromTheSearchTakesTheUserCodeAndTheCounter()
         LogIn("T08_COM", "T08_P")
-        Dim counter = CInt(Sql("SELECT Valeur FROM Compteurs WHERE Type_Compteur = 'CustomerId'"))
+        Dim before = Counter()
         Dim id As String = Nothing, listed As List(Of String) = Nothing
         Modal(Sub() CommandsHelper.SearchCustomer(),
               OnForm(Of FormCustomerSearch)(Sub(f) Click(f, "BtnAdd")),
@@ -205,9 +209,9 @@ Public Class CustomersUsersTests
                                                 Click(f, "BtnCancel")
                                             End Sub))
         Sql("DELETE FROM Customers WHERE CustomerId = '" & id & "'")
-        Assert.Equal("T08_P_C" & (counter + 1).ToString("00000"), id)
+        Assert.Equal("T08_P_C" & (before + 1).ToString("00000"), id)
         Assert.Contains(id, listed)
-        Assert.True(CInt(Sql("SELECT Valeur FROM Compteurs WHERE Type_Compteur = 'CustomerId'")) > counter)
+        Assert.True(Counter() > before)
     End Sub
 
     <Fact>
@@ -223,11 +227,11 @@ Public Class CustomersUsersTests
         Assert.Equal("Annecy", Customer("T08_C1", "City"))
         Assert.Equal("T08 SIRET", Customer("T08_C1", "WebSite"))
         ' A customer of another country keeps it, and an edit takes no customer number.
-        Dim counter = Sql("SELECT Valeur FROM Compteurs WHERE Type_Compteur = 'CustomerId'")
+        Dim before = Counter()
         CommandsHelper.SmartDatasetCollectionCustomers.SmartDatasetCurrent = CommandsHelper.SmartDatasetCollectionCustomers.Get("T08_C2")
         Modal(Sub() CommandsHelper.EditCustomer(), OnForm(Of FormCustomerEdit)(Sub(f) Click(f, "BtnOk")))
         Assert.Equal("T8X", Customer("T08_C2", "Country"))
-        Assert.Equal(counter, Sql("SELECT Valeur FROM Compteurs WHERE Type_Compteur = 'CustomerId'"))
+        Assert.Equal(before, Counter())
     End Sub
 
     <Fact>
