@@ -255,17 +255,15 @@ namespace Minetec.DataAccess.SQLTranslator
                     }
                     else if (ix < max + 2 && tokens[ix + 1].getToken() == TokenType.Group && tokens[ix + 2].getToken() == TokenType.By)
                     {
-                        // supprimer 2 mots
-                        tokens.RemoveAt(ix + 1);
-                        tokens.RemoveAt(ix + 1);
-                        max -= 2; ix--;
+                        // supprimer le where
+                        tokens.RemoveAt(ix);
+                        max--; ix--;
                     }
                     else if (ix < max + 2 && tokens[ix + 1].getToken() == TokenType.Order && tokens[ix + 2].getToken() == TokenType.By)
                     {
-                        // supprimer 2 mots
-                        tokens.RemoveAt(ix + 1);
-                        tokens.RemoveAt(ix + 1);
-                        max -= 2; ix--;
+                        // supprimer le where
+                        tokens.RemoveAt(ix);
+                        max--; ix--;
                     }
                 }
                 // opar
@@ -515,7 +513,7 @@ namespace Minetec.DataAccess.SQLTranslator
                 strToken = " TOP ";
             }
 
-            else if (_cExpr[_ixExp] == '#')
+            else if (_cExpr[_ixExp] == '#' && _ixExp < iLength - 1 && _cExpr[_ixExp + 1] == '#')
             {
                 if (_ixExp < iLength - 1 && _cExpr[_ixExp + 1] == '#')
                 {
@@ -650,8 +648,8 @@ namespace Minetec.DataAccess.SQLTranslator
             {
 
                 // A '?' counts as a positional parameter only when it is the last character or is
-                // followed by a space.
-                if (_ixExp == iLength - 1 || (_ixExp < iLength - 1 && _cExpr[_ixExp + 1] == ' '))
+                // followed by a space, a comma or a closing parenthesis.
+                if (_ixExp == iLength - 1 || (_ixExp < iLength - 1 && " ,)".IndexOf(_cExpr[_ixExp + 1]) != -1))
                 {
                     tokType = TokenType.ParamWithInterrogation;
                     _ixExp++;
@@ -672,7 +670,7 @@ namespace Minetec.DataAccess.SQLTranslator
                 strToken = new string(_cExpr, _ixStart + 1, _ixExp - _ixStart - 1);
                 tokType = TokenType.Param;
             }
-            else if (char.IsLetter(_cExpr[_ixExp]))   // identifier
+            else if (char.IsLetter(_cExpr[_ixExp]) || _cExpr[_ixExp] == '#')   // identifier, or a temporary table's #name
             {
                 char c = _cExpr[_ixExp];
                 do
@@ -750,13 +748,12 @@ namespace Minetec.DataAccess.SQLTranslator
             return null;
         }
         /// <summary>
-        /// Throws KeyNotFoundException for a token type that has no _Keywords entry, for example
-        /// Delimiter, Param or Bracket.
+        /// A token type that has no _Keywords entry, for example Delimiter, Param or Bracket, gives
+        /// its own name.
         /// </summary>
         internal static string GetStrToken(TokenType t)
         {
-            Ttp kt = _hTokens[t];
-            return kt.getText();
+            return _hTokens.TryGetValue(t, out Ttp kt) ? kt.getText() : t.ToString();
         }
         #endregion internal methods
 

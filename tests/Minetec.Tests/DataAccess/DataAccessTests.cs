@@ -119,5 +119,31 @@ namespace Minetec.Tests.DataAccess
                 harmony.ChangeSQL("DELETE FROM Lines WHERE Id = @Id AND Line > @Line", Parameters("Line", 2, "Id", 1)));
             Assert.Equal(new[] { "Id", "Line" }, harmony.TranslatorContext.DataAccessParametersNew.Select(p => p.Name));
         }
+
+        [Fact]
+        public void TranslatorKeepsTheWholeStatement()
+        {
+            var changeSql = new DBChangeSQL(IDataBaseType.DataBaseType_MARIADB);
+            Assert.Equal("SELECT [Id] FROM [Lines] WHERE [Id] IN (?, ?) AND [Line] > 2", changeSql.ChangeSQL("SELECT Id FROM Lines WHERE Id IN (?, ?) AND Line > 2"));
+            Assert.Equal("SELECT [Id] FROM [#Lines] WHERE [Line] > 2", changeSql.ChangeSQL("SELECT Id FROM #Lines WHERE Line > 2"));
+            changeSql.SetDebug(true);
+            try
+            {
+                Assert.Equal("SELECT [Id] FROM [Lines] WHERE [Id] = @Id", changeSql.ChangeSQL("SELECT Id FROM Lines WHERE Id = @Id"));
+            }
+            finally { changeSql.SetDebug(false); }
+
+            // An empty WHERE goes before ORDER BY or GROUP BY, which stay.
+            foreach (string clause in new[] { "ORDER BY", "GROUP BY" })
+            {
+                var stream = new TokenizedStream();
+                stream.init("SELECT Id FROM Customers WHERE " + clause + " Id");
+                stream.vireAndAndAndCo();
+                var words = new List<string>();
+                while (stream.GetToken() != TokenType.None)
+                    words.Add(stream.GetTokenText());
+                Assert.Equal("SELECT Id FROM Customers " + clause + " Id", string.Join(" ", words));
+            }
+        }
     }
 }
