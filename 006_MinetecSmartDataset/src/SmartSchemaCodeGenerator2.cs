@@ -21,10 +21,11 @@ namespace Minetec.SmartDataset
         public SmartSchemaCodeGenerator2(string language)
         {
             // Only language names known to CodeDOM are accepted, such as "CSharp" or
-            // "VisualBasic". Elsewhere, anything other than "CSharp" is treated as VB.
+            // "VisualBasic". Any name of C# ("C#", "cs") is kept as "CSharp"; elsewhere, anything
+            // other than "CSharp" is treated as VB.
             if (!CodeDomProvider.IsDefinedLanguage(language))
                 throw new Exception(string.Format("Langage {0} non valide pour le SmartDataset", language));
-            _Language = language;
+            _Language = CodeDomProvider.CreateProvider(language) is Microsoft.CSharp.CSharpCodeProvider ? "CSharp" : language;
         }
 
         string MethodSummary(string comment, bool returnValue)
@@ -241,7 +242,7 @@ namespace Minetec.SmartDataset
                     "\t\t\t\tif (index == 0)\r\n" +
                     "\t\t\t\t\treturn this;\r\n" +
                     "\t\t\t\telse\r\n" +
-                    "\t\t\t\t\treturn (@@)Parent.Childs[string.Format(\"@@[{0}]\", index)];\r\n" +
+                    "\t\t\t\t\treturn new @@(Parent.Childs[string.Format(\"@@[{0}]\", index)]);\r\n" +
                     "\t\t\t}\r\n" +
                     "\t\t}\r\n";
             }
@@ -253,7 +254,7 @@ namespace Minetec.SmartDataset
                     "\t\t\t\tIf index = 0 Then\r\n" +
                     "\t\t\t\t\tReturn Me\r\n" +
                     "\t\t\t\tElse\r\n" +
-                    "\t\t\t\t\tReturn Parent.Childs(string.Format(\"@@[{0}]\", index))\r\n" +
+                    "\t\t\t\t\tReturn New @@(Parent.Childs(string.Format(\"@@[{0}]\", index)))\r\n" +
                     "\t\t\t\tEnd If\r\n" +
                     "\t\t\tEnd Get\r\n" +
                     "\t\tEnd Property\r\n";

@@ -21,11 +21,11 @@ namespace Minetec.SmartDataset.Presenter
 
         public PresenterCodeGenerator(string language)
         {
-            // The constructor rejects unknown language names. The Language setter skips this
-            // check.
+            // The constructor rejects unknown language names, and keeps any name of C# ("C#", "cs")
+            // as "CSharp". The Language setter skips both.
             if (!CodeDomProvider.IsDefinedLanguage(language)) // exception si langage non valide
                 throw new System.Exception(string.Format("Langage {0} non valide pour le SmartDataset", language));
-            _Language = language;
+            _Language = CodeDomProvider.CreateProvider(language) is CSharpCodeProvider ? "CSharp" : language;
         }
 
        #region Code Generation

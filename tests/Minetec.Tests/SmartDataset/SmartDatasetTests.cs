@@ -1,4 +1,5 @@
 using System;
+using System.CodeDom.Compiler;
 using System.IO;
 using System.Linq;
 using Minetec.SmartDataset;
@@ -86,6 +87,17 @@ namespace Minetec.Tests.SmartDataset
             order["Price"].Value = 5.0;
             Assert.Empty(stepper.SmartDataStepperErrors);
             Assert.Equal(2 * 5.0 + 1000, order["Total"].Value);
+        }
+
+        [Fact]
+        public void WrapperClassesCompileUnderAnyNameOfCSharpAndIndexTheirSiblings()
+        {
+            ISmartDataset order = SmartDatasetXmlSerializer.DeserializeFromString(File.ReadAllText(OrdersFile).Replace("Name=\"SdTest_Orders\"", "Name=\"SdTest_Indexed\""));
+            CompilerResults results = SmartSchemaCodeGenerator2Factory.CreateInstance("C#").Compile(order.Schema);
+            Assert.False(results.Errors.HasErrors, string.Join("\n", results.Errors.Cast<CompilerError>().Select(e => e.ErrorText)));
+            Type line = results.CompiledAssembly.GetType("SdTest_Indexed.Line");
+            object second = line.GetProperty("Item", line, new[] { typeof(int) }).GetValue(Activator.CreateInstance(line, order.Childs[0]), new object[] { 1 });
+            Assert.Equal("Ecrou", ((ISmartDataset)second)["Label"].Value);
         }
 
         [Fact]
