@@ -47,7 +47,7 @@ Partial Class FormCustomerSearch
 		Me.notesDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
 		Me.createdDateDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
 		Me.modifiedDateDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
-		Me.smartBindingSourceSmartDataCollection = New Minetec.Components.SmartBindingSource()
+		Me.smartBindingSourceSmartDataCollection = New Minetec.Components.SmartBindingSource(Me.components)
 		Me.smartDataSetBindingSourceFiltre = New Minetec.Components.SmartDataSetBindingSource(Me.components)
 		Me.panel2 = New Minetec.Components.Panel()
 		Me.BtnCancel = New Minetec.Components.Button()
@@ -258,7 +258,7 @@ Partial Class FormCustomerSearch
 		Me.smartBindingSourceSmartDataCollection.SmartBindings = CType(resources.GetObject("smartBindingSourceSmartDataCollection.SmartBindings"),Minetec.Components.SmartBindings)
 		Me.smartBindingSourceSmartDataCollection.SmartDataSetBinding = Me.smartDataSetBindingSourceFiltre
 		Me.smartBindingSourceSmartDataCollection.SmartDatasetCollection = "Customers"
-		Me.smartBindingSourceSmartDataCollection.Sort = "CompanyName desc"
+		Me.smartBindingSourceSmartDataCollection.Sort = "CompanyName asc"
 		'
 		'smartDataSetBindingSourceFiltre
 		'

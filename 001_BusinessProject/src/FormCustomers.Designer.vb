@@ -68,7 +68,7 @@ Partial Class FormCustomers
         Me.notesDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.createdDateDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.modifiedDateDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.smartBindingSourceSmartDataCollection = New Minetec.Components.SmartBindingSource()
+        Me.smartBindingSourceSmartDataCollection = New Minetec.Components.SmartBindingSource(Me.components)
         Me.smartDataSetBindingSourceFiltre = New Minetec.Components.SmartDataSetBindingSource(Me.components)
         CType(Me.datagridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.smartBindingSourceSmartDataCollection, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -281,7 +281,7 @@ Partial Class FormCustomers
         Me.smartBindingSourceSmartDataCollection.SmartBindings = CType(resources.GetObject("smartBindingSourceSmartDataCollection.SmartBindings"), Minetec.Components.SmartBindings)
         Me.smartBindingSourceSmartDataCollection.SmartDataSetBinding = Me.smartDataSetBindingSourceFiltre
         Me.smartBindingSourceSmartDataCollection.SmartDatasetCollection = "Customers"
-        Me.smartBindingSourceSmartDataCollection.Sort = "CompanyName desc"
+        Me.smartBindingSourceSmartDataCollection.Sort = "CompanyName asc"
         '
         'smartDataSetBindingSourceFiltre
         '

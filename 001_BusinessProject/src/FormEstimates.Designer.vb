@@ -19,7 +19,7 @@ Partial Class FormEstimates
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FormEstimates))
         Dim DataGridViewCellStyle8 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
         Dim DataGridViewCellStyle9 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
-        Me.smartBindingSourceSmartDataCollection = New Minetec.Components.SmartBindingSource()
+        Me.smartBindingSourceSmartDataCollection = New Minetec.Components.SmartBindingSource(Me.components)
         Me.smartDataSetBindingSourceFiltre = New Minetec.Components.SmartDataSetBindingSource(Me.components)
         Me.comboBox1 = New Minetec.Components.ComboBox
         Me.label1 = New Minetec.Components.Label
@@ -61,7 +61,7 @@ Partial Class FormEstimates
         Me.smartBindingSourceSmartDataCollection.SmartBindings = CType(resources.GetObject("smartBindingSourceSmartDataCollection.SmartBindings"), Minetec.Components.SmartBindings)
         Me.smartBindingSourceSmartDataCollection.SmartDataSetBinding = Me.smartDataSetBindingSourceFiltre
         Me.smartBindingSourceSmartDataCollection.SmartDatasetCollection = "Estimates"
-        Me.smartBindingSourceSmartDataCollection.Sort = "ModifiedDate asc"
+        Me.smartBindingSourceSmartDataCollection.Sort = "ModifiedDate desc"
         '
         'smartDataSetBindingSourceFiltre
         '

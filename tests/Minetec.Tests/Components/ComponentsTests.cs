@@ -84,8 +84,7 @@ namespace Minetec.Tests.Components
             var bindings = new SmartBindings();
             bindings.Add("Filter").PropertyName = "Filter";
             bindings["Filter"].DataSourceUri = "[Note]";
-            var source = new SmartBindingSource { SmartBindings = bindings, SmartDataSetBinding = filter, SmartDatasetCollection = "T003Codes", Sort = "Code asc" };
-            // The store's sort reverses the direction the designers name ("ModifiedDate asc" lists the newest first).
+            var source = new SmartBindingSource { SmartBindings = bindings, SmartDataSetBinding = filter, SmartDatasetCollection = "T003Codes", Sort = "Code desc" };
             Assert.Equal(new object[] { "C", "B" }, source.List.Cast<ISmartDataset>().Select(row => row["Code"].Value));
             Assert.Equal("C", ((ISmartDataset)source.Current)["Code"].Value);
             source.MoveNext();

@@ -113,22 +113,22 @@ namespace Minetec.DataLinks.UI
                     case ListSortDirection.Ascending:
                         try
                         {
-                            result = SmartCollection.Select(_Filter, new List<string> {"-" + _SortProperty.Name}, skip, take);
+                            result = SmartCollection.Select(_Filter, new List<string> {_SortProperty.Name}, skip, take);
                         }
                         catch 
                         {
-                            result = SmartCollection.Select("", new List<string> { "-" + _SortProperty.Name }, skip, take);
+                            result = SmartCollection.Select("", new List<string> { _SortProperty.Name }, skip, take);
                         }
                         break;
 
                     case ListSortDirection.Descending:
                         try
                         {
-                            result = SmartCollection.Select(_Filter, new List<string> {_SortProperty.Name}, skip, take);
+                            result = SmartCollection.Select(_Filter, new List<string> {"-" + _SortProperty.Name}, skip, take);
                         }
                         catch
                         {
-                            result = SmartCollection.Select("", new List<string> { _SortProperty.Name }, skip, take);
+                            result = SmartCollection.Select("", new List<string> { "-" + _SortProperty.Name }, skip, take);
                         }
                         break;
 
