@@ -161,7 +161,7 @@ Public Module Variables_Globales
         Public Shared ReadOnly Property Nom_Utilisateur() As String
             Get
                 If Not SdUser Is Nothing Then
-                    Return SdUser("UserTypeId").Value
+                    Return SdUser("LastName").Value
                 End If
                 Return ""
             End Get
@@ -181,7 +181,7 @@ Public Module Variables_Globales
         Public Shared ReadOnly Property Prenom_Utilisateur() As String
             Get
                 If Not SdUser Is Nothing Then
-                    Return SdUser("LastName").Value
+                    Return SdUser("FirstName").Value
                 End If
                 Return ""
             End Get

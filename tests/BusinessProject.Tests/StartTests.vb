@@ -23,7 +23,7 @@ Public Class StartTests
                 Assert.Contains(TestId, listed)
                 Assert.DoesNotContain(TestId & "I", listed)
                 Assert.Contains("Users: ADMIN", out)
-                Assert.Contains("Bienvenue ADMIN", out)
+                Assert.Contains("Bienvenue Administrateur ADMIN", out)
                 Assert.DoesNotContain("Other form", out)
             End Using
         Finally
