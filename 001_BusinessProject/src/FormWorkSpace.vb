@@ -1247,7 +1247,13 @@ Partial Public Class FormWorkSpace
 
     Private Function ManagerImportXmlFile() As Boolean
 
-        Telecharger_via_FTP()
+        Try
+            Telecharger_via_FTP()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            Me.Invoke(New MiseAJourUiDelegate(AddressOf Me.MiseAJourUi), True)
+            Return False
+        End Try
         Dim myFileZip As String
         myFileZip = Environment.CurrentDirectory + "\Data\PackageZip_PRIXTF.zip"
 

@@ -93,15 +93,21 @@ Public Class FtpTests
         End Using
     End Function
 
-    ''' <summary>Clicks a job's button and pumps messages until its wait window has closed.</summary>
-    Private Sub RunJob(job As Action(Of Object, EventArgs))
+    ''' <summary>Clicks a job's button and pumps messages until its wait window has closed, with the dialogs expected.</summary>
+    Private Sub RunJob(job As Action(Of Object, EventArgs), Optional expectedDialogs As Integer = 0)
         job(Nothing, EventArgs.Empty)
         Dim limit = DateTime.Now.AddSeconds(60)
         Do While Application.OpenForms.OfType(Of Frm_Wait)().Any() AndAlso DateTime.Now < limit
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         Loop
-        Assert.True(Dialogs.Count = 0, String.Join(vbLf, Dialogs))
+        Assert.True(Dialogs.Count = expectedDialogs, String.Join(vbLf, Dialogs))
+        Assert.Empty(Application.OpenForms.OfType(Of Frm_Wait)())
+    End Sub
+
+    <Fact>
+    Public Sub PriceUpdateWithoutAPackageOnTheServerSaysSoAndEnds()
+        RunJob(AddressOf Ws.MinetecRibbonGroupButton6Click, 1)
     End Sub
 
     <Fact>
