@@ -59,7 +59,8 @@ Partial Class FormEstimateLines
         Me.createdDateDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn
         Me.modifiedDateDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn
         Me.guidDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn
-        Me.smartBindingSourceSmartDataCollection = New Minetec.Components.SmartBindingSource
+        Me.components = New System.ComponentModel.Container()
+        Me.smartBindingSourceSmartDataCollection = New Minetec.Components.SmartBindingSource(Me.components)
         CType(Me.datagridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.smartBindingSourceSmartDataCollection, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()

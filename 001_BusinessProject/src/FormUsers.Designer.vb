@@ -50,7 +50,7 @@ Partial Class FormUsers
 		Me.notesDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
 		Me.createdDateDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
 		Me.modifiedDateDataGridViewTextBoxColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
-		Me.smartBindingSourceSmartDataCollection = New Minetec.Components.SmartBindingSource()
+		Me.smartBindingSourceSmartDataCollection = New Minetec.Components.SmartBindingSource(Me.components)
 		Me.smartDataSetBindingSourceFiltre = New Minetec.Components.SmartDataSetBindingSource(Me.components)
 		CType(Me.datagridView1, System.ComponentModel.ISupportInitialize).BeginInit()
 		CType(Me.smartBindingSourceSmartDataCollection, System.ComponentModel.ISupportInitialize).BeginInit()

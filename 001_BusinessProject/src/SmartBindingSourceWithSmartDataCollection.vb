@@ -49,6 +49,7 @@ Public Class SmartBindingSourceWithSmartDataCollection
         AddHandler _SmartDatasetCollection.SmartDatasetCurrentChanged, AddressOf SmartDatasetCurrentChanged
         AddHandler _SmartDatasetCollection.Changed, AddressOf SmartDatasetCollection_Changed
         AddHandler _SmartBindingSource.PositionChanged, AddressOf _SmartBindingSourcePositionChanged
+        AddHandler _SmartBindingSource.Disposed, AddressOf _SmartBindingSourceDisposed
         ' Runs once at start so the collection's current record takes the binding source's initial
         ' row.
         _SmartBindingSourcePositionChanged(_SmartBindingSource, EventArgs.Empty)
@@ -85,6 +86,15 @@ Public Class SmartBindingSourceWithSmartDataCollection
         AddHandler _SmartBindingSource.PositionChanged, AddressOf _SmartBindingSourcePositionChanged
 
 
+    End Sub
+
+    ''' <summary>
+    ''' The collection outlives the form: its handlers go with the form's binding source.
+    ''' </summary>
+    Private Sub _SmartBindingSourceDisposed(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        RemoveHandler _SmartDatasetCollection.SmartDatasetCurrentChanged, AddressOf SmartDatasetCurrentChanged
+        RemoveHandler _SmartDatasetCollection.Changed, AddressOf SmartDatasetCollection_Changed
+        RemoveHandler _SmartBindingSource.PositionChanged, AddressOf _SmartBindingSourcePositionChanged
     End Sub
 
     Private Sub SmartDatasetCurrentChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)

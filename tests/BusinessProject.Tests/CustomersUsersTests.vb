@@ -165,7 +165,9 @@ Public Class CustomersUsersTests
     <Fact>
     Public Sub CustomersTabListsTheCustomersOfTheUserSectorAndFollowsItsFilter()
         LogIn("T08_COM", "T08_P")
+        Dim list As Minetec.Components.SmartBindingSource
         Using ws = WorkSpaceOnTab("RibbonTabCustomers")
+            Assert.StartsWith("EasyDevis 3 / Bienvenue Paul Commercial", ws.Text)
             Dim customers = ws.MdiChildren.OfType(Of FormCustomers)().Single()
             Dim ids = GridIds(customers, "CustomerId")
             Assert.Contains("T08_C1", ids)
@@ -173,7 +175,15 @@ Public Class CustomersUsersTests
             ' A sector "00" is the whole region.
             Field(Of Minetec.Components.SmartDataSetBindingSource)(customers, "smartDataSetBindingSourceFiltre").SmartDataset.Childs("User")("Country").Value = "00"
             Assert.Contains("T08_C2", GridIds(customers, "CustomerId"))
+            list = Field(Of Minetec.Components.SmartBindingSource)(customers, "smartBindingSourceSmartDataCollection")
+            customers.Close()
         End Using
+        ' A closed list no longer follows the customers' current record.
+        Dim position = list.Position
+        For Each id In {"T08_C1", "T08_C2"}
+            CommandsHelper.SmartDatasetCollectionCustomers.SmartDatasetCurrent = CommandsHelper.SmartDatasetCollectionCustomers.Get(id)
+            Assert.Equal(position, list.Position)
+        Next
     End Sub
 
     <Fact>
