@@ -161,8 +161,8 @@ namespace Minetec.Components {
             }
 
             // Also reached when the host supplies no editor service, so the incoming value is
-            // replaced, not kept.
-            return _Nothing;
+            // kept.
+            return value ?? _Nothing;
         }
 
     }

@@ -271,7 +271,7 @@ namespace Minetec.SmartDatasetCollection
 
                 // The rename happens only when no collection is registered under the new name.
                 // Otherwise the assignment is ignored and the old name stays, with no exception.
-                if (sdcManager.Get(newName) == null)
+                if (!sdcManager.Exists(newName))
                 {
                     // The manager is renamed before _Name changes, because Rename needs the old
                     // name to find the entry.
