@@ -515,34 +515,31 @@ namespace Minetec.DataAccess.SQLTranslator
 
             else if (_cExpr[_ixExp] == '#' && _ixExp < iLength - 1 && _cExpr[_ixExp + 1] == '#')
             {
-                if (_ixExp < iLength - 1 && _cExpr[_ixExp + 1] == '#')
+                // Inside a "##" run, the longer markers ##DP##, ##UNION## and ##TOP are tried
+                // first. A bare "##" becomes Dd.
+                if (_ixExp < iLength - 6 && char.ToUpper(_cExpr[_ixExp + 2]) == 'D' && char.ToUpper(_cExpr[_ixExp + 3]) == 'P' && char.ToUpper(_cExpr[_ixExp + 4]) == '#' && char.ToUpper(_cExpr[_ixExp + 5]) == '#')
                 {
-                    // Inside a "##" run, the longer markers ##DP##, ##UNION## and ##TOP are tried
-                    // first. A bare "##" becomes Dd.
-                    if (_ixExp < iLength - 6 && char.ToUpper(_cExpr[_ixExp + 2]) == 'D' && char.ToUpper(_cExpr[_ixExp + 3]) == 'P' && char.ToUpper(_cExpr[_ixExp + 4]) == '#' && char.ToUpper(_cExpr[_ixExp + 5]) == '#')
-                    {
-                        tokType = TokenType.Dddp;
-                        _ixExp += 6;
-                        strToken = "##DP##";
-                    }
-                    else if (_ixExp < iLength - 9 && char.ToUpper(_cExpr[_ixExp + 2]) == 'U' && char.ToUpper(_cExpr[_ixExp + 3]) == 'N' && char.ToUpper(_cExpr[_ixExp + 4]) == 'I' && char.ToUpper(_cExpr[_ixExp + 5]) == 'O' && char.ToUpper(_cExpr[_ixExp + 6]) == 'N' && char.ToUpper(_cExpr[_ixExp + 7]) == '#' && char.ToUpper(_cExpr[_ixExp + 8]) == '#')
-                    {
-                        tokType = TokenType.Ddunion;
-                        _ixExp += 9;
-                        strToken = "Union All";
-                    }
-                    else if (_ixExp < iLength - 5 && char.ToUpper(_cExpr[_ixExp + 2]) == 'T' && char.ToUpper(_cExpr[_ixExp + 3]) == 'O' && char.ToUpper(_cExpr[_ixExp + 4]) == 'P' && char.ToUpper(_cExpr[_ixExp + 5]) == ' ')
-                    {
-                        tokType = TokenType.Ddtop;
-                        _ixExp += 6;
-                        strToken = "##TOP ";
-                    }
-                    else
-                    {
-                        tokType = TokenType.Dd;
-                        strToken = "##";
-                        _ixExp += 2;
-                    }
+                    tokType = TokenType.Dddp;
+                    _ixExp += 6;
+                    strToken = "##DP##";
+                }
+                else if (_ixExp < iLength - 9 && char.ToUpper(_cExpr[_ixExp + 2]) == 'U' && char.ToUpper(_cExpr[_ixExp + 3]) == 'N' && char.ToUpper(_cExpr[_ixExp + 4]) == 'I' && char.ToUpper(_cExpr[_ixExp + 5]) == 'O' && char.ToUpper(_cExpr[_ixExp + 6]) == 'N' && char.ToUpper(_cExpr[_ixExp + 7]) == '#' && char.ToUpper(_cExpr[_ixExp + 8]) == '#')
+                {
+                    tokType = TokenType.Ddunion;
+                    _ixExp += 9;
+                    strToken = "Union All";
+                }
+                else if (_ixExp < iLength - 5 && char.ToUpper(_cExpr[_ixExp + 2]) == 'T' && char.ToUpper(_cExpr[_ixExp + 3]) == 'O' && char.ToUpper(_cExpr[_ixExp + 4]) == 'P' && char.ToUpper(_cExpr[_ixExp + 5]) == ' ')
+                {
+                    tokType = TokenType.Ddtop;
+                    _ixExp += 6;
+                    strToken = "##TOP ";
+                }
+                else
+                {
+                    tokType = TokenType.Dd;
+                    strToken = "##";
+                    _ixExp += 2;
                 }
             }
             else if (IsDelim(_cExpr[_ixExp]))
